@@ -1,0 +1,559 @@
+Option Explicit On 
+
+' **************************************************************************
+'	clsDatabaseBase : Base class for clsDatabaseOLE and clsDatabaseSQL
+' **************************************************************************
+Public MustInherit Class clsDatabaseBase
+	Implements IDisposable
+
+#Region "Local Variables"
+	''' <summary>
+	''' These fields are Protected, so subclasses can read and write them directly as well as
+	''' through the properties below.
+	''' </summary>
+	Protected	m_blnConnectionFile	As	Boolean
+	Protected	m_strConnectionString	As	String
+	Protected	m_eDatabaseType	As	enumDatabaseType
+	Protected	m_objTableInfo	As	clsTableInfo
+	Protected	m_objSystemTable	As	clsSystemTableBase
+	Protected	m_objSystemField	As	clsSystemFieldBase
+	Protected	m_objSystemStoredProcedure	As	clsSystemStoredProcedureBase
+	Protected	m_objConnection	As	IDbConnection
+	Protected	m_objTransaction	As	IDbTransaction
+	Protected	m_blnTrainingVersion		As Boolean
+	Protected	m_intTrainingMaxRecords		As Integer
+	Protected	m_cCOMMAND_TIMEOUT			As Integer	' SQL command timeout in seconds
+#End Region
+
+#Region "Public Enums"
+
+	''' <summary>
+	''' Only SQLServer is given a value, so Oracle and OLE take the next integers, 2 and 3. No
+	''' member is 0, so a variable of this type left at its default value of 0 names no database
+	''' type.
+	''' </summary>
+	Public Enum enumDatabaseType
+		SQLServer = 1
+		Oracle
+		OLE
+	End Enum
+
+	''' <summary>
+	''' Values run explicitly from 1 to 7 with no 0 member. DatePartSQL receives one of them to
+	''' build the expression for strFieldName.
+	''' </summary>
+	Public Enum enumDatePartType
+		Year = 1
+		Month = 2
+		Day = 3
+		Hour = 4
+		Minute = 5
+		Second = 6
+		Millesecond = 7
+	End Enum
+
+#End Region
+
+#Region "Constructor"
+	''' <summary>
+	''' Because the class is MustInherit, only a derived class constructor can run this one.
+	''' Nothing here assigns the fields, so they hold their type defaults until set:
+	''' m_eDatabaseType is 0, the training flag is False and the numeric limits and timeout are
+	''' 0.
+	''' </summary>
+	Public Sub New()
+	End Sub
+#End Region
+
+#Region "MustOverride Functions"
+	''' <summary>
+	''' A Default property must take parameters, and this one does. So obj(objTable, objField,
+	''' intID) on any instance reads ClearNonMandatoryChildLinkSQL. Each database subclass
+	''' supplies the SQL text.
+	''' </summary>
+	Default Public MustOverride ReadOnly Property ClearNonMandatoryChildLinkSQL(ByVal objTable As clsTable, ByVal objField As clsField, ByVal intID As Integer) As String
+	Public MustOverride ReadOnly Property LoadSelectionDataTableSQL(ByVal objTable As clsTable, ByVal objSearchPageInfo As clsSearchPageInfo, ByVal strIDs As String, ByVal blnUseSortOrder As Boolean) As String
+	' **************************************************************************
+	'	TestConnection: Test the specified connection string
+	' **************************************************************************
+	Public MustOverride Sub TestConnection(ByVal strConnection As String)
+	''' <summary>
+	''' A concrete subclass must override every MustOverride member, including each overload in
+	''' sets like these four ExecuteProcedure signatures. A subclass that leaves one out must
+	''' itself be declared MustInherit.
+	''' </summary>
+	Public MustOverride Sub ExecuteProcedure(ByVal strStoredProcedure As String)
+	Public MustOverride Sub ExecuteProcedure(ByVal strStoredProcedure As String, ByVal objTransaction As clsTransaction)
+	Public MustOverride Sub ExecuteProcedure(ByVal strStoredProcedure As String, ByVal colParams As clsDBIParameterCollection)
+	Public MustOverride Sub ExecuteProcedure(ByVal strStoredProcedure As String, ByVal colParams As clsDBIParameterCollection, ByVal objTransaction As clsTransaction)
+	Public MustOverride Function GetDataTable(ByVal strStoredProcedure As String) As DataTable
+	Public MustOverride Function GetDataTable(ByVal strStoredProcedure As String, ByVal colParams As clsDBIParameterCollection) As DataTable
+	Public MustOverride Function GetDataTable(ByVal strStoredProcedure As String, ByVal colParams As clsDBIParameterCollection, ByVal objTransaction As clsTransaction) As DataTable
+	Public MustOverride Function GetDataTableBySQL(ByVal strSQL As String) As DataTable
+	Public MustOverride Function GetDataTableBySQL(ByVal strSQL As String, ByVal objTransaction As clsTransaction) As DataTable
+	Public MustOverride Function BuildSQL(ByVal objTable As clsTable, ByVal objProfile As clsProfile, ByVal colMetadata As clsMaskObjDictionary, ByVal objAS As clsAdvancedSearch) As String
+	Public MustOverride Function BuildSQL(ByVal objSelectInfo As clsSelectInfo) As String
+	Public MustOverride Function EscapeWildcardChars(ByVal strValue As String) As String
+	''' <summary>
+	''' Returning IDbDataParameter lets callers build parameters without referring to a
+	''' provider's own parameter class.
+	''' </summary>
+	Public MustOverride Function CreateCommandParameter(ByVal strName As String, ByVal objValue As Object) As IDbDataParameter
+	Public MustOverride Function ExecuteSQL(ByVal strSQL As String) As Integer
+	Public MustOverride Function ExecuteSQL(ByVal strSQL As String, ByVal objTransaction As clsTransaction) As Integer
+	Public MustOverride Function CreateConnectionString(ByVal strServer As String, ByVal strDatabase As String, ByVal strUserName As String, ByVal strPassword As String, ByVal blnUseWindowsAuthentication As Boolean) As String
+	Public MustOverride Sub GetDatabaseInfo(ByRef strServer As String, ByRef strDatabase As String)
+	Public MustOverride Function ParameterName(ByVal strParameter As String) As String
+	Public MustOverride Function DatePartSQL(ByVal intDatePartType As enumDatePartType, ByVal strFieldName As String) As String
+	''' <summary>
+	''' Protected, so only this class and its subclasses can call it.
+	''' </summary>
+	Protected MustOverride Function AppendToFilterFieldName(ByVal strTableName As String, ByVal strFieldName As String) As String
+	Public MustOverride ReadOnly Property LikeOperatorSQL(ByVal strFieldName As String, ByVal strExpression As String) As String
+	''' <summary>
+	''' The size comes back as an Integer, so the largest size it can report is 2,147,483,647
+	''' bytes.
+	''' </summary>
+	Public MustOverride Function GetBLOBSize(ByVal objTransaction As clsTransaction, ByVal strTableName As String, ByVal strFieldName As String, ByVal intID As Integer) As Integer
+	Public MustOverride Sub ReadBLOB(ByVal objTransaction As clsTransaction, ByVal strTableName As String, ByVal strFieldName As String, ByVal intID As Integer, ByVal strFileName As String)
+	''' <summary>
+	''' The field's type is given as a SqlDbType together with an explicit length. The overload
+	''' below takes clsTable and clsField objects in place of names, type and length.
+	''' </summary>
+	Public MustOverride Sub WriteBLOB(ByVal objTransaction As clsTransaction, ByVal strTable As String, ByVal strField As String, ByVal intDataType As SqlDbType, ByVal intDataLength As Integer, ByVal intID As Integer, ByVal strFileName As String)
+	Public MustOverride Sub WriteBLOB(ByVal objTransaction As clsTransaction, ByVal objTable As clsTable, ByVal objField As clsField, ByVal intID As Integer, ByVal strFileName As String)
+	Public MustOverride Sub TransferBlob(ByVal objTransaction As clsTransaction, ByVal strSourceTableName As String, ByVal strSourceFieldName As String, ByVal intSourceID As Integer, ByVal strDestinationTableName As String, ByVal strDestinationFieldName As String, ByVal intDestinationID As Integer)
+	Public MustOverride Function LoadSelectionDataTable(ByVal objTable As clsTable, ByVal colIDs As Hashtable, ByVal objSelectInfo As clsSelectInfo) As DataTable
+	Public MustOverride Function SQLWord(ByVal strWord As String) As String
+	Protected MustOverride Function RangeReplace(ByVal strText As String, ByVal blnHighRange As Boolean) As String
+	Public MustOverride Function ExecuteScalar(ByVal strSQL As String) As Integer
+	Public MustOverride Function ExecuteScalar(ByVal strSQL As String, ByVal objTransaction As clsTransaction) As Integer
+	''' <summary>
+	''' Subclasses must supply this isolation-level overload. The parameterless BeginTransaction
+	''' further down is an ordinary method of this class and cannot be overridden.
+	''' </summary>
+	Public MustOverride Function BeginTransaction(ByVal eIsolationLevel As System.Data.IsolationLevel) As clsTransaction
+#End Region
+
+#Region "Public Properties"
+	Public Overridable Property ConnectionString() As String
+		Get
+		End Get
+		Set(ByVal Value As String)
+		End Set
+	End Property
+	Public Property TableInfo() As clsTableInfo
+		Get
+		End Get
+		Set(ByVal Value As clsTableInfo)
+		End Set
+	End Property
+	''' <summary>
+	''' ReadOnly, so the database type cannot be changed through this property. Subclasses can
+	''' still set m_eDatabaseType directly, because it is Protected.
+	''' </summary>
+	Public ReadOnly Property DatabaseType() As enumDatabaseType
+		Get
+		End Get
+	End Property
+	
+	Public ReadOnly Property ConnectionFileExists() As Boolean
+		Get
+		End Get
+	End Property
+
+	''' <summary>
+	''' The setter is Public, so any caller can replace the connection on an existing instance.
+	''' </summary>
+	Public Property Connection() As IDbConnection
+		Get
+		End Get
+		Set(ByVal Value As IDbConnection)
+		End Set
+	End Property
+
+	''' <summary>
+	''' This holds an ADO.NET IDbTransaction, while the query and procedure methods take a
+	''' clsTransaction instead.
+	''' </summary>
+	Public Property Transaction() As IDbTransaction
+		Get
+		End Get
+		Set(ByVal Value As IDbTransaction)
+		End Set
+	End Property
+	
+	Public ReadOnly Property SystemTable() As clsSystemTableBase
+		Get
+		End Get
+	End Property
+
+	Public ReadOnly Property SystemField() As clsSystemFieldBase
+		Get
+		End Get
+	End Property
+	
+	Public ReadOnly Property SystemStoredProcedure() As clsSystemStoredProcedureBase
+		Get
+		End Get
+	End Property
+	
+	' Training Version: True if in training mode, False otherwise
+	Public Property TrainingVersion() As Boolean
+		Get
+		End Get
+		Set(ByVal Value As Boolean)
+		End Set
+	End Property
+
+	' Total records that can be enter in training mode
+	Public Property TrainingMaxRecord() As Integer
+		Get
+		End Get
+		Set(ByVal Value As Integer)
+		End Set
+	End Property
+
+	' Get or set the SQL command timeout in seconds
+	Public Property CommandTimeout() As Integer
+		Get
+		End Get
+		Set(ByVal Value As Integer)
+		End Set
+	End Property
+#End Region
+
+#Region "Concrete Functions"
+
+	''' <summary>
+	''' Shared, so it is called on the class rather than an instance. Callers receive the base
+	''' type and so depend only on members declared here.
+	''' </summary>
+	Public Shared Function GetInstance(ByVal objDatabaseType As enumDatabaseType, ByVal strConn As String) As clsDatabaseBase
+
+	End Function
+
+	''' <summary>
+	''' This overload takes neither a database type nor a connection string.
+	''' </summary>
+	Public Shared Function GetInstance() As clsDatabaseBase
+
+	End Function
+	' **************************************************************************
+	'	BeginTransaction
+	' **************************************************************************
+	Public Function BeginTransaction() As clsTransaction
+
+	End Function
+
+	' **************************************************************************
+	'	CreateTransaction: Begin a database transaction
+	' **************************************************************************
+	Public Function CreateTransaction(ByVal objConnection As IDbConnection, ByVal eIsolationLevel As System.Data.IsolationLevel) As IDbTransaction
+
+	End Function
+
+	''' <summary>
+	''' Overridable, so a subclass may replace how a transaction is ended.
+	''' </summary>
+	Public Overridable Sub EndTransaction(ByVal objTransaction As clsTransaction, ByVal blnCommit As Boolean)
+	
+	End Sub
+
+	' **************************************************************************
+	' Name: GetItem
+	' Purpose: Get information about a udf
+	' **************************************************************************
+	Public Function GetItem(ByVal strTable As String, ByVal intID As Integer) As DataTable
+
+	End Function
+
+	''' <summary>
+	''' The objTransaction overloads here and below let a caller pass the clsTransaction
+	''' returned by BeginTransaction.
+	''' </summary>
+	Public Function GetItem(ByVal strTable As String, ByVal intID As Integer, ByVal objTransaction As clsTransaction) As DataTable
+
+	End Function
+
+	' ***********************************************************************************
+	' Name: GetList/GetList
+	' Purpose: Returns a list of udfs
+	' ***********************************************************************************
+	Public Function GetList(ByVal strTable As String, ByVal strFieldName As String, ByVal objField As clsDBObjBase) As DataTable
+
+	End Function
+
+	Public Function GetList(ByVal strTable As String, ByVal strFieldName As String, ByVal objField As clsDBObjBase, ByVal objTransaction As clsTransaction) As DataTable
+
+	End Function
+
+	Public Function GetList(ByVal strTable As String, ByVal strFieldName As String, ByVal intByID As Integer) As DataTable
+
+	End Function
+
+	Public Function GetList(ByVal strTable As String, ByVal strFieldName As String, ByVal intByID As Integer, ByVal objTransaction As clsTransaction) As DataTable
+
+	End Function
+
+	' ********************************************************************************
+	' DataRowValue: Returns the value of field ' strKey' in DataRow ' objDR'
+	' ********************************************************************************
+	Public Shared Function DataRowValue(ByVal objDR As DataRow, ByVal strKey As String, ByVal objNullValue As Object) As Object
+
+	End Function
+
+	' *************************************************************************************************
+	' Name : NullValue
+	' Purpose : Return the null value that should be used when saving an object setting its value
+	'			to DBNull.Value
+	' *************************************************************************************************
+	Public Shared Function NullValue(ByVal objValue As Object, ByVal objNull As Object) As Object
+
+	End Function
+
+	' *************************************************************************************************
+	' Name : CheckNullValue
+	' Purpose : Return Null value if passed value is the same, otherwise the value itself
+	' *************************************************************************************************
+	Public Shared Function CheckNullValue(ByVal objValue As Object, ByVal objCompare As Object) As Object
+
+	End Function
+
+	' *************************************************************************************************
+	' Purpose:
+	' Returns a datatable filtered based on the metadata information
+	' *************************************************************************************************
+	Public Function GetDataTableList(ByVal objTable As clsTable, ByVal colMetadata As clsMaskObjDictionary) As datatable
+
+	End Function
+
+	'****************************************************************************
+	'Purpose: Executes a stored procedure and returns a DataTable.
+	'============================================================================
+	Public Function GetDataTableByField(ByVal objDatabase As clsDatabaseBase, ByVal strStoredProcedure As String, ByVal strTable As String, ByVal strField As String, ByVal objValue As Object, Optional ByVal objTransaction As clsTransaction = Nothing) As DataTable
+
+	End Function
+
+	' **************************************************************************
+	' Login
+	' Given a user name and password, return the data representing the user.
+	' **************************************************************************
+
+	Public Function Login(ByVal strUserName As String, ByVal strPassword As String) As DataTable
+
+	End Function
+
+	'****************************************************************************
+	' clsDatabaseBase.GetPreviousMovement 
+	' Purpose: Returns the Previous Movement item
+	'****************************************************************************
+	Public Function GetPreviousMovement(ByVal objTable As clsTable, ByVal intID As Integer, Optional ByVal objTransaction As clsTransaction = Nothing) As clsDBObjBase
+
+	End Function
+
+	' **************************************************************************
+	'	Name:	GetPartNumber
+	'	Consider a backup database as composed of 1 or more sets of 2Gigs zip files.
+	'	This function is to determine which part this data record should reside.
+	'			Each zip file is composed of 1 or more disks, depending on the zip drive used.
+	'	Return: the part number for the intID passed in
+	' **************************************************************************
+	Public Function GetPartNumber(ByVal intID As Integer, ByVal objProfile As clsProfile, ByRef intMDPID As Integer) As Integer
+
+	End Function
+
+	' *************************************************************************************************
+	' Name : GetDatabaseVersion
+	' Purpose : Return the database version.  Used by clsBackupRestore and clsDatabaseUpgrade.
+	' *************************************************************************************************
+	Public Function GetDatabaseVersion(ByVal objTransaction As clsTransaction) As Integer
+
+	End Function
+
+	''' <summary>
+	''' This overload is Private and takes a single field name and value. Code outside this
+	''' class can reach only the Public array overload below.
+	''' </summary>
+	Private Function GetParamCollection(ByVal strStoredProcedure As String, ByVal objTable As clsTable, ByVal strFieldName As String, ByVal objValue As Object) As clsDBIParameterCollection
+
+
+	End Function
+	Public Function GetParamCollection(ByVal strStoredProcedure As String, ByVal objTable As clsTable, ByVal arrFieldName() As String, ByVal arrValue() As Object) As clsDBIParameterCollection
+
+	End Function
+
+	''' <summary>
+	''' blnExceededIsysLimit is passed ByRef here and through AppendToFilter,
+	''' GetDataTableFilters, RecurseAddFilters and both CreateIsysFilter overloads. A change
+	''' made anywhere in that chain is therefore seen in the caller's own variable.
+	''' </summary>
+	Public Function GetBooleanFilter(ByRef blnExceededIsysLimit As Boolean, ByVal strField As String, ByVal eOpType As clsQuery.enumValueOpType, ByVal objField As clsField, ByVal strValue As String, ByVal objIsys As ISYS.ISYSAsp) As String
+
+	End Function
+
+	' ******************************************************************************
+	'Purpose:	Create a filter for the sql.
+	' ******************************************************************************
+	Protected Function AppendToFilter(ByRef blnExceededIsysLimit As Boolean, ByVal strTable As String, ByVal objMask As clsMaskObj, ByVal objSearch As clsAdvancedSearch, ByVal objIsys As ISYS.ISYSAsp, ByVal blnEqual As Boolean, ByVal blnIsPaging As Boolean) As String
+
+	End Function
+
+	''' <summary>
+	''' The result is a Visual Basic Collection, whose items are indexed from 1, not 0.
+	''' </summary>
+	Public Function GetDataTableFilters(ByRef blnExceededIsysLimit As Boolean, ByVal objSearch As clsAdvancedSearch, ByVal objIsys As ISYS.ISYSAsp) As Collection
+
+	End Function
+
+	''' <summary>
+	''' colFilters is a reference type passed ByRef, so besides adding items this routine could
+	''' replace the caller's Collection with another instance.
+	''' </summary>
+	Private Sub RecurseAddFilters(ByRef blnExceededIsysLimit As Boolean, ByRef colFilters As Collection, ByVal objSearch As clsAdvancedSearch, ByVal objIsys As ISYS.ISYSAsp)
+
+	End Sub
+
+	Public Function CreateIsysFilter(ByRef blnExceededIsysLimit As Boolean, ByVal objMask As clsMaskObj, ByVal strTable As String, ByVal objIsys As ISYS.ISYSAsp) As String
+
+	End Function
+
+	''' <summary>
+	''' This overload works from a field name and a value, where the one above takes a
+	''' clsMaskObj and a table name.
+	''' </summary>
+	Public Function CreateIsysFilter(ByRef blnExceededIsysLimit As Boolean, ByVal strFieldName As String, ByVal strValue As String, ByVal objIsys As ISYS.ISYSAsp) As String
+
+	End Function
+
+	' **************************************************************************
+	' Name:DataViewWildcardChars
+	' Purpose: Replace wildcard characters in the column for data view quieres
+	' **************************************************************************
+	Public Function DataViewWildcardChars(ByVal strValue As String) As String
+
+	End Function
+
+	' **********************************************************************************
+	' Name : AppendFiltersToSql
+	' Purpose: This routine appends the array filters created from 
+	'		 GetDataTableFilters() to a sql statement.  The where statement is optional
+	' Parameters:   
+	'			colFilters (In): The collection the field and value arrays are stored in
+	'			strWhere (In, Optional): The where clause to be added with x = x and
+	'			for the filters
+	' **********************************************************************************
+	Protected Function AppendFiltersToSql(ByVal colFilters As Collection, ByVal strWhere As String) As String
+
+	End Function
+
+	''' <summary>
+	''' This overload takes no strWhere argument.
+	''' </summary>
+	Protected Function AppendFiltersToSql(ByVal colFilters As Collection) As String
+
+	End Function
+	' **************************************************************************
+	' Name : InsertLink
+	' Purpose : This sub gets called every time a link is inserted.  Link means it's
+	' an ISYS or None.
+	' **************************************************************************
+	Public Sub InsertLink(ByVal objLinkTable As clsTable, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer)
+
+	End Sub
+
+	Public Sub InsertLink(ByVal objLinkTable As clsTable, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer, ByVal objTransaction As clsTransaction)
+
+	End Sub
+	' **************************************************************************
+	' Name : DeleteLink
+	' Purpose : This sub gets called every time a link is deleted.  Link means it's
+	' an ISYS or None table
+	' **************************************************************************
+	Public Sub DeleteLink(ByVal objLinkTable As clsTable, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer)
+
+	End Sub
+
+	Public Sub DeleteLink(ByVal objLinkTable As clsTable, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer, ByVal objTransaction As clsTransaction)
+
+	End Sub
+	' **************************************************************************
+	' Name : ExecuteLinkSP
+	' Purpose : This sub loads up a param collection and executes the Link SP's
+	' **************************************************************************
+	Private Sub ExecuteLinkSP(ByVal objLinkTable As clsTable, ByVal strStoredProcedure As String, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer)
+
+	End Sub
+
+	Private Sub ExecuteLinkSP(ByVal objLinkTable As clsTable, ByVal strStoredProcedure As String, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer, ByVal objTransaction As clsTransaction)
+
+	End Sub
+	' **************************************************************************
+	' Name : Delete Link SP
+	' Purpose : This sub loads up a param collection and techincally deletes
+	'           the archival link Sp's
+	' **************************************************************************
+	Private Sub DeleteLinkSP(ByVal objLinkTable As clsTable, ByVal strStoredProcedure As String, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer)
+
+	End Sub
+
+	Private Sub DeleteLinkSP(ByVal objLinkTable As clsTable, ByVal strStoredProcedure As String, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal objTransaction As clsTransaction)
+
+	End Sub
+
+	' *************************************************************************************************
+	' Name: SQLString
+	' Purpose: This function returns a string safe for SQL inserts
+	'			It adds a ' at the end and at the beginning and
+	'			replaces ' with '', inside the string
+	'			It handles NULLs (empty strings will be saved as Null)
+	' *************************************************************************************************
+	Public Shared Function SQLString(ByVal strText As String) As String
+
+	End Function
+	' **************************************************************************
+	' Name :	GetSecureDataTable
+	' Purpose:	Given a table, return a datatable with the user's security filter
+	'			applied to it
+	' **************************************************************************
+	Public Shared Function GetSecureDataTable(ByVal objTable As clsTable, ByVal objProfile As clsProfile, ByVal colMetadata As clsMaskObjDictionary) As DataTable
+
+	End Function
+	' **************************************************************************
+	' Name : AppendToCommaString
+	' Purpose : This function takes a var String and appends the 
+	'			value passed to the var in comma delimited fashion
+	' **************************************************************************
+	Public Sub AppendToCommaString(ByRef strString As String, ByVal strValue As String)
+
+	End Sub
+	'*****************************************************************************
+	' Name: GetConnectionString
+	' Purpose: Decrypt the connection string.
+	'*****************************************************************************
+	Friend Shared Function GetConnectionString(ByVal strEncrypted As String) As Object
+
+	End Function
+	'****************************************************************************
+	' clsDatabaseBase.GetSequenceInfo
+	' Purpose: Returns the sequence information for an auto number.
+	'****************************************************************************
+	
+	Public Function GetSequenceInfo(ByVal intAutoNumberID As Integer, ByVal colMasks As clsMaskObjDictionary) As DataTable
+
+	End Function
+
+#End Region
+
+#Region "IDisposable Implementation"
+	''' <summary>
+	''' Implementing IDisposable lets callers release an instance with a Using block.
+	''' Overridable lets each subclass add its own cleanup.
+	''' </summary>
+	Public Overridable Sub Dispose() Implements IDisposable.Dispose
+
+	End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,105 @@
+Imports System.Data.OleDb
+Imports System.Web.HttpContext
+Imports ISYS.Yosemite.Repository
+Imports System.Security.Permissions
+Imports Oracle.DataAccess.Client
+
+#Region "Classes"
+
+#Region "clsDRMStatus Class"
+
+Public Class clsDRMStatus
+  '----------------------------------------------------------------------------------------------------------------------------------
+  Private m_blnInUse As Boolean
+  Private m_strUser As String
+
+#Region "Constructors"
+  '----------------------------------------------------------------------------------------------------------------------------------
+  Public Sub New(ByVal strUser As String, ByVal blnInUse As Boolean)
+    '-------------------------------------------------------------------------------------------------------
+    Me.User = strUser
+    Me.InUse = blnInUse
+
+  End Sub
+
+#End Region
+
+#Region "Properties"
+
+  Public Property InUse() As Boolean
+    '-------------------------------------------------------------------------------------------------------
+    Get
+      Return m_blnInUse
+    End Get
+    Set(ByVal Value As Boolean)
+
+      m_blnInUse = Value
+
+    End Set
+  End Property
+
+  Public Property LastActivity() As DateTime
+
+  Public Property User() As String
+    '-------------------------------------------------------------------------------------------------------
+    Get
+      Return m_strUser
+    End Get
+    Set(ByVal Value As String)
+
+      m_strUser = Value
+
+    End Set
+  End Property
+#End Region
+
+End Class
+
+#End Region
+
+#Region "clsBoolElement"
+Public Class clsBoolElement
+#Region "Declarations"
+  Private m_eOpType As clsQuery.enumOpType
+  Private m_strField As String
+  Private m_eValueOpType As clsQuery.enumValueOpType
+  Private m_strValue As String
+#End Region
+#Region "Properties"
+  Public ReadOnly Property [OpType]() As clsQuery.enumOpType
+    Get
+      Return m_eOpType
+    End Get
+  End Property
+  Public ReadOnly Property [FieldName]() As String
+    Get
+      Return m_strField
+    End Get
+  End Property
+  Public ReadOnly Property [ValueOpType]() As clsQuery.enumValueOpType
+    Get
+      Return m_eValueOpType
+    End Get
+  End Property
+  Public ReadOnly Property [Value]() As String
+    Get
+      Return m_strValue
+    End Get
+  End Property
+
+#End Region
+
+#Region "Constructors"
+  Public Sub New(ByVal eOpType As clsQuery.enumOpType, ByVal strField As String, _
+                 ByVal eValueOpType As clsQuery.enumValueOpType, ByVal strValue As String)
+    m_eOpType = eOpType
+    m_strField = strField
+    m_eValueOpType = eValueOpType
+    m_strValue = strValue
+  End Sub
+#End Region
+
+End Class
+#End Region
+
+#End Region

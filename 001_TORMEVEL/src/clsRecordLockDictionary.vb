@@ -1,0 +1,100 @@
+Imports System.Collections 
+Imports System.Web
+
+''' <summary>
+''' String-keyed dictionary of clsRecordLock. Add throws ArgumentException on a duplicate key, while
+''' Item set adds or replaces.
+''' </summary>
+Public Class clsRecordLockDictionary : Inherits DictionaryBase
+    ' ==============================================================================================================
+    ' 属性
+    '-----
+    ' Public Default Property Item(ByVal strKey As String) As clsRecordLock
+    ' Public ReadOnly Property Keys() As System.Collections.ICollection
+    ' Public ReadOnly Property Values() As System.Collections.ICollection
+
+    ' ==============================================================================================================
+    ' 函数和过程:
+    '-------------
+    ' Public Sub Add(ByVal strKey As String, ByVal objTable As clsRecordLock)
+    ' Public Function Contains(ByVal strKey As String) As Boolean
+    ' Public Sub Remove(ByVal strKey As String)
+
+    Default Public Property Item(ByVal key As String) As clsRecordLock
+        Get
+            ' A missing key returns Nothing rather than throwing.
+            Return CType(Dictionary.Item(key), clsRecordLock)
+        End Get
+        Set(ByVal Value As clsRecordLock)
+            Dictionary.Item(key) = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The order is unspecified, but it matches Values while the dictionary is unchanged.
+    ''' </summary>
+    Public ReadOnly Property Keys() As System.Collections.ICollection
+        Get
+            Return Dictionary.Keys()
+        End Get
+    End Property
+
+    Public ReadOnly Property Values() As System.Collections.ICollection
+        Get
+            Return Dictionary.Values()
+        End Get
+    End Property
+
+    Protected Overrides Sub OnInsert(ByVal key As Object, ByVal value As Object)
+        If Not TypeOf key Is String Then
+            Throw New ArgumentException("Wrong type: key must be String", "key")
+        End If
+        If Not TypeOf value Is clsRecordLock Then
+            Throw New ArgumentException("Wrong type: value must be clsRecordLock", "value")
+        End If
+    End Sub
+
+    Protected Overrides Sub OnRemove(ByVal key As Object, ByVal value As Object)
+        If Not TypeOf key Is String Then
+            Throw New ArgumentException("Wrong type: key must be String", "key")
+        End If
+    End Sub
+
+    Protected Overrides Sub OnSet(ByVal key As Object, ByVal oldValue As Object, ByVal newValue As Object)
+        If Not TypeOf key Is String Then
+            Throw New ArgumentException("Wrong type: key must be String", "key")
+        End If
+        If Not TypeOf newValue Is clsRecordLock Then
+            Throw New ArgumentException("Wrong type: value must be clsRecordLock", "newValue")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Runs before every add and set, so a Nothing value or a non-String key is rejected before the
+    ''' table changes.
+    ''' </summary>
+    Protected Overrides Sub OnValidate(ByVal key As Object, ByVal value As Object)
+        If Not TypeOf key Is String Then
+            Throw New ArgumentException("Wrong type: key must be String", "key")
+        End If
+        If Not TypeOf value Is clsRecordLock Then
+            Throw New ArgumentException("Wrong type: value must be clsRecordLock", "value")
+        End If
+    End Sub
+
+    Public Sub Add(ByVal key As String, ByVal value As clsRecordLock)
+        Dictionary.Add(key, value)
+    End Sub
+
+    Public Function Contains(ByVal key As String) As Boolean
+        Return Dictionary.Contains(key)
+    End Function
+
+    ''' <summary>
+    ''' Removing a key that is not present does nothing.
+    ''' </summary>
+    Public Sub Remove(ByVal key As String)
+        Dictionary.Remove(key)
+    End Sub
+
+End Class

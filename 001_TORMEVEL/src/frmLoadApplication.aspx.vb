@@ -1,0 +1,173 @@
+Imports System.Web
+Imports System.Web.Caching
+Imports System.Xml
+
+Public Class frmLoadApplication
+    Inherits System.Web.UI.Page
+
+#Region " Web Form Designer Generated Code "
+
+    'This call is required by the Web Form Designer.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+
+    Private designerPlaceholderDeclaration As System.Object
+
+    'NOTE: The following procedure is required by the Web Form Designer
+    'It can be modified using the Web Form Designer.  
+    'Do not modify it using the code editor.
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        'CODEGEN: This method call is required by the Web Form Designer
+        'Do not modify it using the code editor.
+        InitializeComponent()
+    End Sub
+
+#End Region
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        'Put user code to initialize the page here
+    End Sub
+
+    ''' <summary>
+    ''' Flushing after each message lets the browser show progress while loading continues.
+    ''' </summary>
+    Private Sub OutputResult(ByVal strMessage As String)
+
+        Me.Response.Write(strMessage & "<br/>")
+        Me.Response.Flush()
+
+    End Sub
+
+    ''' <summary>
+    ''' Starts ThreadProcedure on a separate thread, so the loading is not tied to the request
+    ''' thread.
+    ''' </summary>
+    Private Sub BeginLoad()
+
+        Dim objThread As System.Threading.Thread
+        Dim ThreadStart As System.Threading.ThreadStart
+
+        ThreadStart = New System.Threading.ThreadStart(AddressOf ThreadProcedure)
+        objThread = New System.Threading.Thread(ThreadStart)
+
+        ' As a background thread, it does not keep the process alive at shutdown.
+        objThread.IsBackground = True
+        objThread.Start()
+
+    End Sub
+
+    Private Sub ThreadProcedure()
+
+        Dim colVariables As clsAppVariableDictionary
+        Dim objElement As XmlElement
+        Dim objIDList As XmlNodeList
+        Dim objNode As XmlNode
+        Dim lngCount As Long
+        Dim lngCount2 As Long
+        Dim objXMLDoc As XmlDocument
+        Dim pintUploadLimit As Integer
+
+        Dim colTables As clsTableDictionary = New clsTableDictionary(Application)
+
+        '// load app variables to session (userinfo)
+        objXMLDoc = CType(Application("AppVariablesXML"), XmlDocument)
+        If Not objXMLDoc.DocumentElement Is Nothing Then
+            objElement = CType(objXMLDoc.DocumentElement, XmlElement)
+        End If
+
+        '	'// AppVariables
+        colVariables = New clsAppVariableDictionary
+        ' "*" selects the document element. Each of its child nodes becomes a variable keyed by
+        ' its Name with its InnerXml as the value, e.g. <r><A>1</A></r> gives A = "1".
+        objIDList = objXMLDoc.SelectNodes("*")
+
+        For lngCount = 0 To objIDList.Count - 1
+            objNode = objIDList(lngCount)
+            For lngCount2 = 0 To objNode.ChildNodes.Count - 1
+                If objNode.ChildNodes(lngCount2).Name IsNot Nothing Then
+                    colVariables.Add(objNode.ChildNodes(lngCount2).Name, objNode.ChildNodes(lngCount2).InnerXml)
+                End If
+            Next
+        Next
+
+        objXMLDoc = Nothing
+
+        '	'// Store Application Variables
+        RegisterApplicationObject("AppVariables", colVariables)
+
+        '	'// Store Table Dictionary, Load all available tables 
+        colTables.LoadAll()
+
+        RegisterApplicationObject("Tables", colTables)
+
+        '// Store the views dictionary
+        CreateViewDictionary(Application)
+
+        '// Store the userfunctions dictionary
+        CreateUserFunctionDictionary(gadoDatabase, Application)
+
+        '// Store the help dictionary
+        CreateHelpDictionary(gadoDatabase, Application)
+
+        '// Set the Max Request Length - that is the maximum upload filesize allowed
+        pintUploadLimit = GetMaxRequestLength()
+
+        ' The upload limit is written only outside TORMEVEL access mode and only when it is above
+        ' 0.
+        If gblnK1AccessMode Then
+
+        ElseIf pintUploadLimit > 0 Then
+            '// write the uploadLimit to the AppVariables collection in the app object
+            colVariables.Item(CStr(gdatNow)) = CStr(pintUploadLimit)
+        End If
+
+        ' Runs last, after the variables, tables, views, user functions and help have all been
+        ' stored.
+        UpdateCaches(Application, gobjDatabase)
+
+    End Sub
+
+    ''' <summary>
+    ''' Returns gadoDatabase, the object ThreadProcedure passes to the user function and help
+    ''' dictionaries.
+    ''' </summary>
+    Public Shared Function GetDatabase() As clsDatabaseBase
+
+
+        Return gadoDatabase
+
+
+    End Function
+
+    ''' <summary>
+    ''' Returns at once if either AppVariables or AppVariablesXML is already in Application.
+    ''' </summary>
+    Public Shared Sub LoadAppVariables(ByRef Application As System.Web.HttpApplicationState, ByVal blnFullReload As Boolean)
+
+        '// If appvariables exists then exit
+        If Not Application("AppVariables") Is Nothing Then Exit Sub
+        If Not Application("AppVariablesXML") Is Nothing Then Exit Sub
+
+    End Sub
+
+    Public Shared Sub CreateK1BaseImages(ByVal colTables As TORMEVEL.clsTableDictionary, ByRef Application As System.Web.HttpApplicationState)
+
+    End Sub
+
+    Public Shared Sub SaveIcon(ByVal objTable As TORMEVEL.clsTable)
+
+    End Sub
+    Public Shared Sub SaveButton(ByVal objButton As TORMEVEL.clsButton)
+
+    End Sub
+
+    Private Shared Function GetMaxRequestLength() As Integer
+
+    End Function
+
+    Public Shared Sub LoadTableInfo(ByVal objDatabase As TORMEVEL.clsDatabaseBase, ByVal objTableInfo As TORMEVEL.clsTableInfo)
+
+    End Sub
+
+End Class

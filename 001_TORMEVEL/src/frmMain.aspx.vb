@@ -1,0 +1,287 @@
+Option Explicit On
+
+Imports System.Drawing
+Imports System.Web.UI
+Imports System.Web.UI.WebControls
+Imports System.Web.HttpUtility
+Imports System.IO
+
+''' <summary>
+''' Start page that lists the tables the user may open as links. The log-off button doubles as
+''' the administration entry.
+''' </summary>
+Public Class clsFormMain
+	Inherits clsPageBase
+
+	Protected WithEvents imgK1 As System.Web.UI.WebControls.Image
+	Protected WithEvents panPage As System.Web.UI.WebControls.Panel
+	Protected WithEvents Image1 As System.Web.UI.WebControls.Image
+	Protected WithEvents lblList As System.Web.UI.WebControls.Label
+	Protected WithEvents tcLink As System.Web.UI.WebControls.TableCell
+	Protected WithEvents panList As System.Web.UI.WebControls.Panel
+	Protected WithEvents Image2 As System.Web.UI.WebControls.Image
+	Protected WithEvents panIcons As System.Web.UI.WebControls.Panel
+	Protected WithEvents btnLogoff As K1Controls.ImageButton
+	Protected WithEvents btnPRM As System.Web.UI.WebControls.ImageButton
+	Protected WithEvents ltlPRM As System.Web.UI.WebControls.Literal
+
+	'NOTE: The following placeholder declaration is required by the Web Form Designer.
+	'Do not delete or move it.
+	Private designerPlaceholderDeclaration As System.Object
+
+	Protected WithEvents panLiteral As System.Web.UI.WebControls.Panel
+	Protected WithEvents dgTables As System.Web.UI.WebControls.DataGrid
+	Protected WithEvents btnHelp As System.Web.UI.WebControls.ImageButton
+	Protected WithEvents btnShowHideTable As System.Web.UI.HtmlControls.HtmlInputImage
+
+	Const m_cCOL_CAPTION As String = "K1_TempCol_Caption"
+	Const m_cCOL_TABLESECURITY As String = "HasTableSecurity"
+
+#Region " Web Form Designer Generated Code "
+
+	'This call is required by the Web Form Designer.
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+	End Sub
+
+
+#End Region
+
+	Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+
+		'Code that runs on page startup():
+		' IMPORTANT: To avoid session data inconsistency, each page should inherit from clsPageBase() and
+		' update its UI each time it loads, via UpdateUIControls()!  This method can update any user preferences
+		' (e.g. colors, bullets) that the parent page has properly stored/retrieved in the session.
+
+		Me.FormID = "frmMain"
+
+		' Administrators and tool admins see the log-off button relabeled as the admin link.
+		' The click handler below decides where it actually goes.
+		If Me.Security.IsAdmin = True _
+		  OrElse (Me.Security.IsMember(RoleNames.ToolAdmins) = True) Then
+			Me.btnLogoff.ImageUrl = CurrentTheme.ImagePath & "ToolLink.gif"
+			Me.btnLogoff.ToolTip = "K1 Administration."
+			Me.btnLogoff.Text = "K1 Admin"
+		End If
+
+		' This runs on every load. The table list below is bound only on the first load, and
+		' postbacks do not rebind it here.
+		Me.DoUpdateUIControls()
+
+		'only update the UI the first time a page is loaded.
+		'IMPORTANT: To avoid session data inconsistency, each page should inherit from clsPageBase() and
+		'our change the properties of each of its controls based on the properties of the relevant components
+		'in the application object during Page_Load().
+		If MyBase.IsFirstLoad() Then
+			Me.UpdateUIControls()
+		End If
+
+	End Sub
+
+	Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+		clsValidation.SetFocus(Me, "lblList")
+	End Sub
+
+	Protected Sub UpdateUIControls()
+
+		Dim dtrProfile As Data.DataRow = Me.Security.ProfileDataRow
+		Dim strUnspecifiedLink As String
+
+		Me.lblList.Text = "The following tables were found:"
+
+		'determine a link to use when no partner link is specified.
+		strUnspecifiedLink = TORMEVEL.UnspecifiedLink
+
+		'bind the menu items in the menu structure to the database
+		Me.dgTables.DataSource = Me.TableControls(Tables.Tables_TABLEPREF)
+		Me.dgTables.DataBind()
+
+	End Sub
+
+	Private Sub AddClientScripts()
+
+		Dim strScript As String = "<script language='javascript'  src='../client/" & MyBase.GetClientScriptLanguage() & "frmMain.js" _
+		  & C_CLIENT_SCRIPT_TIMESTAMP & "'></script>"
+
+		clsWeb.RegisterClientScriptOnce(Me, "ClientScript_frmMain_ClientScripts", strScript)
+
+	End Sub
+
+	Private Sub btnIcon_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+
+	End Sub
+
+	Private Sub btnItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+
+	End Sub
+
+	Private Sub btnLogoff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogoff.Click
+
+		'If the user has been granted full system access, send them to the reset login/security page.
+		'If the go there, their log-on as a new user will automatically bind them to their full system access after it's set up.
+
+		Dim intIndex As Integer = Me.dgTables.SelectedIndex
+		Dim strURL As String
+
+		Dim alstTablesAccess As ArrayList = Me.Security.TablePermissions _
+		 .GetDistinctAccessGroupNames(TORMEVEL.Tables.GetConstant(TORMEVEL.Tables.Tables_TABLEPREF))
+
+		' This test also admits members of the tables tool-manager access group, whose button
+		' was not relabeled in Page_Init. They still land on table setup.
+		If (Me.Security.IsAdmin = True) _
+		  OrElse (Me.Security.IsMember(RoleNames.ToolAdmins) = True) _
+		  OrElse (alstTablesAccess.Contains(Groups.ToolMgr_Tables) = True) Then
+			Me.GoToURL("./Admin/frmTableSetup.aspx")
+		Else
+
+			' Only an impersonating user is logged off here, under the real profile rather
+			' than the impersonated one. Other users go straight to the new-login page with
+			' their session intact.
+			If Me.Security.Impersonating = True Then
+				Dim objProfile As clsProfile = Me.Security.ProfileSansImpersonation
+				LogOffUser(Me.Application, Me.Session, objProfile, True)
+			End If
+
+			strURL = "Login/add-new-login.aspx"
+			Me.GoToURL(strURL)
+		End If
+
+	End Sub
+
+
+	''' <summary>
+	''' Removes the user's cached entries, session registration and record locks, then clears
+	''' the session. Clear and LogOut run even when the application or session objects are
+	''' missing.
+	''' </summary>
+	Public Shared Sub LogOffUser(ByVal Application As System.Web.HttpApplicationState, ByVal Session As System.Web.SessionState.HttpSessionState, ByVal objProfile As clsProfile, ByVal blnAbandonSession As Boolean)
+
+		Dim appValue As clsApplication = CType(Application(TORMEVEL.Names.Application), clsApplication)
+		Dim udtHash As clsHash = CType(Application(TORMEVEL.Names.GroupHash), clsHash)
+		Dim sessionValue As clsSession = CType(Session(TORMEVEL.Names.Session), clsSession)
+		Dim objSecurity As clsUserInfo = CType(Session("Security"), clsUserInfo)
+
+		If Not (appValue Is Nothing) Then
+			If Not (sessionValue Is Nothing) Then
+				If Not (objSecurity Is Nothing) Then
+					' The role and profile caches are keyed by the UserId of the profile
+					' passed in, which need not be the current session's user.
+					objSecurity.RoleHash.Remove(objProfile.UserId)
+
+					If Not (objSecurity.ProfileHash Is Nothing) Then
+						objSecurity.ProfileHash.Remove(objProfile.UserId)
+					End If
+				End If
+
+				' Locks are released while the session object is still reachable, before any
+				' abandon or clear.
+				appValue.SessionHash.Remove(Session.SessionID)
+				clsDataLayer.CleanUpLockedRecord(sessionValue)
+
+				If (blnAbandonSession) Then
+					Dim strKey As String
+
+					For Each strKey In Session.Keys
+						Session.Item(strKey) = Nothing
+					Next
+
+					Session.Abandon()
+				End If
+			End If
+		End If
+
+		Session.Clear()
+		clsWeb.LogOut()
+
+	End Sub
+
+	Private Sub dgTables_ItemCreated(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles dgTables.ItemCreated
+
+		Dim strHREF As String
+
+		With e.Item
+
+			' Only plain and alternating data rows get a link. Header, footer, edit and
+			' selected rows are left alone.
+			If .ItemType = ListItemType.Item OrElse .ItemType = ListItemType.AlternatingItem Then
+
+				'disable the last three cells of each button in the toolbar.
+				.Cells(2).Enabled = False
+				.Cells(3).Enabled = False
+				.Cells(4).Enabled = False
+
+				.Cells(0).Text = clsK1MenuItem.ReplaceVirtualReferences(.Cells(0).Text, Me.BasePath, Me.AppRelativeVirtualPath)
+
+				' rev#7 code fix
+				' resolve use of "../../../../xxx" by checking number of "../" patterns
+				' to adjust one or more of these to "./xxx"
+				strHREF = .Cells(0).Text
+
+				' The pass count caps the loop at 50, so it ends even if a replacement never
+				' lowers the number of "../" matches.
+				Dim intHrefPeriodSlashCount As Integer = 0
+				Dim intHrefPeriodSlashInc As Integer = 3
+
+				' The loop stops as soon as fewer than two "../" remain in the link.
+				While (intHrefPeriodSlashCount < 50)
+
+					' if at least 2 pattern matches, then adjust href to an appropriate level
+					'  for example:   "../../../../xxx" to "../../xxx" (if 2 levels above)
+					If (clsString.PatternsCount(strHREF, "../", 0) >= 2) Then
+						' replace first occurrence only of a 2-level or greater up path
+						intHrefPeriodSlashInc = clsString.ReplacePatternFirstOccurrence(strHREF, intHrefPeriodSlashCount, _
+						  "../", intHrefPeriodSlashInc - 1, "./", 1)
+						strHREF = .Cells(0).Text
+						' Adding 3, the length of "../", moves the next search past the
+						' pattern just handled.
+						intHrefPeriodSlashInc += 3
+
+					Else
+						Exit While
+
+					End If
+
+					intHrefPeriodSlashCount += 1
+
+				End While
+				' end rev#7 code fix
+
+				strHREF = "<A HREF=""" & strHREF & """ target=""_new"">" _
+		  & .Cells(1).Text & "</A>"
+				' "_new" is not a reserved target, so every link opens in one shared named
+				' window rather than a fresh one each time.
+				.Cells(1).Text = strHREF
+
+			End If
+		End With
+
+	End Sub
+
+	Private Sub dgTables_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles dgTables.ItemDataBound
+
+		Dim lclTableCaption As Tables.Columns.Item
+		Dim objColumn As Tables.Columns.Item
+
+		With e.Item
+
+			' Unlike ItemCreated, this also formats edit and selected rows.
+			If .ItemType = ListItemType.Item _
+			OrElse .ItemType = ListItemType.AlternatingItem _
+			OrElse .ItemType = ListItemType.EditItem _
+			OrElse .ItemType = ListItemType.SelectedItem Then
+
+				lclTableCaption = Tables.Columns.Item(CType(e.Item.DataItem, System.Data.DataRowView).Row)
+
+				'Force the icons to be in a table and
+				'add caption to the grid
+				.Cells(0).Text = Me.FormatHrefLink(lclTableCaption, lclTableCaption.PhysicalName, _
+				 CType(CType(e.Item.DataItem, System.Data.DataRowView).Row()(Names.db.MenuItem & Names.db.LinkUrl), String))
+			End If
+
+		End With
+
+	End Sub
+
+
+End Class

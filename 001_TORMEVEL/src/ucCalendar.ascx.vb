@@ -1,0 +1,89 @@
+Imports System.Web.UI.WebControls
+
+Public Class ucCalendar
+    Inherits clsMaskUserControlBase
+
+    Protected WithEvents txtDate As TextBox
+    Protected WithEvents btnCalendar As ImageButton
+    Protected WithEvents btnClear As System.Web.UI.WebControls.ImageButton
+
+#Region " Web Form Designer Generated Code "
+
+    'This call is required by the Web Form Designer.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+
+    'NOTE: The following placeholder declaration is required by the Web Form Designer.
+    'Do not delete or move it.
+    Private designerPlaceholderDeclaration As System.Object
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        'CODEGEN: This method call is required by the Web Form Designer
+        'Do not modify it using the code editor.
+        InitializeComponent()
+    End Sub
+
+#End Region
+
+    Public Property DateTextBox() As TextBox
+        Get
+            Return txtDate
+        End Get
+        Set(ByVal Value As TextBox)
+            txtDate = Value
+        End Set
+    End Property
+
+    Public Property ButtonCalendar() As ImageButton
+        Get
+            Return btnCalendar
+        End Get
+        Set(ByVal Value As ImageButton)
+            btnCalendar = Value
+        End Set
+    End Property
+
+    Public ReadOnly Property ButtonClear() As ImageButton
+        Get
+            Return btnClear
+        End Get
+    End Property
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        'Put user code to initialize the page here
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Always rebuilds the field text from the form data node.
+    ''' </summary>
+    Public Overrides Sub SetValue()
+        Me.SetDateText()
+    End Sub
+
+    Private Sub SetDateText()
+        ' Text that is only spaces counts as empty and clears the field.
+        If Len(Trim(Me.FormFieldDataNode.Text)) > 0 Then
+            ' The cast parses with the current culture and throws if the text is not a date;
+            ' output is two-digit day, two-digit month, four-digit year.
+            Dim strDate As String = Format(CType(Me.FormFieldDataNode.Text, Date), "dd/MM/yyyy")
+            Me.SetFormFieldProperty(XMLTools.XMLConstants.gc_strFORMFIELDMASKPROPERTYTEXT, strDate)
+        Else
+            Me.SetFormFieldProperty(XMLTools.XMLConstants.gc_strFORMFIELDMASKPROPERTYTEXT, String.Empty)
+        End If
+    End Sub
+
+    Public Overrides Sub CreateScripts()
+
+    End Sub
+
+    Private Sub txtDate_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDate.TextChanged
+        ' IsDate guards the cast; text that is not a date is ignored, so the form field keeps its
+        ' previous value.
+        If IsDate(txtDate.Text) = True Then
+            Me.SetFormFieldProperty(XMLTools.XMLConstants.gc_strFORMFIELDMASKPROPERTYTEXT, Format(CType(txtDate.Text, Date), "dd/MM/yyyy"))
+        End If
+    End Sub
+End Class

@@ -1,0 +1,318 @@
+Imports System.Web.UI.HtmlControls
+Imports System.Web.UI.WebControls
+Imports System.Web.UI
+
+
+''' <summary>
+''' Lists records related through TableLinkInfo in a paged grid, with the paging buttons, a
+''' show/hide toggle for the selection area and a button to change the selection.
+''' </summary>
+Public Class ucLinkTable
+    Inherits System.Web.UI.UserControl
+
+    Protected WithEvents btnChangeSelection As System.Web.UI.HtmlControls.HtmlInputImage
+    Protected WithEvents btnShowHide As System.Web.UI.HtmlControls.HtmlInputImage
+    Protected WithEvents dgLT_List As System.Web.UI.WebControls.DataGrid
+    Protected WithEvents divTest As System.Web.UI.WebControls.Panel
+    Protected WithEvents txtExpanded As System.Web.UI.WebControls.TextBox
+    Protected WithEvents lblNoRows As System.Web.UI.WebControls.Label
+    Protected WithEvents btnFirst As System.Web.UI.WebControls.ImageButton
+    Protected WithEvents btnPrev As System.Web.UI.WebControls.ImageButton
+    Protected WithEvents btnNext As System.Web.UI.WebControls.ImageButton
+    Protected WithEvents btnLast As System.Web.UI.WebControls.ImageButton
+    Protected WithEvents lblPageDisplay As System.Web.UI.HtmlControls.HtmlGenericControl
+
+    Private m_objTableLinkInfo As clsTableLinkInfo
+    Private m_objPageBase As clsPageBase
+    Private m_objUIFormInfo As clsUIFormInfo
+    Private m_objDataView As DataView
+    Private m_objButton As ImageButton
+    Private m_blnHasSecurity As Boolean
+
+#Region " Web Form Designer Generated Code "
+
+    'This call is required by the Web Form Designer.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+
+
+    'NOTE: The following placeholder declaration is required by the Web Form Designer.
+    'Do not delete or move it.
+    Private designerPlaceholderDeclaration As System.Object
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        'CODEGEN: This method call is required by the Web Form Designer
+        'Do not modify it using the code editor.
+        InitializeComponent()
+    End Sub
+
+#End Region
+
+    Public Property PageBase() As clsPageBase
+        Get
+            Return Me.m_objPageBase
+        End Get
+        Set(ByVal Value As clsPageBase)
+            Me.m_objPageBase = Value
+        End Set
+    End Property
+
+    Public Property UIFormInfo() As clsUIFormInfo
+        Get
+            Return m_objUIFormInfo
+        End Get
+        Set(ByVal Value As clsUIFormInfo)
+            m_objUIFormInfo = Value
+        End Set
+    End Property
+    Public Property TableLinkInfo() As clsTableLinkInfo
+        Get
+            Return Me.m_objTableLinkInfo
+        End Get
+        Set(ByVal Value As clsTableLinkInfo)
+            Me.m_objTableLinkInfo = Value
+        End Set
+    End Property
+
+    Public ReadOnly Property ButtonSelect() As HtmlControls.HtmlInputImage
+        Get
+            Return Me.btnChangeSelection
+        End Get
+    End Property
+    ''' <summary>
+    ''' Loads the linked list. When the loaded list has no column definitions, it falls back to the
+    ''' form's RelationDataTable so the grid still has columns to bind.
+    ''' </summary>
+    Private Sub LoadDataTable()
+        'Load the table for the current class instance
+        Me.m_objTableLinkInfo.Load()
+
+        If Me.m_objTableLinkInfo.LinkedObjList.TableDefinition.Columns.Count = 0 Then
+            Me.m_objTableLinkInfo.LinkedObjList.TableDefinition = Me.UIFormInfo.RelationDataTable
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' The link values are written as double-quoted script arguments. blnReadOnly1to1 is passed in
+    ''' its text form, True or False.
+    ''' </summary>
+    Public Sub CreateScripts()
+        'Lookup onclick
+        Me.btnChangeSelection.Attributes.Add("onclick", "NewSelectTableLink(""" & Me.m_objTableLinkInfo.strLinkName & """, """ & Me.m_objTableLinkInfo.strLinkItemKey & """ ,""" & Me.m_objTableLinkInfo.objStartingObject.objObjectInfo.FieldInDB & """, """ & Me.m_objTableLinkInfo.blnReadOnly1to1 & """, ""Edit"")")
+    End Sub
+    Private Sub btnChangeSelection_ServerClick(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnChangeSelection.ServerClick
+        ' In read-only mode only a message is shown and the selection dialog is not opened.
+        If Me.Page.Session("mediator").controlmode = TORMEVEL.ControlModeTypes.ReadOnly Then
+            Me.m_objPageBase.RegisterStartupScript("TableLinkDialog.ReadOnly", "<script>TableLinkDialog.ReadOnly('Cannot select related record within a search results record!');</script>")
+        Else
+            ' Clicking btnShowHide from script posts back to its ServerClick, so the selection
+            ' area toggles together with opening the dialog.
+            Me.m_objPageBase.RegisterStartupScript("TableLinkDialog", "<script>OpenTableLink('Hide-UnHide'); " & "eval('" & Me.btnShowHide.ClientID & "').click();" & "</script>")
+        End If
+    End Sub
+    Public Sub BindDataGrid()
+        'We only need to load a new ILinkedObjList if we are rebinding;
+        'if this is the first bind then the content must already be available
+
+        Dim objMaskObjList As New clsMaskObjList
+
+        ' When the list is Nothing, nothing is bound and the grid keeps what it showed before.
+        If Not Me.m_objTableLinkInfo.LinkedObjList Is Nothing Then      'We are rebinding or we have just loaded the table for the first time
+            'In the rebind, the link may have changed which would change the original select ILinkedObjList
+            'If security is set to no access or browse, maskcontrol.ucSearch is hidden and the user is told they have no authority
+            If Me.PageBase.HasSecurity Then
+
+                objMaskObjList.ConstructDataView(Me.m_objTableLinkInfo.LinkedObjList)
+                ' The view is kept in a field because the paging handlers and ItemCreated read its
+                ' Count. Fields do not survive a postback, so this must run on each request before
+                ' they use it.
+                Me.m_objDataView = objMaskObjList.DataView
+                Me.dgLT_List.DataSource = objMaskObjList.DataView
+
+                ' Runs before DataBind and uses CurrentPageIndex as it stands.
+                Me.EnableDisableTableNavigation()
+
+                'Populate the values in dgLinkTable
+
+                Me.dgLT_List.DataBind()
+
+            End If
+        End If
+    End Sub
+    Private Sub EnableDisableTableNavigation()
+        Dim dv As DataView
+        dv = Me.m_objDataView
+
+        If Me.dgLT_List.CurrentPageIndex = 0 Then
+            Me.btnFirst.Enabled = False
+            Me.btnPrev.Enabled = False
+        Else
+            Me.btnFirst.Enabled = True
+            Me.btnPrev.Enabled = True
+
+        End If
+
+        If dv Is Nothing Then
+            Me.btnLast.Enabled = False
+            Me.btnNext.Enabled = False
+        ElseIf Me.dgLT_List.CurrentPageIndex = ((dv.Count - 1) \ Me.dgLT_List.PageSize) Then
+            Me.btnLast.Enabled = False
+            Me.btnNext.Enabled = False
+        Else
+            Me.btnLast.Enabled = True
+            Me.btnNext.Enabled = True
+
+        End If
+
+        'Display the current page and total number of pages
+        Me.lblPageDisplay.InnerText = Me.dgLT_List.CurrentPageIndex + 1 & " of " & ((dv.Count - 1) \ Me.dgLT_List.PageSize) + 1
+
+    End Sub
+
+    Private Sub dgLT_List_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles dgLT_List.ItemDataBound
+
+        Dim btnViewTableLink As System.Web.UI.WebControls.ImageButton
+        If e.Item.ItemType <> ListItemType.Header Then
+            Dim intName As Integer = Me.dgLT_List.Columns.Count - 1
+            ' This expects the view ImageButton to be the second control in the last column's
+            ' cell. The cast fails if the template differs.
+            btnViewTableLink = CType(e.Item.Cells(intName).Controls(1), System.Web.UI.WebControls.ImageButton)
+            btnViewTableLink.CommandArgument = Me.m_objTableLinkInfo.objStartingObject.objObjectInfo.FieldInDB
+            btnViewTableLink.Attributes.Add("onclick", "ViewTableLink(""" & Me.TableLinkInfo.strLinkName & """ , """ & Me.TableLinkInfo.strLinkChildFieldName & """, """ & "View" & """, """ & Me.TableLinkInfo.intLevel & """)")
+        End If
+    End Sub
+
+    Private Sub btnViewMask_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+        'Obsolete function
+    End Sub
+
+
+    'This page event occurs when the items are bound but not rendered so we can modify the current DataGrid 
+    Private Sub dgLT_List_ItemCreated(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles dgLT_List.ItemCreated
+        'If this is the pager row and we are allowed to use the details view, add ViewTable to the customcolumn
+        'Rather than having an empty row if there is no such column.
+        Dim controlmode As TORMEVEL.ControlModeTypes
+
+        controlmode = CType(Me.Page.Session("mediator").controlmode, TORMEVEL.ControlModeTypes)
+
+        ' The view button is added to the pager row only when rows exist, the starting object has
+        ' SearchID 0, the mode is not read-only and srtmode is not "BrowseOnly".
+        If e.Item.ItemType = ListItemType.Pager AndAlso Me.m_blnHasSecurity AndAlso Me.m_objDataView.Count <> 0 AndAlso Me.m_objTableLinkInfo.objStartingObject.objObjectInfo.SearchID = 0 AndAlso (controlmode <> ControlModeTypes.ReadOnly AndAlso Me.m_objTableLinkInfo.srtmode <> "BrowseOnly") Then
+            Me.m_objButton = New System.Web.UI.WebControls.ImageButton
+            m_objButton.ImageUrl = "view.gif"
+            m_objButton.Attributes.Add("onclick", "ViewTableLink(""" & Me.TableLinkInfo.strLinkName & """ , """ & Me.TableLinkInfo.strLinkChildFieldName & """, ""View"",""1"")")
+            ' The button is rebuilt each time the pager item is created, so its Click handler is
+            ' wired again on every postback.
+            AddHandler Me.m_objButton.Click, AddressOf btnViewMask_Click
+
+            ' After the removal, cell 0 spans four columns and Cells(2) is the cell that was third
+            ' before, which receives the button.
+            e.Item.Cells.RemoveAt(1)
+            e.Item.Cells(0).ColumnSpan = 4
+            e.Item.Cells(0).HorizontalAlign = HorizontalAlign.Left
+            e.Item.Cells(2).Controls.Add(m_objButton)
+            Me.btnShowHide.Style.Add("margin-left", "100px")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' txtExpanded carries the toggle state across postbacks. "1" means the selection area is
+    ''' currently shown.
+    ''' </summary>
+    Private Sub btnShowHide_ServerClick(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnShowHide.ServerClick
+
+        'Save the state to show the selection or remove the selection area
+        If Me.txtExpanded.Text = "1" Then
+            'Show the selection area if the page is unexpanded and vice versa
+            Me.SetToUnexpanded()
+        Else
+            Me.SetToExpanded()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Hides the selection area and stores 0, so the next toggle shows it again.
+    ''' </summary>
+    Private Sub SetToExpanded()
+        Me.divTest.Visible = False
+        Me.btnShowHide.Src = "/shared/images/btn_unhide.gif"
+        Me.txtExpanded.Text = 0
+    End Sub
+
+    Private Sub SetToUnexpanded()
+        Me.divTest.Visible = True
+        Me.btnShowHide.Src = "/shared/images/btn_hide.gif"
+        Me.txtExpanded.Text = 1
+    End Sub
+
+    Private Sub txtExpanded_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtExpanded.TextChanged
+
+
+    End Sub
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        ' A read-only one-to-one link hides both selection buttons.
+        If Me.m_objTableLinkInfo.blnReadOnly1to1 = True Then
+            Me.btnChangeSelection.Visible = False
+            Me.btnShowHide.Visible = False
+        End If
+
+    End Sub
+    Private Sub NavigateDataGrid()
+        'Get the number of pages in the datagrid
+        Dim intNumPages As Integer
+        ' An unset or empty view skips DataBind, leaving the grid as it was.
+        If Not Me.m_objDataView Is Nothing AndAlso Me.m_objDataView.Count > 0 Then
+            intNumPages = ((Me.m_objDataView.Count - 1) \ Me.dgLT_List.PageSize)
+            Me.dgLT_List.DataBind()
+        End If
+    End Sub
+
+    Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnNext.Click
+        'We can get the next button just by adding 1 to the CurrentPageIndex
+        Me.dgLT_List.CurrentPageIndex += 1
+        ' Clamps to the last page. With 20 rows and PageSize 10, an index of 2 goes back to 1.
+        If Me.dgLT_List.CurrentPageIndex > ((Me.m_objDataView.Count - 1) \ Me.dgLT_List.PageSize) Then
+            Me.dgLT_List.CurrentPageIndex = ((Me.m_objDataView.Count - 1) \ Me.dgLT_List.PageSize)
+        End If
+
+        'Bind the datagrid
+        Me.NavigateDataGrid()
+
+    End Sub
+
+    Private Sub btnPrev_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnPrev.Click
+
+        Me.dgLT_List.CurrentPageIndex -= 1
+        ' Keeps the index from going below the first page.
+        If Me.dgLT_List.CurrentPageIndex < 0 Then
+            Me.dgLT_List.CurrentPageIndex = 0
+        End If
+
+        'Bind the datagrid
+        Me.NavigateDataGrid()
+
+    End Sub
+
+    Private Sub btnFirst_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnFirst.Click
+
+        Me.dgLT_List.CurrentPageIndex = 0
+
+        'Bind the datagrid
+        Me.NavigateDataGrid()
+
+    End Sub
+
+    Private Sub btnLast_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnLast.Click
+
+        ' Uses the same last-index formula as the page label.
+        Me.dgLT_List.CurrentPageIndex = ((Me.m_objDataView.Count - 1) \ Me.dgLT_List.PageSize)
+
+        'Bind the datagrid
+        Me.NavigateDataGrid()
+
+    End Sub
+End Class

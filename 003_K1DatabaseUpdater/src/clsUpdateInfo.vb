@@ -1,0 +1,163 @@
+Imports TORMEVEL
+
+
+Public Class clsUpdateInfo
+
+	Public Const cCURRENT_DB_VERSION As Integer = 9
+
+	Public Shared Function BuildUpdateCollection() As clsVersionCollection
+		Dim arrVersions As New clsVersionCollection
+
+		arrVersions.Add(New clsVersionUpdate(1, "0.0.2128", "New module screens.", _
+				clsVersionUpdate.enumUpdateType.UIUpdate, _
+				"This update adds admin screens for new modules to Krista, and as such is considered" & Environment.NewLine & _
+				"a UI update.  This means that all users of Krista will receive a prompt on Krista" & Environment.NewLine & _
+				"startup indicating that Krista needs to be updated.  Krista will then close, the" & Environment.NewLine & _
+				"update will take place, and Krista should be restarted once the update is complete.", _
+				Nothing))
+		arrVersions.Add(New clsVersionUpdate(2, "0.0.2154", "Update SP_INSERT_ITEM4 to Handle User Accounts.", _
+				clsVersionUpdate.enumUpdateType.SPUpdate, _
+				Nothing, Nothing))
+		arrVersions.Add(New clsVersionUpdate(3, "0.0.2168", "Bug 2133: Add quantity control.", _
+				clsVersionUpdate.enumUpdateType.DBUpdate, _
+				Nothing, Nothing, Nothing))
+		arrVersions.Add(New clsVersionUpdate(4, "0.0.2191", "Bug 2990: Fix E-Learning Regression bug.", _
+				clsVersionUpdate.enumUpdateType.DBUpdate, _
+				Nothing, Nothing, Nothing))
+		arrVersions.Add(New clsVersionUpdate(5, "0.0.2223", "Bug 3153: E-Learning course versions.", _
+				clsVersionUpdate.enumUpdateType.DBUpdate, _
+				Nothing, Nothing, Nothing))
+		arrVersions.Add(New clsVersionUpdate(6, "0.0.2283", "SOP UI Change", _
+				clsVersionUpdate.enumUpdateType.UIUpdate, _
+				"This update changes the verbiage of a few forms and adds 'Decision Log' to the available list of Form Types.  This is a UI update, so" & Environment.NewLine & _
+				"clients will need to indicate that they wish to perform the update upon launching Krista.", _
+				Nothing, Nothing))
+		arrVersions.Add(New clsVersionUpdate(7, "0.0.2384", "MM-509", _
+				clsVersionUpdate.enumUpdateType.DBUpdate, _
+				Nothing, Nothing, Nothing))
+		arrVersions.Add(New clsVersionUpdate(8, "0.0.2427", "Learner Confirmation", _
+				clsVersionUpdate.enumUpdateType.DBUpdate, _
+				Nothing, Nothing, Nothing))
+		arrVersions.Add(New clsVersionUpdate(9, "0.0.2657", "MU-105", _
+				clsVersionUpdate.enumUpdateType.DBUpdate, _
+				Nothing, Nothing, Nothing))
+
+		Return arrVersions
+	End Function
+
+	Public Shared Function GetConflicts(ByVal objDB As clsDB, ByVal colVersions As clsVersionCollection, ByVal intDBVersion As Integer, ByRef strMessage As String) As Hashtable
+		Dim strMessages As String
+		Dim arrVersion As ArrayList
+		Dim arrConflicts As DataTable
+		Dim objRow As DataRow
+		Dim objUpdate As clsVersionUpdate
+		Dim intCounter As Integer
+		Dim objVersionUpdates As ArrayList
+
+		arrVersion = colVersions.GetConflictingVersions(intDBVersion)
+
+		' Retrieve the ones we think we are going to change
+		objVersionUpdates = New ArrayList
+
+		intCounter = colVersions.GetConflictingIndex(intDBVersion)
+
+		For Each objUpdate In arrVersion
+			objVersionUpdates.AddRange(objUpdate.Updates)
+		Next
+
+		arrConflicts = objDB.GetTableConflicts(objVersionUpdates)
+
+		' PERFECT.  We found no conflicts
+		If arrConflicts Is Nothing OrElse arrConflicts.Rows.Count = 0 Then
+			strMessage = "No conflicts found."
+			Return Nothing
+		End If
+
+		strMessages = "Conflicts found:"
+
+		arrVersion = colVersions.GetConflictingVersions(intDBVersion)
+
+		GetConflicts = New Hashtable
+
+		' Loop through versions conditionally for verbosity, and get the updates for the version
+		For Each objUpdate In arrVersion
+
+			' Any conflicts in here?
+			objVersionUpdates = New ArrayList
+			objVersionUpdates.AddRange(objUpdate.Updates)
+			arrConflicts = objDB.GetTableConflicts(objVersionUpdates)
+			If arrConflicts Is Nothing OrElse arrConflicts.Rows.Count = 0 Then
+				Continue For
+			End If
+
+			' Create the message
+			strMessages = strMessages & Environment.NewLine & Environment.NewLine & "DB Version " & objUpdate.Version & "  " & objUpdate.Name
+
+			For Each objRow In arrConflicts.Rows
+				strMessages = strMessages & Environment.NewLine & vbTab & vbTab & objRow.Item("table_name") & " is " & objRow.Item("conflict_type") & ".  Process as a replacement?"
+			Next
+
+			GetConflicts.Add(intCounter.ToString, objUpdate)
+			intCounter += 1
+
+		Next
+
+		strMessage = strMessages
+
+	End Function
+
+	Public Shared Function ResolveConflicts(ByVal objDB As clsDB, ByVal colVersions As clsVersionCollection, ByVal arrProblemVersions As Hashtable) As String
+		Dim colStrings As Hashtable
+		Dim intKey As Integer
+		Dim objVersion As clsVersionUpdate
+
+		For Each intKey In arrProblemVersions.Keys
+			objVersion = CType(arrProblemVersions(intKey), clsVersionUpdate)
+			colStrings = colVersions.GetStrings(objVersion.Version)
+			If colStrings Is Nothing Then
+				Continue For
+			End If
+			objVersion.UpdateTableNames(colStrings)
+		Next
+
+	End Function
+
+	' Does this specific version contain new required screens?
+	Public Shared Function IsUIUpdate(ByVal objDB As clsDB, ByVal colVersions As clsVersionCollection, ByVal intDBVersion As Integer) As Boolean
+		Dim arrVersion As ArrayList
+
+		' Get updates
+		arrVersion = colVersions.GetUpdates(intDBVersion)
+
+		' Loop through versions conditionally for verbosity, and get the updates for the version
+		For Each objUpdate As clsVersionUpdate In arrVersion
+			If objUpdate.UpdateType = clsVersionUpdate.enumUpdateType.UIUpdate Then
+				Return True
+			End If
+		Next
+
+	End Function
+
+	Public Shared Sub RunUpdateScript(ByVal objDB As clsDB, ByVal colVersions As clsVersionCollection, ByVal intDBVersion As Integer, ByVal objProfile As TORMEVEL.clsProfile)
+		Dim arrVersion As ArrayList
+		Dim arrScripts As ArrayList
+		Dim intCounter As Integer
+
+		' Get updates
+		arrVersion = colVersions.GetUpdates(intDBVersion)
+
+		' For each one, build the DS, and run the generated SQL
+		For intCounter = 0 To arrVersion.Count - 1
+
+			' Build the DS (this will call the DS builder passing the version on)
+			arrScripts = CType(arrVersion(intCounter), clsVersionUpdate).BuildAllStoredProcedures(objDB, False)
+
+			' Execute the SQL
+			For Each strSQL As String In arrScripts
+				objDB.ExecuteSQL(strSQL)
+			Next
+		Next
+
+	End Sub
+
+End Class

@@ -1,0 +1,21 @@
+''' <summary>
+''' Closing wizard page; its designer label already states success, so showing it needs no setup.
+''' </summary>
+Public Class ucFinish
+  Inherits clsUserControlBase
+
+  Public Sub New()
+    MyBase.New()
+
+    'This call is required by the Windows Form Designer.
+    InitializeComponent()
+
+    'Add any initialization after the InitializeComponent() call
+
+  End Sub
+
+  Public Overrides Sub InitializeForm()
+
+  End Sub
+
+End Class
