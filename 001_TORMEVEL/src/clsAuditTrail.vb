@@ -38,8 +38,8 @@ Public Class clsAuditTrail
                                            ByVal strUserName As String, Optional ByVal strCreatedByApplication As String = "")
 
     ' This overload always logs a LOGIN with the given user name and no transaction.
-    ' CurrentDatabase must be a clsDatabaseSQL, or DirectCast throws InvalidCastException.
-    CreateAuditTrailRecord(DirectCast(objProfile.CurrentDatabase, clsDatabaseSQL), objProfile, strUserName, Nothing, Nothing, 0, 0, "", enumAuditType.LOGIN, Nothing, strCreatedByApplication)
+    ' Database must be a clsDatabaseSQL, or DirectCast throws InvalidCastException.
+    CreateAuditTrailRecord(DirectCast(objProfile.Database, clsDatabaseSQL), objProfile, strUserName, Nothing, Nothing, 0, 0, "", enumAuditType.LOGIN, Nothing, strCreatedByApplication)
 
   End Sub
 
@@ -52,7 +52,7 @@ Public Class clsAuditTrail
 
     ' The user name is left empty. TABLEMETHOD must not be passed here, because that type reads
     ' the table and method, which are Nothing.
-    CreateAuditTrailRecord(DirectCast(objProfile.CurrentDatabase, clsDatabaseSQL), objProfile, "", Nothing, Nothing, 0, 0, "", eAuditType, Nothing, strCreatedByApplication)
+    CreateAuditTrailRecord(DirectCast(objProfile.Database, clsDatabaseSQL), objProfile, "", Nothing, Nothing, 0, 0, "", eAuditType, Nothing, strCreatedByApplication)
 
   End Sub
 
@@ -62,7 +62,7 @@ Public Class clsAuditTrail
   ''' <remarks></remarks>
   Public Shared Sub CreateAuditTrailRecord(ByVal objProfile As clsProfile, ByVal objTable As clsTable, ByVal objMethod As clsMethod, Optional ByVal strCreatedByApplication As String = "")
 
-    CreateAuditTrailRecord(DirectCast(objProfile.CurrentDatabase, clsDatabaseSQL), objProfile, "", objMethod, objTable, 0, 0, "", enumAuditType.TABLEMETHOD, Nothing, strCreatedByApplication)
+    CreateAuditTrailRecord(DirectCast(objProfile.Database, clsDatabaseSQL), objProfile, "", objMethod, objTable, 0, 0, "", enumAuditType.TABLEMETHOD, Nothing, strCreatedByApplication)
 
   End Sub
 
@@ -73,7 +73,7 @@ Public Class clsAuditTrail
   Public Shared Sub CreateAuditTrailRecord(ByVal objProfile As clsProfile, ByVal objTable As clsTable, ByVal objMethod As clsMethod, ByVal intErrorMessageID As Integer, ByVal intID As Integer, ByVal strExternalID As String, ByVal objTransaction As clsTransaction, Optional ByVal strCreatedByApplication As String = "")
 
     ' The transaction is passed through, so both inserts run inside it.
-    CreateAuditTrailRecord(DirectCast(objProfile.CurrentDatabase, clsDatabaseSQL), objProfile, "", objMethod, objTable, intErrorMessageID, intID, strExternalID, enumAuditType.TABLEMETHOD, objTransaction, strCreatedByApplication)
+    CreateAuditTrailRecord(DirectCast(objProfile.Database, clsDatabaseSQL), objProfile, "", objMethod, objTable, intErrorMessageID, intID, strExternalID, enumAuditType.TABLEMETHOD, objTransaction, strCreatedByApplication)
 
   End Sub
 
@@ -83,7 +83,7 @@ Public Class clsAuditTrail
   ''' <remarks></remarks>
   Public Shared Sub CreateAuditTrailRecord(ByVal objProfile As clsProfile, ByVal objTable As clsTable, ByVal objMethod As clsMethod, ByVal intErrorMessageID As Integer, ByVal intID As Integer, ByVal strExternalID As String, Optional ByVal strCreatedByApplication As String = "")
 
-    CreateAuditTrailRecord(DirectCast(objProfile.CurrentDatabase, clsDatabaseSQL), objProfile, "", objMethod, objTable, intErrorMessageID, intID, strExternalID, enumAuditType.TABLEMETHOD, Nothing, strCreatedByApplication)
+    CreateAuditTrailRecord(DirectCast(objProfile.Database, clsDatabaseSQL), objProfile, "", objMethod, objTable, intErrorMessageID, intID, strExternalID, enumAuditType.TABLEMETHOD, Nothing, strCreatedByApplication)
 
   End Sub
 
@@ -103,6 +103,7 @@ Private Shared Sub CreateAuditTrailRecord(ByVal objDatabase As clsDatabaseBase, 
                                             ByVal objTransaction As clsTransaction, Optional ByVal strCreatedByApplication As String = "")
 
     Dim strDatabaseName As String
+    Dim strServerName As String
 	Dim strSQL As String
 	Dim strValues As String
     Dim strFirstName As String
@@ -110,7 +111,7 @@ Private Shared Sub CreateAuditTrailRecord(ByVal objDatabase As clsDatabaseBase, 
     Dim intTableID As Integer
     Dim intMethodID As Integer
 
-	strDatabaseName = objDatabase.Database
+	objDatabase.GetDatabaseInfo(strServerName, strDatabaseName)
 
 	' The SystemInformation row is inserted first. The value GetIDFromDatabase then
 	' returns for that table becomes the AuditTrail ID, so both steps must use the same
@@ -119,11 +120,11 @@ Private Shared Sub CreateAuditTrailRecord(ByVal objDatabase As clsDatabaseBase, 
 							"VALUES ('" & SqlString(objProfile.FullServerName) & "'," & _
 													" '" & SqlString(objProfile.ServerName) & "'," & _
 													" '" & SqlString(strDatabaseName) & "'," & _
-													" '" & SqlString(objDatabase.Version) & "'," & _
+													" '" & SqlString(objDatabase.GetDatabaseVersion(objTransaction).ToString) & "'," & _
 													" '" & SqlString(objProfile.Version) & "'," & _
 													" '" & objProfile.VersionType.ToString & "')"
 
-	objDatabase.AdHocCommand(strSQL, objTransaction)
+	objDatabase.ExecuteSQL(strSQL, objTransaction)
 
 	strValues = "'" & GetIDFromDatabase(objDatabase, "SystemInformation", objTransaction).ToString & "',"
 	strValues = strValues & "'" & SqlString(strUserName) & "',"
@@ -160,10 +161,10 @@ Private Shared Sub CreateAuditTrailRecord(ByVal objDatabase As clsDatabaseBase, 
 
       ' objTable and objMethod must be set for TABLEMETHOD, since both are dereferenced here.
       strSQL = "SELECT * FROM [Table] WHERE UniqueIdentifier = '" & SqlString(objTable.UniqueIdentifier) & "'"
-      intTableID = CType(objDatabase.ExecuteSQLScalar(strSQL, objTransaction), Integer)
+      intTableID = CType(objDatabase.ExecuteScalar(strSQL, objTransaction), Integer)
 
       strSQL = "SELECT * FROM [Method] WHERE UniqueIdentifier = '" & SqlString(objMethod.UniqueIdentifier) & "'"
-      intMethodID = CType(objDatabase.ExecuteSQLScalar(strSQL, objTransaction), Integer)
+      intMethodID = CType(objDatabase.ExecuteScalar(strSQL, objTransaction), Integer)
 
 
       ' MethodID is appended before TableID to match the column order below.
@@ -184,10 +185,17 @@ Private Shared Sub CreateAuditTrailRecord(ByVal objDatabase As clsDatabaseBase, 
     End If
 
     ' This insert runs on the same transaction as the SystemInformation insert.
-    objDatabase.AdHocCommand(strSQL, objTransaction)
+    objDatabase.ExecuteSQL(strSQL, objTransaction)
 
 End Sub
 
+  ''' <summary>
+  ''' The ID of the row just inserted into strTable: its highest ID, read inside the same
+  ''' transaction as the insert.
+  ''' </summary>
+  Private Shared Function GetIDFromDatabase(ByVal objDatabase As clsDatabaseBase, ByVal strTable As String, ByVal objTransaction As clsTransaction) As Integer
+    Return objDatabase.ExecuteScalar("SELECT MAX(ID) FROM " & objDatabase.SQLWord(strTable), objTransaction)
+  End Function
 
 #End Region
 

@@ -16,10 +16,10 @@ Public Class clsColor
 
 	''' <summary>
 	''' Loads the row whose Color column equals strColor, quoted through
-	''' clsUtility.LiteralString, and builds the object from it with the row constructor.
+	''' clsDatabaseBase.SQLString, and builds the object from it with the row constructor.
 	''' </summary>
 	Public Sub New(ByVal strColor As String)
-		Me.New(CType(ObjectDBCommands.LoadTextCommand("SELECT * FROM tblPROSKColor WHERE Color = " & clsUtility.LiteralString(strColor)), DataRow), CType(ObjectDBCommands.DB(), clsDatabaseBase))
+		Me.New(CType(ObjectDBCommands.LoadTextCommand("SELECT * FROM tblPROSKColor WHERE Color = " & clsDatabaseBase.SQLString(strColor)), DataRow), CType(ObjectDBCommands.DB(), clsDatabaseBase))
 	End Sub
 
 	Private Sub New(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase)
@@ -27,14 +27,14 @@ Public Class clsColor
 		m_eObjectType = clsDBConstants.clsObjectTypes.eColor
 
 		' The color text itself becomes the object's Name.
-		m_strName = clsDBConstants.GetString(objDR(m_objPDBConstants.Color))
+		m_strName = GetString(objDR(m_objPDBConstants.Color))
 	End Sub
 
 	''' <summary>
 	''' A Nothing result stays Nothing; an object of another type fails the cast.
 	''' </summary>
 	Public Overloads Shared Function GetItem(ByVal intID As Integer, ByVal objDatabase As clsDatabaseBase) As clsColor
-		Return CType(clsDBObjBase.GetItem(intID, objDatabase), clsColor)
+		Return CType(GetObjectByID(New clsColor, intID, objDatabase), clsColor)
 	End Function
 
 End Class

@@ -172,6 +172,16 @@ Public Class clsDBConstants
         TIME_ONLY = 3
     End Enum
 
+    ' Types of the objects that name their table by type rather than by table name.
+    Public Enum clsObjectTypes
+        eColor = 1
+        eEDOC
+        eErrorMessage
+        eFilter
+        eHelpScreen
+        eIcon
+    End Enum
+
     ' This enumeration lists the values assigned here to Tacit Knowledge plug-in
     'Compent.  The values are those given out by Tacit and they should not be
     'modified

@@ -133,6 +133,10 @@ Public MustInherit Class clsDatabaseBase
 	''' further down is an ordinary method of this class and cannot be overridden.
 	''' </summary>
 	Public MustOverride Function BeginTransaction(ByVal eIsolationLevel As System.Data.IsolationLevel) As clsTransaction
+	' **************************************************************************
+	'	CreateConnection: a new, closed connection for ConnectionString
+	' **************************************************************************
+	Public MustOverride Function CreateConnection() As IDbConnection
 #End Region
 
 #Region "Public Properties"
@@ -543,6 +547,62 @@ Public MustInherit Class clsDatabaseBase
 
 	End Function
 
+#End Region
+
+#Region "Auto-number and auto-fill procedures"
+	''' <summary>Runs one of the auto-number or auto-fill procedures with its origin and values.</summary>
+	Private Function ExecStoredFunction(ByVal strName As String, ByVal eOrigin As clsOrigin.OriginTypes, ByVal ParamArray arrNameValues() As Object) As DataTable
+		Dim colParams As New clsDBIParameterCollection
+		colParams.Add(CreateCommandParameter("Origin", CInt(eOrigin)))
+		For intLoop As Integer = 0 To arrNameValues.Length - 2 Step 2
+			colParams.Add(CreateCommandParameter(CStr(arrNameValues(intLoop)), arrNameValues(intLoop + 1)))
+		Next
+		Return GetDataTable(strName, colParams)
+	End Function
+
+	''' <summary>The objects of objType built from the rows, in a new dictionary of objDictionaryType keyed by ID.</summary>
+	Private Function RowsToDictionary(ByVal dtRows As DataTable, ByVal objType As Type, ByVal objDictionaryType As Type) As Object
+		Dim objDictionary As Object = Activator.CreateInstance(objDictionaryType)
+		For Each objDR As DataRow In dtRows.Rows
+			Dim objItem As clsDBObjBase = ObjectDBCommands.CreateFromRow(objType, objDR, Me)
+			objDictionary.Add(objItem.ID.ToString, objItem)
+		Next
+		Return objDictionary
+	End Function
+
+	Private Function RowToObject(ByVal dtRows As DataTable, ByVal objType As Type) As clsDBObjBase
+		If dtRows.Rows.Count = 0 Then Return Nothing
+		Return ObjectDBCommands.CreateFromRow(objType, dtRows.Rows(0), Me)
+	End Function
+
+	Public Function ExecSPCol_fnclsAutoFills_Get(ByVal eOrigin As clsOrigin.OriginTypes) As clsAutoFillDictionary
+		Return RowsToDictionary(ExecStoredFunction("fnclsAutoFills_Get", eOrigin), GetType(clsAutoFill), GetType(clsAutoFillDictionary))
+	End Function
+
+	Public Function ExecSP_fnclsAutoNumberFormat_Get(ByVal eOrigin As clsOrigin.OriginTypes, ByVal intID As Integer) As clsAutoNumberFormat
+		Return RowToObject(ExecStoredFunction("fnclsAutoNumberFormat_Get", eOrigin, "ID", intID), GetType(clsAutoNumberFormat))
+	End Function
+
+	Public Function ExecSPCol_fnclsAutoNumberFormats_Get(ByVal eOrigin As clsOrigin.OriginTypes) As clsAutoNumberFormatDictionary
+		Return RowsToDictionary(ExecStoredFunction("fnclsAutoNumberFormats_Get", eOrigin), GetType(clsAutoNumberFormat), GetType(clsAutoNumberFormatDictionary))
+	End Function
+
+	Public Function ExecSP_fnclsAutoNumberFormatMultipleSequence_Get(ByVal eOrigin As clsOrigin.OriginTypes, ByVal intID As Integer) As clsAutoNumberFormatMultipleSequence
+		Return RowToObject(ExecStoredFunction("fnclsAutoNumberFormatMultipleSequence_Get", eOrigin, "ID", intID), GetType(clsAutoNumberFormatMultipleSequence))
+	End Function
+
+	''' <summary>The sequences of one format, or of every format when intAutoNumberFormatID is 0.</summary>
+	Public Function ExecSPCol_fnclsAutoNumberFormatMultipleSequences_Get(ByVal eOrigin As clsOrigin.OriginTypes, ByVal intAutoNumberFormatID As Integer) As clsAutoNumberFormatMultipleSequenceDictionary
+		Return RowsToDictionary(ExecStoredFunction("fnclsAutoNumberFormatMultipleSequences_Get", eOrigin, "AutoNumberFormatID", intAutoNumberFormatID), _
+		 GetType(clsAutoNumberFormatMultipleSequence), GetType(clsAutoNumberFormatMultipleSequenceDictionary))
+	End Function
+
+	''' <summary>The days the database's today lies after the web server's.</summary>
+	Public Function ExecSP_fnlngGetTodaysDateOffset(ByVal eOrigin As clsOrigin.OriginTypes) As Integer
+		Dim dtRows As DataTable = ExecStoredFunction("fnlngGetTodaysDateOffset", eOrigin)
+		If dtRows.Rows.Count = 0 Then Return 0
+		Return CInt(dtRows.Rows(0)(0))
+	End Function
 #End Region
 
 #Region "IDisposable Implementation"

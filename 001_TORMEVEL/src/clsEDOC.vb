@@ -88,7 +88,7 @@ Public Class clsEDOC
 	End Property
 
 	Public Overloads Shared Function GetItem(ByVal intID As Integer, ByVal objDatabase As clsDatabaseBase) As clsEDOC
-		Return CType(clsDBObjBase.GetItem(intID, objDatabase), clsEDOC)
+		Return CType(GetObjectByID(New clsEDOC, intID, objDatabase), clsEDOC)
 	End Function
 
 	''' <summary>

@@ -75,7 +75,7 @@ Friend Class clsEncryption
 
     objRijndaelManaged = New System.Security.Cryptography.RijndaelManaged
     objCryptoTransform = objRijndaelManaged.CreateEncryptor(m_bytKey, GetDefaultIV())
-    objCryptoStream = New System.Security.Cryptography.CryptoStream(outStream, objCryptoTransform, Security.Cryptography.CryptoStreamMode.Write)
+    objCryptoStream = New System.Security.Cryptography.CryptoStream(outStream, objCryptoTransform, System.Security.Cryptography.CryptoStreamMode.Write)
     objStreamWriter = New System.IO.StreamWriter(objCryptoStream)
 
     objStreamWriter.Write(inStream)
@@ -94,7 +94,7 @@ Friend Class clsEncryption
 
     objRijndaelManaged = New System.Security.Cryptography.RijndaelManaged
     objCryptoTransform = objRijndaelManaged.CreateDecryptor(m_bytKey, GetDefaultIV())
-    objCryptoStream = New System.Security.Cryptography.CryptoStream(inStream, objCryptoTransform, Security.Cryptography.CryptoStreamMode.Read)
+    objCryptoStream = New System.Security.Cryptography.CryptoStream(inStream, objCryptoTransform, System.Security.Cryptography.CryptoStreamMode.Read)
     objStreamWriter = New System.IO.StreamWriter(outStream)
     objStreamWriter.Write(objCryptoStream)
     objStreamWriter.Dispose()

@@ -48,7 +48,7 @@ Public Class clsErrorMessage
 	End Property
 
 	Public Overloads Shared Function GetItem(ByVal intID As Integer, ByVal objDatabase As clsDatabaseBase) As clsErrorMessage
-		Return CType(clsDBObjBase.GetItem(intID, objDatabase), clsErrorMessage)
+		Return CType(GetObjectByID(New clsErrorMessage, intID, objDatabase), clsErrorMessage)
 	End Function
 
 	Public Overloads Shared Function LoadError(ByVal intUIID As Integer, ByVal objDatabase As clsDatabaseBase) As clsErrorMessage

@@ -70,6 +70,29 @@ Public Class clsFieldDictionary
         Dictionary.Add(value.Name, value)
     End Sub
 
+    ''' <summary>The field with the given ID, or Nothing.</summary>
+    Default Public ReadOnly Property Item(ByVal intID As Integer) As clsField
+        Get
+            For Each objField As clsField In Dictionary.Values
+                If objField.ID = intID Then Return objField
+            Next
+            Return Nothing
+        End Get
+    End Property
+
+    ''' <summary>The table's identity field, or Nothing.</summary>
+    Public Function GetIdentityField() As clsField
+        For Each objField As clsField In Dictionary.Values
+            If objField.IsIdentityField Then Return objField
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>For Each over the dictionary yields its clsField values.</summary>
+    Public Shadows Function GetEnumerator() As IEnumerator
+        Return Dictionary.Values.GetEnumerator()
+    End Function
+
     Public Function Contains(ByVal key As String) As Boolean
     Return InnerHashtable.ContainsKey(key)
   End Function

@@ -69,7 +69,7 @@ Public Class clsFilter
 	End Property
 
 	Public Overloads Shared Function GetItem(ByVal intID As Integer, ByVal objDatabase As clsDatabaseBase) As clsFilter
-		Return CType(clsDBObjBase.GetItem(intID, objDatabase), clsFilter)
+		Return CType(GetObjectByID(New clsFilter, intID, objDatabase), clsFilter)
 	End Function
 
 	Public Overloads Shared Function GetList(ByVal objField As clsField, ByVal objDatabase As clsDatabaseBase) As clsFilterCollection

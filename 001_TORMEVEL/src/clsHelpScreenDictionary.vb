@@ -67,4 +67,16 @@ Public Class clsHelpScreenDictionary
     Dictionary.Remove(key)
   End Sub
 
+    ''' <summary>
+    ''' The help screen of a page address: screens are keyed by project and module, which are
+    ''' the address's folder and its file name without extension ("/TORMEVEL/frmMask.aspx" is
+    ''' "TORMEVEL" and "frmMask").
+    ''' </summary>
+    Function ItemByURL(ByVal strURL As String) As clsHelpScreen
+        Dim arrParts() As String = strURL.Split("?"c)(0).Trim("/"c).Split("/"c)
+        Dim strModule As String = System.IO.Path.GetFileNameWithoutExtension(arrParts(arrParts.Length - 1))
+        Dim strProject As String = If(arrParts.Length > 1, arrParts(arrParts.Length - 2), "")
+        Return DirectCast(Dictionary.Item(strProject & strModule), clsHelpScreen)
+    End Function
+
 End Class

@@ -66,7 +66,7 @@ Public Class clsIcon
 	''' A Nothing result stays Nothing; an object of another type fails the cast.
 	''' </summary>
 	Public Overloads Shared Function GetItem(ByVal intID As Integer, ByVal objDatabase As clsDatabaseBase) As clsIcon
-		Return CType(clsDBObjBase.GetItem(intID, objDatabase), clsIcon)
+		Return CType(GetObjectByID(New clsIcon, intID, objDatabase), clsIcon)
 	End Function
 
 End Class

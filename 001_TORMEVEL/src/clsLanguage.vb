@@ -4,6 +4,8 @@ Option Explicit On
 Public Class clsLanguage
 	Inherits clsDBObjBase
 
+	Private m_strShortName As String
+
 	Public Sub New()
 		MyBase.new()
 
@@ -18,9 +20,17 @@ Public Class clsLanguage
 		m_strTableName = cnstrLanguageTableName
 
 		'***************** Add special items here *********************
+		m_strShortName = GetString(objDR("ShortName"))
 
 	End Sub
 
+
+	''' <summary>The language's short name, such as "EN", which is also its help folder.</summary>
+	Public ReadOnly Property ShortName() As String
+		Get
+			Return m_strShortName
+		End Get
+	End Property
 
 	''' <summary>
 	''' Loads one language row by ID through the base loader, built with c_objCreator and cast to
@@ -33,5 +43,9 @@ Public Class clsLanguage
 
 	End Function
 
+
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsLanguage(objDR, objDatabase)
+	End Function
 
 End Class

@@ -47,4 +47,8 @@ Public Class clsLinkSecurityGroupField
 	End Function
 
 
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsLinkSecurityGroupField(objDR, objDatabase)
+	End Function
+
 End Class

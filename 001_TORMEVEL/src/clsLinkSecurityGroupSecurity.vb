@@ -55,4 +55,8 @@ Public Class clsLinkSecurityGroupSecurity
   End Function
 
 
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsLinkSecurityGroupSecurity(objDR, objDatabase)
+	End Function
+
 End Class

@@ -47,4 +47,8 @@ Public Class clsLinkSecurityGroupTable
 
 	End Function
 
- End Class
+ 	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsLinkSecurityGroupTable(objDR, objDatabase)
+	End Function
+
+End Class

@@ -49,4 +49,8 @@ Public Class clsLinkSecurityGroupTableMethod
 	End Function
 
 
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsLinkSecurityGroupTableMethod(objDR, objDatabase)
+	End Function
+
 End Class

@@ -45,4 +45,8 @@ Public Class clsLinkUIFormCaption
 	End Function
 
 
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsLinkUIFormCaption(objDR, objDatabase)
+	End Function
+
 End Class

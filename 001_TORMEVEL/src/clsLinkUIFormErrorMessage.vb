@@ -46,4 +46,8 @@ Public Class clsLinkUIFormErrorMessage
 	End Function
 
 
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsLinkUIFormErrorMessage(objDR, objDatabase)
+	End Function
+
 End Class

@@ -30,6 +30,9 @@ Public Class clsMaskUserControlBase
         End Set
     End Property
 
+    ''' <summary>Whether a change in the control posts the page back at once.</summary>
+    Public Property AutoPostBack() As Boolean
+
     Public Property ParentPage() As clsPageBase
         Get
             Return m_objPage

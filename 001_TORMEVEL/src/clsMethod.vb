@@ -67,4 +67,8 @@ Public Class clsMethod
   End Function
 
 
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsMethod(objDR, objDatabase)
+	End Function
+
 End Class

@@ -102,9 +102,8 @@ Public Class clsPageBase
 
     Public ReadOnly Property Profile() As clsProfile
         Get
-            ' The ProfileBase from the context is narrowed to clsProfile; this throws
-            ' InvalidCastException if the profile is not a clsProfile.
-            Return HttpContext.Current.Profile
+            ' The signed-in user's profile, kept in the session at login; Nothing before.
+            Return CType(HttpContext.Current.Session(gcsSESSION_PROFILE), clsProfile)
         End Get
     End Property
 
@@ -160,6 +159,43 @@ Public Class clsPageBase
 
         Return Nothing
 
+    End Function
+
+    ''' <summary>
+    ''' The mask user control for a field, chosen by its data type: yes/no, date, number,
+    ''' document or text.
+    ''' </summary>
+    Public Overloads Function LoadControl(ByVal objField As clsField, ByVal eMaskType As clsMaskPageInfo.enumMaskType) As clsMaskUserControlBase
+        Dim strControl As String
+        Select Case objField.DataType
+            Case SqlDbType.Bit
+                strControl = "ucBoolean.ascx"
+            Case SqlDbType.DateTime, SqlDbType.SmallDateTime, SqlDbType.Date
+                strControl = "ucCalendar.ascx"
+            Case SqlDbType.Int, SqlDbType.BigInt, SqlDbType.SmallInt, SqlDbType.TinyInt, SqlDbType.Decimal, SqlDbType.Float, SqlDbType.Real, SqlDbType.Money
+                strControl = "ucNumber.ascx"
+            Case SqlDbType.Image, SqlDbType.VarBinary
+                strControl = "ucEDOC.ascx"
+            Case Else
+                strControl = "ucText.ascx"
+        End Select
+        Return CType(MyBase.LoadControl(strControl), clsMaskUserControlBase)
+    End Function
+
+    ''' <summary>The value of a property (such as "Text") of the page's control with the given ID.</summary>
+    Public Function GetText(ByVal strControlID As String, ByVal strProperty As String) As String
+        Dim objControl As Control = Me.FindControlRecursive(Me, strControlID)
+        If objControl Is Nothing Then Return Nothing
+        Return CStr(CallByName(objControl, strProperty, CallType.Get))
+    End Function
+
+    Private Function FindControlRecursive(ByVal objParent As Control, ByVal strControlID As String) As Control
+        If objParent.ID = strControlID Then Return objParent
+        For Each objChild As Control In objParent.Controls
+            Dim objFound As Control = FindControlRecursive(objChild, strControlID)
+            If objFound IsNot Nothing Then Return objFound
+        Next
+        Return Nothing
     End Function
 
     Public Function LoadButton(ByVal objButton As K1Controls.ImageButton, ByVal intButtonIndex As Int32) As K1Controls.ImageButton

@@ -55,12 +55,12 @@ Public Class clsPageInfo
             m_intPageIndex = intPageIndex
         End Set
     End Property
-    Private m_colFileInfos As clsFileInfoDictionary
-    Public Property [FileInfos]() As clsFileInfoDictionary
+    Private m_colFileInfos As clsFileInfoCollection
+    Public Property [FileInfos]() As clsFileInfoCollection
         Get
             Return m_colFileInfos
         End Get
-        Set(ByVal colFileInfos As clsFileInfoDictionary)
+        Set(ByVal colFileInfos As clsFileInfoCollection)
             m_colFileInfos = colFileInfos
         End Set
     End Property
@@ -77,11 +77,10 @@ Public Class clsPageInfo
         ' Created on the first file only, so FileInfos stays Nothing on a page that never had
         ' a file attached.
         If m_colFileInfos Is Nothing Then
-            m_colFileInfos = New clsFileInfoDictionary
+            m_colFileInfos = New clsFileInfoCollection
         End If
-        ' Stored under both the field ID and the file's own ID. objFileInfo must not be
-        ' Nothing because its ID is read here.
-        m_colFileInfos.Add(strFieldID, objFileInfo.ID, objFileInfo)
+        ' Stored under the field ID; a field's newer file replaces its older one.
+        m_colFileInfos.Add(objFileInfo, strFieldID)
     End Sub
     Private m_objMessageInfo As clsMessageInfo
     Public Property [MessageInfo]() As clsMessageInfo

@@ -48,4 +48,8 @@ Public Class clsParameter
 	End Function
 
 
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsParameter(objDR, objDatabase)
+	End Function
+
 End Class

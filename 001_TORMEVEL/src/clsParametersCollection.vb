@@ -79,6 +79,12 @@ Public Class clsParametersCollection : Inherits CollectionBase
         Return List.Add(value)
     End Function
 
+    ''' <summary>A parameter whose type is the value's own type.</summary>
+    Public Function Add(ByVal strName As String, ByVal objValue As Object) As Integer
+        Dim eType As TypeCode = If(objValue Is Nothing, TypeCode.Empty, Type.GetTypeCode(objValue.GetType))
+        Return List.Add(New clsParameters(strName, eType, objValue))
+    End Function
+
     ' ==============================================================================================================
     ' Public Insert Method
     '--------------------

@@ -35,4 +35,8 @@ Public Class clsPeriod
 	End Function
 
 
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsPeriod(objDR, objDatabase)
+	End Function
+
 End Class

@@ -34,4 +34,8 @@ Public Class clsPerson
 	End Function
 
 
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsPerson(objDR, objDatabase)
+	End Function
+
 End Class

@@ -34,6 +34,7 @@ Public Class clsProfile
 	Private m_blnDisplayTableList As Boolean
 	Private m_blnIsGEMAdmin As Boolean
 	Private m_blnIsCaptureAdmin As Boolean
+	Private m_colUserInfo As New Hashtable
 
 
 	Public Sub New()
@@ -60,6 +61,8 @@ Public Class clsProfile
 		m_blnDisplayTableList = blnConvToBoo(objDR("DisplayTableList"))
 		m_blnIsGEMAdmin = blnConvToBoo(objDR("IsGEMAdmin"))
 		m_blnIsCaptureAdmin = blnConvToBoo(objDR("IsCaptureAdmin"))
+		m_colUserInfo("FirstName") = strConvToStr(objDR("FirstName"))
+		m_colUserInfo("LastName") = strConvToStr(objDR("LastName"))
 
 	End Sub
 
@@ -172,6 +175,68 @@ Public Class clsProfile
 			Return m_blnIsCaptureAdmin
 		End Get
 	End Property
+
+	''' <summary>The table the user is working on.</summary>
+	Public Property CurrentTable() As clsTable
+
+	''' <summary>The name of the application the user works in.</summary>
+	Public ReadOnly Property CurrentApplicationName() As String
+		Get
+			Return GetType(clsProfile).Assembly.GetName().Name
+		End Get
+	End Property
+
+	''' <summary>The version of the application the user works in.</summary>
+	Public ReadOnly Property UIVersion() As System.Version
+		Get
+			Return GetType(clsProfile).Assembly.GetName().Version
+		End Get
+	End Property
+
+	Public ReadOnly Property Version() As String
+		Get
+			Return Me.UIVersion.ToString
+		End Get
+	End Property
+
+	''' <summary>Whether the application runs as a full or a training version.</summary>
+	Public Enum enumVersionType
+		Full = 1
+		Training = 2
+	End Enum
+
+	Public ReadOnly Property VersionType() As enumVersionType
+		Get
+			Return If(m_objDatabase IsNot Nothing AndAlso m_objDatabase.TrainingVersion, enumVersionType.Training, enumVersionType.Full)
+		End Get
+	End Property
+
+	''' <summary>The name of the machine the application runs on.</summary>
+	Public ReadOnly Property ServerName() As String
+		Get
+			Return Environment.MachineName
+		End Get
+	End Property
+
+	Public ReadOnly Property FullServerName() As String
+		Get
+			Return System.Net.Dns.GetHostEntry(System.Net.Dns.GetHostName()).HostName
+		End Get
+	End Property
+
+	''' <summary>The user's "FirstName" and "LastName".</summary>
+	Public ReadOnly Property UserInfo() As Hashtable
+		Get
+			Return m_colUserInfo
+		End Get
+	End Property
+
+	''' <summary>The text of an error message, or its number when the database has no such message.</summary>
+	Public Function GetResourceString(ByVal intErrorMessageID As Integer) As String
+		Dim objMessage As clsErrorMessage = clsErrorMessage.GetItem(intErrorMessageID, m_objDatabase)
+		If objMessage Is Nothing Then Return intErrorMessageID.ToString
+		Return objMessage.Name
+	End Function
 
 	Public Shared Function GetItem(ByVal intID As Integer, ByVal objDatabase As clsDatabaseBase) As clsProfile
 
@@ -319,5 +384,9 @@ Public Class clsProfile
 
 	End Sub
 
+
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsProfile(objDR, objDatabase)
+	End Function
 
 End Class

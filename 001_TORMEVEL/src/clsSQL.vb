@@ -162,6 +162,20 @@ Public Class clsError
 #End Region
 
 #Region "Methods"
+  ''' <summary>
+  ''' Records an error at a location ("page:function") in the session's error collection, which
+  ''' the error page shows.
+  ''' </summary>
+  Public Sub Report(ByVal strLocation As String, ByVal ex As Exception)
+    Dim intColon As Integer = strLocation.LastIndexOf(":"c)
+    Me.ErrorPage = If(intColon < 0, strLocation, strLocation.Substring(0, intColon))
+    Me.ErrorFunction = If(intColon < 0, "", strLocation.Substring(intColon + 1))
+    Me.ErrorObj = ex
+    Me.ErrorMessage = ex.Message
+    Me.StackTrace = ex.StackTrace
+    gobjErrorCollection.Add(Me)
+  End Sub
+
   Public Sub CreateErrorMessage(Optional ByVal objProfile As clsProfile = Nothing)
     Dim objErr As clsErrors
     Dim colParaColl As clsParametersCollection

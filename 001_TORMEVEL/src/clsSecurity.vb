@@ -40,4 +40,8 @@ Public Class clsSecurity
 	End Function
 
 
+	Private Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
+		Return New clsSecurity(objDR, objDatabase)
+	End Function
+
 End Class

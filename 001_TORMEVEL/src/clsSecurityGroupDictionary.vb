@@ -82,4 +82,12 @@ Public Class clsSecurityGroupDictionary
     Sub Remove(ByVal key As String)
         Dictionary.Remove(key)
     End Sub
+    ''' <summary>The group with the given ID, or Nothing.</summary>
+    Function ItemByID(ByVal intID As Integer) As clsSecurityGroup
+        For Each objGroup As clsSecurityGroup In Dictionary.Values
+            If objGroup.ID = intID Then Return objGroup
+        Next
+        Return Nothing
+    End Function
+
 End Class

@@ -15,6 +15,7 @@ Public Class clsUIForm
 	Private m_colLinkUIFormErrorMessage As clsLinkUIFormErrorMessageDictionary
 	Private m_colLinkUIFormMethod As clsLinkUIFormMethodDictionary
 	Private m_intUIID As Integer
+	Private m_intLanguageID As Integer
 
 	#End Region
 
@@ -39,7 +40,8 @@ Public Class clsUIForm
 		' This constructor is private, so existing forms are not built from a DataRow outside
 		' this class.
 		MyBase.New(objDR, objDatabase)
-
+		m_intUIID = GetInt(objDR("UIID"))
+		m_intLanguageID = GetInt(objDR("LanguageID"))
 
 	End Sub
 
@@ -97,7 +99,25 @@ Public Class clsUIForm
 
    #End Region
 
+   ''' <summary>The language the form's texts are in.</summary>
+   Public ReadOnly Property Language() As clsLanguage
+     Get
+       Return clsLanguage.GetItem(m_intLanguageID, m_objDatabase)
+     End Get
+   End Property
+
 	#Region "Shared methods"
+   ''' <summary>
+   ''' The form shown at a page address, found by the page's file name (such as
+   ''' "frmLogin.aspx"); Nothing when the database has no such form.
+   ''' </summary>
+   Public Shared Function RetrieveForm(ByVal strPath As String) As clsUIForm
+     Dim strName As String = System.IO.Path.GetFileName(strPath)
+     Dim dtRows As DataTable = gobjDatabase.GetDataTableByField(gobjDatabase, gobjDatabase.SystemStoredProcedure.cGETLIST, gobjDatabase.SystemTable.cUIFORM, "Name", strName)
+     If dtRows.Rows.Count = 0 Then Return Nothing
+     Return New clsUIForm(dtRows.Rows(0), gobjDatabase)
+   End Function
+
 
    ''' <summary> Get UIform Collection</summary>
    ''' <param name="objDatabase">The database object.</param>

@@ -65,14 +65,14 @@ Public Class ucBoolean
         ' written into the form data.
         If Me.AutoPostBack = True Then
             ' Empty field data leaves both radios as they were.
-            If Len(MyBase.FormFieldDataNode.Text) > 0 Then
+            If Len(MyBase.MaskControlValue.Text) > 0 Then
                 ' Only "1" and "0" match; any other text unchecks both radios.
-                radYes.Checked = (Me.FormFieldDataNode.Text = "1")
-                radNo.Checked = (Me.FormFieldDataNode.Text = "0")
+                radYes.Checked = (Me.MaskControlValue.Text = "1")
+                radNo.Checked = (Me.MaskControlValue.Text = "0")
             End If
         Else
             ' Stores radYes.Checked, so No and neither-selected both store False.
-            MyBase.SetFormFieldProperty(XMLTools.XMLConstants.gc_strFORMFIELDMASKPROPERTYTEXT, radYes.Checked)
+            MyBase.MaskControlValue.Text = radYes.Checked
         End If
     End Sub
 

@@ -65,13 +65,13 @@ Public Class ucCalendar
 
     Private Sub SetDateText()
         ' Text that is only spaces counts as empty and clears the field.
-        If Len(Trim(Me.FormFieldDataNode.Text)) > 0 Then
+        If Len(Trim(Me.MaskControlValue.Text)) > 0 Then
             ' The cast parses with the current culture and throws if the text is not a date;
             ' output is two-digit day, two-digit month, four-digit year.
-            Dim strDate As String = Format(CType(Me.FormFieldDataNode.Text, Date), "dd/MM/yyyy")
-            Me.SetFormFieldProperty(XMLTools.XMLConstants.gc_strFORMFIELDMASKPROPERTYTEXT, strDate)
+            Dim strDate As String = Format(CType(Me.MaskControlValue.Text, Date), "dd/MM/yyyy")
+            Me.MaskControlValue.Text = strDate
         Else
-            Me.SetFormFieldProperty(XMLTools.XMLConstants.gc_strFORMFIELDMASKPROPERTYTEXT, String.Empty)
+            Me.MaskControlValue.Text = String.Empty
         End If
     End Sub
 
@@ -83,7 +83,7 @@ Public Class ucCalendar
         ' IsDate guards the cast; text that is not a date is ignored, so the form field keeps its
         ' previous value.
         If IsDate(txtDate.Text) = True Then
-            Me.SetFormFieldProperty(XMLTools.XMLConstants.gc_strFORMFIELDMASKPROPERTYTEXT, Format(CType(txtDate.Text, Date), "dd/MM/yyyy"))
+            Me.MaskControlValue.Text = Format(CType(txtDate.Text, Date), "dd/MM/yyyy")
         End If
     End Sub
 End Class

@@ -110,16 +110,16 @@ Public Class ucLink
     End Sub
 
     ''' <summary>
-    ''' Fills txtLink from FieldValue. A Nothing or empty value leaves the field blank instead of
+    ''' Fills txtLink from the mask control value. A Nothing or empty value leaves the field blank instead of
     ''' building an identifier.
     ''' </summary>
     Public Overrides Sub SetValue()
-        If Me.FieldValue Is Nothing OrElse Me.FieldValue.Length = 0 Then
+        If Me.MaskControlValue.Text Is Nothing OrElse Me.MaskControlValue.Text.Length = 0 Then
             Me.txtLink.Text = ""
         Else
             ' Only the first three characters of LinkTable are passed. Left returns the whole
             ' string when it is shorter, and an empty string when LinkTable is Nothing.
-            Me.txtLink.Text = Utility.ConstructUniqueId(Left(Me.LinkTable, 3), Me.FieldValue, "0")
+            Me.txtLink.Text = Utility.ConstructUniqueId(Left(Me.LinkTable, 3), Me.MaskControlValue.Text, "0")
         End If
 
     End Sub

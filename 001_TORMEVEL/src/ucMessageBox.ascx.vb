@@ -68,8 +68,8 @@ Public Class ucMessageBox
     End Sub
 
     ''' <summary>
-    ''' The first character of the type code picks the script: "A" builds an alert, "C" a confirm
-    ''' with yes and no callbacks. Any other code leaves strFunc unassigned, so Nothing is returned.
+    ''' The message type picks the script: OK builds an alert, YesNo a confirm with yes and no
+    ''' callbacks. Any other type leaves strFunc unassigned, so Nothing is returned.
     ''' </summary>
     Public Function ShowMessageBox(ByVal objMessageInfo As clsMessageInfo) As String
 
@@ -79,15 +79,15 @@ Public Class ucMessageBox
 
             Dim strFunc As String
 
-            Select Case Left(objMessageInfo.Type.Code, 1)
+            Select Case objMessageInfo.MessageType
 
-                Case "A"
+                Case clsMessageInfo.enumMessageType.OK
 
-                    strFunc = GetAlertScript(objMessageInfo.Text)
+                    strFunc = GetAlertScript(objMessageInfo.Message)
 
-                Case "C"
+                Case clsMessageInfo.enumMessageType.YesNo
 
-                    strFunc = GetConfirmScript(objMessageInfo.Text, objMessageInfo.ResponseYesFunction, objMessageInfo.ResponseNoFunction)
+                    strFunc = GetConfirmScript(objMessageInfo.Message, objMessageInfo.YesScript, objMessageInfo.NoScript)
 
             End Select
 

@@ -51,7 +51,7 @@ Public Class ucNumber
     ''' Copies the typed text as it is into the shared base value, with no numeric conversion here.
     ''' </summary>
     Public Overrides Sub SetValue()
-        m_strDBValue = txtNumber.Text
+        MaskControlValue.Text = txtNumber.Text
     End Sub
 
 

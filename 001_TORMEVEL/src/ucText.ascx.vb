@@ -86,12 +86,12 @@ Public Class ucText
     ''' Copies the text as it is. MaxLength and MultiLine are not applied here.
     ''' </summary>
     Public Overrides Sub SetValue()
-        m_strDBValue = txtField.Text
+        MaskControlValue.Text = txtField.Text
     End Sub
 
     Public Overrides Sub CreateScripts()
 
-        If Left(EditType.Code, 1) = "R" Then
+        If Left(m_objMask.MaskType.ToString, 1) = "R" Then
 
         End If
 

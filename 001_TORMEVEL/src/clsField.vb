@@ -1,0 +1,133 @@
+Option Strict Off
+Option Explicit On
+
+' **************************************************************************
+'	clsField : the metadata of one field (column) of a table: its name,
+'	table, data type, size and caption.
+' **************************************************************************
+Public Class clsField
+	Inherits clsDBObjBase
+
+#Region "Local Variables"
+	Private m_intTableID As Integer
+	Private m_eDataType As SqlDbType
+	Private m_intLength As Integer
+	Private m_intScale As Integer
+	Private m_intSortOrder As Integer
+	Private m_intCaptionID As Integer
+	Private m_objCaption As clsCaption
+#End Region
+
+#Region "Constructors"
+	Public Sub New()
+		MyBase.New()
+	End Sub
+
+	Private Sub New(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase)
+		MyBase.New(objDR, objDatabase)
+		If objDR Is Nothing Then Return
+		m_intTableID = GetInt(objDR("TableID"))
+		m_eDataType = CType(GetInt(objDR("DataType")), SqlDbType)
+		m_intLength = GetInt(objDR("Length"))
+		m_intScale = GetInt(objDR("Scale"))
+		m_intSortOrder = GetInt(objDR("SortOrder"))
+		m_intCaptionID = GetInt(objDR("CaptionID"))
+	End Sub
+
+	''' <summary>The field with intFieldID in the application database.</summary>
+	Public Sub New(ByVal intFieldID As Integer)
+		Me.New(0, intFieldID, gobjDatabase)
+	End Sub
+
+	Public Sub New(ByVal intTableID As Integer, ByVal intFieldID As Integer, ByVal objDatabase As clsDatabaseBase)
+		Me.New(FieldRow(intFieldID, objDatabase), objDatabase)
+		m_intID = intFieldID
+		If m_intTableID = 0 OrElse m_intTableID = IntegerNull Then m_intTableID = intTableID
+	End Sub
+
+	Private Shared Function FieldRow(ByVal intFieldID As Integer, ByVal objDatabase As clsDatabaseBase) As DataRow
+		Dim dtRows As DataTable = objDatabase.GetItem(objDatabase.SystemTable.cFIELD, intFieldID)
+		If dtRows Is Nothing OrElse dtRows.Rows.Count = 0 Then Return Nothing
+		Return dtRows.Rows(0)
+	End Function
+#End Region
+
+#Region "Properties"
+	Public ReadOnly Property TableID() As Integer
+		Get
+			Return m_intTableID
+		End Get
+	End Property
+
+	Public ReadOnly Property DataType() As SqlDbType
+		Get
+			Return m_eDataType
+		End Get
+	End Property
+
+	Public ReadOnly Property Length() As Integer
+		Get
+			Return m_intLength
+		End Get
+	End Property
+
+	Public ReadOnly Property Scale() As Integer
+		Get
+			Return m_intScale
+		End Get
+	End Property
+
+	Public ReadOnly Property SortOrder() As Integer
+		Get
+			Return m_intSortOrder
+		End Get
+	End Property
+
+	Public ReadOnly Property Caption() As clsCaption
+		Get
+			If m_objCaption Is Nothing Then m_objCaption = clsCaption.GetCaption(m_intCaptionID, m_intTableID, m_objDatabase)
+			Return m_objCaption
+		End Get
+	End Property
+
+	''' <summary>The table's own record ID, the field every other one hangs on.</summary>
+	Public ReadOnly Property IsIdentityField() As Boolean
+		Get
+			Return String.Equals(m_strName, "ID", StringComparison.OrdinalIgnoreCase)
+		End Get
+	End Property
+
+	''' <summary>Numbers and dates are searched for between a low and a high value.</summary>
+	Public ReadOnly Property IsRangeControl() As Boolean
+		Get
+			Select Case m_eDataType
+				Case SqlDbType.Int, SqlDbType.BigInt, SqlDbType.SmallInt, SqlDbType.TinyInt, SqlDbType.Decimal, _
+				 SqlDbType.Float, SqlDbType.Real, SqlDbType.Money, SqlDbType.DateTime, SqlDbType.SmallDateTime
+					Return Not Me.IsIdentityField
+			End Select
+			Return False
+		End Get
+	End Property
+#End Region
+
+#Region "Functions"
+	''' <summary>The field's value in a record, for the field's control on a record page.</summary>
+	Public Function GetMaskValue(ByVal objTransaction As clsTransaction, ByVal objRecord As clsRecord, ByVal objProfile As clsProfile, ByVal objMaskPageInfo As clsMaskPageInfo, _
+	 ByVal Session As System.Web.SessionState.HttpSessionState, ByVal Application As System.Web.HttpApplicationState, ByVal blnCheckModified As Boolean) As clsMaskControlValue
+		Dim objValue As Object = objRecord(m_strName)
+		Return New clsMaskControlValue(If(objValue Is Nothing, "", CStr(objValue)))
+	End Function
+#End Region
+
+#Region "Shared Functions"
+	''' <summary>The fields of a table, keyed by name.</summary>
+	Public Shared Function GetFields(ByVal intTableID As Integer, ByVal objDatabase As clsDatabaseBase) As clsFieldDictionary
+		Dim colFields As New clsFieldDictionary
+		For Each objDR As DataRow In objDatabase.GetList(objDatabase.SystemTable.cFIELD, "TableID", intTableID).Rows
+			colFields.Add(New clsField(objDR, objDatabase))
+		Next
+		Return colFields
+	End Function
+#End Region
+
+End Class

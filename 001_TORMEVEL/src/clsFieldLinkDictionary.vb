@@ -1,0 +1,14 @@
+Option Explicit On
+
+''' <summary>
+''' Holds the field links of a table under String keys.
+''' </summary>
+Public Class clsFieldLinkDictionary
+    Inherits DictionaryBase
+
+    ''' <summary>The link comes first, then its key.</summary>
+    Sub Add(ByVal value As clsFieldLink, ByVal key As String)
+        Dictionary.Add(key, value)
+    End Sub
+
+End Class

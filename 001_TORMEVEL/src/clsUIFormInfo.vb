@@ -1,0 +1,14 @@
+Option Explicit On
+
+''' <summary>
+''' Display details of a form: which of the profile's fonts a control takes.
+''' </summary>
+Public Class clsUIFormInfo
+
+    Public Enum enumFontType
+        NORMAL = 1
+        HEADING = 2
+        BUTTON = 3
+    End Enum
+
+End Class
