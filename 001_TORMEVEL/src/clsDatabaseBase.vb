@@ -549,6 +549,49 @@ Public MustInherit Class clsDatabaseBase
 
 #End Region
 
+#Region "Tables and links"
+	''' <summary>The rows a clsSQL statement selects, its values passed as parameters.</summary>
+	Public Function GetDataRows(ByVal objSQL As clsSQL) As DataRowCollection
+		Using objConnection As IDbConnection = CreateConnection()
+			Dim objCommand As IDbCommand = objConnection.CreateCommand()
+			objCommand.CommandText = objSQL.ToString(Me)
+			For intLoop As Integer = 0 To objSQL.Values.Count - 1
+				objCommand.Parameters.Add(CreateCommandParameter("p" & intLoop.ToString, objSQL.Values(intLoop)))
+			Next
+			objConnection.Open()
+			Dim dtRows As New DataTable
+			dtRows.Load(objCommand.ExecuteReader())
+			Return dtRows.Rows
+		End Using
+	End Function
+
+	''' <summary>The name a table has in the database, or the name given when it is not known.</summary>
+	Public Function GetTableName(ByVal strTable As String) As String
+		Dim objTable As clsTable = Me.TableInfo.Tables(strTable)
+		If objTable Is Nothing Then Return strTable
+		Return objTable.Name
+	End Function
+
+	''' <summary>
+	''' The field links that join two tables: those from strTable1 to strTable2, and when
+	''' blnBothWays also those from strTable2 to strTable1.
+	''' </summary>
+	Public Function FindRelationship(ByVal strTable1 As String, ByVal strTable2 As String, ByVal blnBothWays As Boolean) As clsFieldLink()
+		Dim colLinks As New ArrayList
+		Dim objTable1 As clsTable = Me.TableInfo.Tables(strTable1)
+		Dim objTable2 As clsTable = Me.TableInfo.Tables(strTable2)
+		For Each objLink As clsFieldLink In clsFieldLink.GetForeignLinks(objTable2, Me).Values
+			If objLink.PrimeTableID = objTable1.ID Then colLinks.Add(objLink)
+		Next
+		If blnBothWays Then
+			For Each objLink As clsFieldLink In clsFieldLink.GetForeignLinks(objTable1, Me).Values
+				If objLink.PrimeTableID = objTable2.ID Then colLinks.Add(objLink)
+			Next
+		End If
+		Return CType(colLinks.ToArray(GetType(clsFieldLink)), clsFieldLink())
+	End Function
+#End Region
+
 #Region "Auto-number and auto-fill procedures"
 	''' <summary>Runs one of the auto-number or auto-fill procedures with its origin and values.</summary>
 	Private Function ExecStoredFunction(ByVal strName As String, ByVal eOrigin As clsOrigin.OriginTypes, ByVal ParamArray arrNameValues() As Object) As DataTable

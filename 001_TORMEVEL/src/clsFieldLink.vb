@@ -158,6 +158,33 @@ Public Class clsFieldLink
     End Get
   End Property
 
+  ''' <summary>The table the link starts from (the prime table).</summary>
+  Public ReadOnly Property LeftTable() As clsTable
+    Get
+      Return m_objDatabase.TableInfo.Tables(m_intPrimeTableID)
+    End Get
+  End Property
+
+  ''' <summary>The prime table's identity field, which the foreign field refers to.</summary>
+  Public ReadOnly Property LeftField() As clsField
+    Get
+      Return Me.LeftTable.Fields.GetIdentityField()
+    End Get
+  End Property
+
+  ''' <summary>The table the link leads to (the foreign table).</summary>
+  Public ReadOnly Property RightTable() As clsTable
+    Get
+      Return m_objDatabase.TableInfo.Tables(m_intForeignTableID)
+    End Get
+  End Property
+
+  Public ReadOnly Property RightField() As clsField
+    Get
+      Return New clsField(m_intForeignTableID, m_intForeignFieldID, m_objDatabase)
+    End Get
+  End Property
+
 #End Region 'Properties
 
 #Region "Methods"
@@ -210,7 +237,7 @@ Public Class clsFieldLink
     '-------------------------------------------------------------------------------------------------------
     Const cstrTRUE As String = "1"
     Dim colLinks As clsFieldLinkDictionary, objSQL As clsSQL, rowsData As DataRowCollection
-    Dim objLink As clsFieldLink, objFields As clsFields, objField As clsField
+    Dim objLink As clsFieldLink, objFields As clsFieldDictionary, objField As clsField
 
     objFields = clsField.GetFields(objTable.ID, objDatabase)
 

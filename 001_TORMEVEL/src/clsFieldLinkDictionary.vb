@@ -11,4 +11,10 @@ Public Class clsFieldLinkDictionary
         Dictionary.Add(key, value)
     End Sub
 
+    ReadOnly Property Values() As ICollection
+        Get
+            Return Dictionary.Values
+        End Get
+    End Property
+
 End Class

@@ -465,7 +465,7 @@ Public Class clsQuery
                     'add a new Field Object
                     m_colHashTable.Add(strTable, strTable)
                     If Not m_objDB Is Nothing Then
-                        Dim objTable As clsTable = m_objDB.Tables(strTable)
+                        Dim objTable As clsTable = m_objDB.TableInfo.Tables(strTable)
                         Dim aobjTableRelationship As clsFieldLink() = m_objDB.FindRelationship(objTable.Name, strTableRef, True)
                         Dim objFieldLink As clsFieldLink = aobjTableRelationship(0)
                         Dim objNode As XmlNode = CreateTableNode(objXMLDoc, objValueRoot, strField, strTable, objFieldLink, strTableRef)
@@ -476,14 +476,14 @@ Public Class clsQuery
 
             'Check Validity of Field
             If m_objDB IsNot Nothing Then
-                Dim objField As clsField = m_objDB.Tables(strTable).Fields(strField)
+                Dim objField As clsField = m_objDB.TableInfo.Tables(strTable).Fields(strField)
 
                 ' PAGEOFFSET passes even when the table has no such field. Any other unknown
                 ' field throws and ends BreakDownQuery.
                 Dim blnPageOffset As Boolean = (strField = "PAGEOFFSET")
                 If objField IsNot Nothing OrElse _
                     blnPageOffset = True Then
-                    CreateVariableNode(objDoc, objValueRoot, strField, m_objDB.Tables(strTable), objField)
+                    CreateVariableNode(objDoc, objValueRoot, strField, m_objDB.TableInfo.Tables(strTable), objField)
                 Else
                     Throw (New Exception("Field " & strField & " is not a valid Field"))
                 End If

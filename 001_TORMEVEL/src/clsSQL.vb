@@ -587,3 +587,93 @@ End Class
 #End Region
 
 #End Region
+
+#Region "clsSQL Class"
+''' <summary>
+''' Builds a SELECT from its tables, fields, filters and sort order. Fields are written
+''' "table, field"; a filter compares with another "table, field" or with a value, which goes
+''' into the statement as a parameter.
+''' </summary>
+Public Class clsSQL
+  Private ReadOnly m_colTables As New ArrayList
+  Private ReadOnly m_colFields As New ArrayList
+  Private ReadOnly m_colFilters As New ArrayList
+  Private ReadOnly m_colOrderBy As New ArrayList
+  Private ReadOnly m_colValues As New ArrayList
+
+  ''' <summary>The tables joined so far, comma separated.</summary>
+  Public ReadOnly Property Tables() As String
+    Get
+      Return String.Join(", ", CType(m_colTables.ToArray(GetType(String)), String()))
+    End Get
+  End Property
+
+  ''' <summary>The values the filters compare with, in parameter order (p0, p1, ...).</summary>
+  Public ReadOnly Property Values() As ArrayList
+    Get
+      Return m_colValues
+    End Get
+  End Property
+
+  ''' <summary>Adds tables (comma separated); strExisting names those already there, which are not added twice.</summary>
+  Public Sub AppendTables(ByVal strTables As String, Optional ByVal strExisting As String = "")
+    For Each strTable As String In strTables.Split(","c)
+      If strTable.Trim <> "" AndAlso Not m_colTables.Contains(strTable.Trim) Then m_colTables.Add(strTable.Trim)
+    Next
+  End Sub
+
+  Public Sub AppendFieldList(ByVal strTableField As String, Optional ByVal strAlias As String = "")
+    m_colFields.Add(New String() {strTableField, strAlias})
+  End Sub
+
+  Public Sub AppendFilter(ByVal strTableField As String, ByVal strOperator As String, ByVal objValue As Object)
+    m_colFilters.Add(New Object() {strTableField, strOperator, objValue})
+  End Sub
+
+  Public Sub AppendOrderBy(ByVal strTableField As String)
+    m_colOrderBy.Add(strTableField)
+  End Sub
+
+  Private Shared Function Column(ByVal strTableField As String, ByVal objDatabase As clsDatabaseBase) As String
+    Dim arrParts() As String = strTableField.Split(","c)
+    Dim strField As String = arrParts(arrParts.Length - 1).Trim
+    If strField <> "*" Then strField = objDatabase.SQLWord(strField)
+    If arrParts.Length = 1 Then Return strField
+    Return objDatabase.SQLWord(arrParts(0).Trim) & "." & strField
+  End Function
+
+  ''' <summary>The statement in the database's dialect.</summary>
+  Public Overloads Function ToString(ByVal objDatabase As clsDatabaseBase) As String
+    Dim colParts As New ArrayList
+    For Each arrField As String() In m_colFields
+      colParts.Add(Column(arrField(0), objDatabase) & If(arrField(1) = "", "", " AS " & objDatabase.SQLWord(arrField(1))))
+    Next
+    Dim colTables As New ArrayList
+    For Each strTable As String In m_colTables
+      colTables.Add(objDatabase.SQLWord(strTable))
+    Next
+    Dim strSQL As String = "SELECT " & String.Join(", ", CType(colParts.ToArray(GetType(String)), String())) & " FROM " & String.Join(", ", CType(colTables.ToArray(GetType(String)), String()))
+    m_colValues.Clear()
+    Dim colWhere As New ArrayList
+    For Each arrFilter As Object() In m_colFilters
+      Dim strRight As String
+      If TypeOf arrFilter(2) Is String AndAlso CStr(arrFilter(2)).Contains(",") Then
+        strRight = Column(CStr(arrFilter(2)), objDatabase)
+      Else
+        strRight = objDatabase.ParameterName("p" & m_colValues.Count.ToString)
+        m_colValues.Add(arrFilter(2))
+      End If
+      colWhere.Add(Column(CStr(arrFilter(0)), objDatabase) & " " & If(CStr(arrFilter(1)) = "!=", "<>", CStr(arrFilter(1))) & " " & strRight)
+    Next
+    If colWhere.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", CType(colWhere.ToArray(GetType(String)), String()))
+    If m_colOrderBy.Count > 0 Then
+      Dim colOrder As New ArrayList
+      For Each strTableField As String In m_colOrderBy
+        colOrder.Add(Column(strTableField, objDatabase))
+      Next
+      strSQL &= " ORDER BY " & String.Join(", ", CType(colOrder.ToArray(GetType(String)), String()))
+    End If
+    Return strSQL
+  End Function
+End Class
+#End Region
