@@ -16,6 +16,9 @@ Public Class clsField
 	Private m_intSortOrder As Integer
 	Private m_intCaptionID As Integer
 	Private m_objCaption As clsCaption
+	Private m_blnIsFixedBackupSort As Boolean
+	Private m_blnIsInDB As Boolean = True
+	Private m_strDefaultSortOrder As String = "1"
 #End Region
 
 #Region "Constructors"
@@ -32,7 +35,16 @@ Public Class clsField
 		m_intScale = GetInt(objDR("Scale"))
 		m_intSortOrder = GetInt(objDR("SortOrder"))
 		m_intCaptionID = GetInt(objDR("CaptionID"))
+		m_blnIsFixedBackupSort = CBool(OptionalValue(objDR, "IsFixedBackupSort", False))
+		m_blnIsInDB = CBool(OptionalValue(objDR, "IsInDB", True))
+		m_strDefaultSortOrder = CStr(OptionalValue(objDR, "DefaultSortOrder", "1"))
 	End Sub
+
+	''' <summary>A column only some field tables have, or objDefault.</summary>
+	Private Shared Function OptionalValue(ByVal objDR As DataRow, ByVal strColumn As String, ByVal objDefault As Object) As Object
+		If Not objDR.Table.Columns.Contains(strColumn) OrElse IsDBNull(objDR(strColumn)) Then Return objDefault
+		Return objDR(strColumn)
+	End Function
 
 	''' <summary>The field with intFieldID in the application database.</summary>
 	Public Sub New(ByVal intFieldID As Integer)
@@ -87,6 +99,27 @@ Public Class clsField
 		Get
 			If m_objCaption Is Nothing Then m_objCaption = clsCaption.GetCaption(m_intCaptionID, m_intTableID, m_objDatabase)
 			Return m_objCaption
+		End Get
+	End Property
+
+	''' <summary>Whether lists are always sorted on this field after the chosen sort fields.</summary>
+	Public ReadOnly Property IsFixedBackupSort() As Boolean
+		Get
+			Return m_blnIsFixedBackupSort
+		End Get
+	End Property
+
+	''' <summary>Whether the field is a column of the table, rather than worked out.</summary>
+	Public ReadOnly Property IsInDB() As Boolean
+		Get
+			Return m_blnIsInDB
+		End Get
+	End Property
+
+	''' <summary>"0" sorts the field descending, anything else ascending.</summary>
+	Public ReadOnly Property DefaultSortOrder() As String
+		Get
+			Return m_strDefaultSortOrder
 		End Get
 	End Property
 

@@ -100,6 +100,9 @@ Public Class clsPageBase
         End Get
     End Property
 
+    ''' <summary>The user control that shows the page's list.</summary>
+    Public Property SubControl() As clsUserControlBase
+
     Public ReadOnly Property Profile() As clsProfile
         Get
             ' The signed-in user's profile, kept in the session at login; Nothing before.

@@ -241,7 +241,7 @@ Public Class clsSortObj
 							'--- for qreply remove field qreplylist, and # 2
 
 							If objField.IsInDB Then
-								Dim o2 As clsSortObj = colList.Item(objField.FieldName)
+								Dim o2 As clsSortObj = colList.Item(objField.Name)
 
 								If o2 Is Nothing Then
 
@@ -252,7 +252,7 @@ Public Class clsSortObj
 
 									' With kintSortDefaultLimit 3, the first pass gives 0 - 3
 									' - 1 = -4, and the text box shows -3.
-									o2 = New clsSortObj(objField.FieldName, strDisplayName, objUC, intSortOrder - TORMEVEL.kintSortDefaultLimit - 1)
+									o2 = New clsSortObj(objField.Name, strDisplayName, objUC, intSortOrder - TORMEVEL.kintSortDefaultLimit - 1)
 									o2.TextBox = o2.CreateTextBox()
 
 									' Fixed backup fields take orders 0, 1, 2 in field order

@@ -22,6 +22,26 @@ Public Class clsSortObjCollection : Inherits CollectionBase
     'Public Sub Remove(ByVal value As clsSortObj)
     'Public Overloads Sub CopyTo(ByVal array() As clsSortObj, ByVal index As Integer)
 
+    Private ReadOnly m_objPage As clsPageBase
+
+    Public Sub New()
+    End Sub
+
+    ''' <summary>A list for the sort controls of a page.</summary>
+    Public Sub New(ByVal objPage As clsPageBase)
+        m_objPage = objPage
+    End Sub
+
+    ''' <summary>The sort object of a field, or Nothing when the list has none.</summary>
+    Default Public ReadOnly Property Item(ByVal strField As String) As clsSortObj
+        Get
+            For Each objSort As clsSortObj In List
+                If objSort.Field = strField Then Return objSort
+            Next
+            Return Nothing
+        End Get
+    End Property
+
     Default Public Property Item(ByVal index As Integer) As clsSortObj
         Get
             ' An index outside 0 to Count - 1 throws ArgumentOutOfRangeException.
@@ -61,6 +81,12 @@ Public Class clsSortObjCollection : Inherits CollectionBase
     ''' <summary>
     ''' Shifts later entries up by one. An index equal to Count appends, and anything beyond throws.
     ''' </summary>
+    ''' <summary>Adds a field's sort object; a field already listed keeps its first one.</summary>
+    Public Function Add(ByVal value As clsSortObj, ByVal strField As String) As Integer
+        If Me.Item(strField) IsNot Nothing Then Return List.IndexOf(Me.Item(strField))
+        Return List.Add(value)
+    End Function
+
     Public Sub Insert(ByVal index As Integer, ByVal value As clsSortObj)
         List.Insert(index, value)
     End Sub

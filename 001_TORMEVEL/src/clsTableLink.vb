@@ -31,16 +31,16 @@ Public Class clsTableLink
 	''' clsCaption, which Dispose releases.
 	''' </summary>
 	Private Sub New(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase)
-		Me.m_intID = CType(CType(objDR.Item("fitableLinkID"), Integer), OleDbSafeTypes.OleDbSafeInt32)
+		Me.m_intID = CType(objDR.Item("fitableLinkID"), Integer)
 		Me.m_strExternalID = CStr(objDR.Item("fmtableLinkExtID"))
-		Me.m_intPrimeTableID = CType(CType(objDR.Item("fiPrimeTableID"), Integer), OleDbSafeTypes.OleDbSafeInt32)
-		Me.m_intForeignTableID = CType(CType(objDR.Item("fiForeignTableID"), Integer), OleDbSafeTypes.OleDbSafeInt32)
-		Me.m_intForeignFieldID = CType(CType(objDR.Item("fitableLinkFieldID"), Integer), OleDbSafeTypes.OleDbSafeInt32)
+		Me.m_intPrimeTableID = CType(objDR.Item("fiPrimeTableID"), Integer)
+		Me.m_intForeignTableID = CType(objDR.Item("fiForeignTableID"), Integer)
+		Me.m_intForeignFieldID = CType(objDR.Item("fitableLinkFieldID"), Integer)
 		Me.m_strPrimeTable = CStr(objDR.Item("fmPrimeTable"))
 		Me.m_strForeignTable = CStr(objDR.Item("fmForeignTable"))
 		Me.m_blnIsVisible = CBool(CType(objDR.Item("fiVisibleInd"), Integer))
-		Me.m_intSortOrder = CType(CType(objDR.Item("fiSortOrder"), Integer), OleDbSafeTypes.OleDbSafeInt32)
-		Me.m_intCaptionID = CType(CType(objDR.Item("fiCaptionID"), Integer), OleDbSafeTypes.OleDbSafeInt32)
+		Me.m_intSortOrder = CType(objDR.Item("fiSortOrder"), Integer)
+		Me.m_intCaptionID = CType(objDR.Item("fiCaptionID"), Integer)
 		Me.m_objCaption = New clsCaption(Me.m_intCaptionID, objDatabase)
 		Me.m_objDatabase = objDatabase
 
@@ -132,9 +132,9 @@ Public Class clsTableLink
 		"ORDER BY b.fiSortOrder"
 
 
-		With objDatabase
+		With New clsDataConnection(objDatabase)
 			.SQLstatement = strSQL
-			.Parameters.Add(objDatabase.MakeParameter(New OleDbParameter, "tableID", objTable.ID))
+			.Parameters.Add(.MakeParameter(New OleDbParameter, "tableID", objTable.ID))
 
 			'--- Execute the query.
 			Dim dt As DataTable = .GetDataTable
@@ -152,7 +152,7 @@ Public Class clsTableLink
 						' The key is the absolute value of the sort order as text, so -3 and 3
 						' both give "3". How a repeated key is handled depends on
 						' clsTableLinkDictionary.
-						colTableLinks.Add(objTableLink, Math.Abs(objTableLink.SortOrder).ToString)
+						colTableLinks.Add(Math.Abs(objTableLink.SortOrder).ToString, objTableLink)
 					End If
 
 				Next

@@ -314,17 +314,17 @@ Public Class clsTableLinkInfo
 			If Not dt Is Nothing Then
 				For Each objDR As DataRow In dt.Rows
 
-					Dim intTableID As Integer = CType(CType(objDR.Item("tableID"), Integer), OleDbSafeTypes.OleDbSafeInt32)
-					Dim intFieldID As Integer = CType(CType(objDR.Item("fieldID"), Integer), OleDbSafeTypes.OleDbSafeInt32)
-					Dim intForeignTableID As Integer = CType(CType(objDR.Item("foreignTableID"), Integer), OleDbSafeTypes.OleDbSafeInt32)
-					Dim intForeignFieldID As Integer = CType(CType(objDR.Item("linkFieldID"), Integer), OleDbSafeTypes.OleDbSafeInt32)
+					Dim intTableID As Integer = CType(objDR.Item("tableID"), Integer)
+					Dim intFieldID As Integer = CType(objDR.Item("fieldID"), Integer)
+					Dim intForeignTableID As Integer = CType(objDR.Item("foreignTableID"), Integer)
+					Dim intForeignFieldID As Integer = CType(objDR.Item("linkFieldID"), Integer)
 					Dim strForeignTable As String = CType(objDR.Item("foreignTable"), String)
 					Dim strFieldName As String = CType(objDR.Item("fieldName"), String)
 					' intID is reused for each row's link ID, so the value passed in is not
 					' kept.
-					intID = CType(CType(objDR.Item("linkID"), Integer), OleDbSafeTypes.OleDbSafeInt32)
+					intID = CType(objDR.Item("linkID"), Integer)
 					Dim strExposedField As String = CType(objDR.Item("expField"), String)
-					Dim intSortOrder As Integer = CType(CType(objDR.Item("sortOrder"), Integer), OleDbSafeTypes.OleDbSafeInt32)
+					Dim intSortOrder As Integer = CType(objDR.Item("sortOrder"), Integer)
 
 					Dim objPrimeLinkField As clsField = New clsField(intTableID, intFieldID, objDB)
 					Dim objForeignTable As clsTable = New clsTable(intForeignTableID, objProfile, objDB, enumTableAccessType.Normal)

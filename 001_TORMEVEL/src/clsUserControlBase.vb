@@ -16,4 +16,9 @@ Public Class clsUserControlBase
         End Get
     End Property
 
+    ''' <summary>Hides what the control shows, until it is shown again.</summary>
+    Public Sub DisableView()
+        Me.Visible = False
+    End Sub
+
 End Class

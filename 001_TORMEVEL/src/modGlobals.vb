@@ -159,6 +159,12 @@ Public Module modGlobals
 	Public Const gcTEMPFOLDER As String = "temp/"
 #End Region
 
+#Region "Sorting"
+	' The most sort fields a list offers, and how many the default sort fills in.
+	Public Const kintSortLimit As Integer = 10
+	Public Const kintSortDefaultLimit As Integer = 3
+#End Region
+
 #Region "Helpers"
 	Public Function strNewGuid() As String
 		Return Guid.NewGuid().ToString

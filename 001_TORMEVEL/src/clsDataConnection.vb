@@ -1,0 +1,85 @@
+Option Strict Off
+Option Explicit On
+
+' **************************************************************************
+'	clsDataConnection : runs a statement written with positional "?"
+'	parameter markers on the application database, and hands back its rows
+'	as a table or one at a time.
+' **************************************************************************
+Public Class clsDataConnection
+
+	Private ReadOnly m_objDatabase As clsDatabaseBase
+	Private ReadOnly m_colParameters As New ArrayList
+	Private m_dtRows As DataTable
+	Private m_intNextRow As Integer
+
+	Public Sub New()
+		Me.New(gobjDatabase)
+	End Sub
+
+	Public Sub New(ByVal objDatabase As clsDatabaseBase)
+		m_objDatabase = objDatabase
+	End Sub
+
+	''' <summary>The statement; setting it starts a new read.</summary>
+	Public Property SQLstatement() As String
+		Get
+			Return m_strSQL
+		End Get
+		Set(ByVal Value As String)
+			m_strSQL = Value
+			m_dtRows = Nothing
+		End Set
+	End Property
+	Private m_strSQL As String
+
+	''' <summary>The parameters in the order of the statement's "?" markers.</summary>
+	Public ReadOnly Property Parameters() As ArrayList
+		Get
+			Return m_colParameters
+		End Get
+	End Property
+
+	Public Function MakeParameter(ByVal objParameter As IDataParameter, ByVal strName As String, ByVal objValue As Object) As IDataParameter
+		objParameter.ParameterName = strName
+		objParameter.Value = If(objValue, DBNull.Value)
+		Return objParameter
+	End Function
+
+	''' <summary>Runs the statement, each "?" outside quotes bound to the next parameter's value.</summary>
+	Public Function GetDataTable() As DataTable
+		Dim objText As New StringBuilder
+		Dim blnQuoted As Boolean = False
+		Dim intMarker As Integer = 0
+		For Each chrNext As Char In m_strSQL
+			If chrNext = "'"c Then blnQuoted = Not blnQuoted
+			If chrNext = "?"c AndAlso Not blnQuoted Then
+				objText.Append(m_objDatabase.ParameterName("p" & intMarker.ToString))
+				intMarker += 1
+			Else
+				objText.Append(chrNext)
+			End If
+		Next
+		Using objConnection As IDbConnection = m_objDatabase.CreateConnection()
+			Dim objCommand As IDbCommand = objConnection.CreateCommand()
+			objCommand.CommandText = objText.ToString
+			For intLoop As Integer = 0 To m_colParameters.Count - 1
+				objCommand.Parameters.Add(m_objDatabase.CreateCommandParameter("p" & intLoop.ToString, CType(m_colParameters(intLoop), IDataParameter).Value))
+			Next
+			objConnection.Open()
+			m_dtRows = New DataTable
+			m_dtRows.Load(objCommand.ExecuteReader())
+		End Using
+		m_intNextRow = 0
+		Return m_dtRows
+	End Function
+
+	''' <summary>The next row of the statement's result, running it first; Nothing after the last.</summary>
+	Public Function GetDataRow() As DataRow
+		If m_dtRows Is Nothing Then GetDataTable()
+		If m_intNextRow >= m_dtRows.Rows.Count Then Return Nothing
+		m_intNextRow += 1
+		Return m_dtRows.Rows(m_intNextRow - 1)
+	End Function
+
+End Class
