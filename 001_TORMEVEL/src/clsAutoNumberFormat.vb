@@ -426,28 +426,28 @@ Public Class clsAutoNumberFormat
           ' Today is shifted by a day count the database returns, so each number follows the
           ' database's date. Each date token asks again, and this uses goDatabase rather than
           ' Me.Database.
-          dtToday = DateAdd(DateInterval.Day, goDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
+          dtToday = DateAdd(DateInterval.Day, gobjDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
           strValue = strValue & PadNumber(dtToday.Day.ToString)
 
         Case clsAutoNumberFormat.clsFormatSpecifier.cDD
-          dtToday = DateAdd(DateInterval.Day, goDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
+          dtToday = DateAdd(DateInterval.Day, gobjDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
           strValue = strValue & PadNumber(dtToday.Day.ToString)
 
         Case clsAutoNumberFormat.clsFormatSpecifier.cM
-          dtToday = DateAdd(DateInterval.Day, goDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
+          dtToday = DateAdd(DateInterval.Day, gobjDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
           strValue = strValue & PadNumber(dtToday.Month.ToString)
 
         Case clsAutoNumberFormat.clsFormatSpecifier.cMM
-          dtToday = DateAdd(DateInterval.Day, goDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
+          dtToday = DateAdd(DateInterval.Day, gobjDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
           strValue = strValue & PadNumber(dtToday.Month.ToString)
 
         Case clsAutoNumberFormat.clsFormatSpecifier.cYY
-          dtToday = DateAdd(DateInterval.Day, goDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
+          dtToday = DateAdd(DateInterval.Day, gobjDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
           ' Keeps the last two characters of the four-digit year.
           strValue = strValue & Right(dtToday.Year.ToString, 2)
 
         Case clsAutoNumberFormat.clsFormatSpecifier.cYYYY
-          dtToday = DateAdd(DateInterval.Day, goDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
+          dtToday = DateAdd(DateInterval.Day, gobjDatabase.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
           strValue = strValue & dtToday.Year.ToString
 
         Case Else
@@ -577,6 +577,35 @@ Public Class clsAutoNumberFormat
       Case Else
         Return False
     End Select
+  End Function
+
+  ''' <summary>Whether the format numbers several sequences, one for each value of its multiple-sequence mask.</summary>
+  Public Function IsMultipleSequence() As Boolean
+    Return Not String.IsNullOrEmpty(m_strMultipleSequenceMask)
+  End Function
+
+  ''' <summary>
+  ''' For a format with dates: whether the mask's value carries today's date (the database's
+  ''' day) as the format's date keywords write it.
+  ''' </summary>
+  Public Function Compare(objMask As clsMaskObj) As Boolean
+    Dim dtToday As Date = DateAdd(DateInterval.Day, Me.Database.ExecSP_fnlngGetTodaysDateOffset(clsOrigin.OriginTypes.giORIGIN_DATABASE), Today)
+    Dim strDatePart As String = ""
+    Dim intLoop As Integer
+
+    TokeniseFormatString()
+    For intLoop = 1 To m_Tokens.Count
+      Select Case CStr(m_Tokens(intLoop))
+        Case clsFormatSpecifier.cD : strDatePart &= dtToday.Day.ToString
+        Case clsFormatSpecifier.cDD : strDatePart &= PadNumber(dtToday.Day.ToString)
+        Case clsFormatSpecifier.cM : strDatePart &= dtToday.Month.ToString
+        Case clsFormatSpecifier.cMM : strDatePart &= PadNumber(dtToday.Month.ToString)
+        Case clsFormatSpecifier.cYY : strDatePart &= Right(dtToday.Year.ToString, 2)
+        Case clsFormatSpecifier.cYYYY : strDatePart &= dtToday.Year.ToString
+      End Select
+    Next intLoop
+
+    Return objMask.Value IsNot Nothing AndAlso objMask.Value.Contains(strDatePart)
   End Function
 
   Public Function IsSequenceAutoNumber() As Boolean

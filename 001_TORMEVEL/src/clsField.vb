@@ -17,6 +17,8 @@ Public Class clsField
 	Private m_intCaptionID As Integer
 	Private m_objCaption As clsCaption
 	Private m_blnIsFixedBackupSort As Boolean
+	Private m_intForeignTableID As Integer
+	Private m_blnIsFixedField As Boolean
 	Private m_blnIsInDB As Boolean = True
 	Private m_strDefaultSortOrder As String = "1"
 #End Region
@@ -35,6 +37,8 @@ Public Class clsField
 		m_intScale = GetInt(objDR("Scale"))
 		m_intSortOrder = GetInt(objDR("SortOrder"))
 		m_intCaptionID = GetInt(objDR("CaptionID"))
+		m_intForeignTableID = CInt(OptionalValue(objDR, "ForeignTableID", 0))
+		m_blnIsFixedField = CBool(OptionalValue(objDR, "IsFixedField", False))
 		m_blnIsFixedBackupSort = CBool(OptionalValue(objDR, "IsFixedBackupSort", False))
 		m_blnIsInDB = CBool(OptionalValue(objDR, "IsInDB", True))
 		m_strDefaultSortOrder = CStr(OptionalValue(objDR, "DefaultSortOrder", "1"))
@@ -99,6 +103,38 @@ Public Class clsField
 		Get
 			If m_objCaption Is Nothing Then m_objCaption = clsCaption.GetCaption(m_intCaptionID, m_intTableID, m_objDatabase)
 			Return m_objCaption
+		End Get
+	End Property
+
+	''' <summary>The table a foreign-key field refers to; 0 for other fields.</summary>
+	Public ReadOnly Property ForeignTableID() As Integer
+		Get
+			Return m_intForeignTableID
+		End Get
+	End Property
+
+	''' <summary>Whether the field's value is fixed and not chosen by the user.</summary>
+	Public ReadOnly Property IsFixedField() As Boolean
+		Get
+			Return m_blnIsFixedField
+		End Get
+	End Property
+
+	''' <summary>The table the field belongs to.</summary>
+	Public ReadOnly Property SourceTable() As clsTable
+		Get
+			Return New clsTable(m_intTableID, m_objDatabase, enumTableAccessType.Normal)
+		End Get
+	End Property
+
+	''' <summary>The field links that lead through this field to the table it refers to.</summary>
+	Public ReadOnly Property FieldLinks() As ArrayList
+		Get
+			Dim colLinks As New ArrayList
+			For Each objLink As clsFieldLink In clsFieldLink.GetForeignLinks(Me.SourceTable, m_objDatabase).Values
+				If objLink.ForeignFieldID = m_intID Then colLinks.Add(objLink)
+			Next
+			Return colLinks
 		End Get
 	End Property
 

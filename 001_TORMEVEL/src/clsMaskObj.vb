@@ -159,6 +159,99 @@ Public Class clsMaskObj
         End Get
     End Property
 
+#Region "Auto-number value"
+    Private m_strCaption As String
+    Private ReadOnly m_colValueAutoNumberErrors As New Hashtable
+
+    ''' <summary>The value entered or generated for an auto-number field.</summary>
+    Public Property Value() As String
+
+    ''' <summary>The mask an auto-number value is checked and built against, one character per token.</summary>
+    Public Property SequenceMask() As String
+
+    ''' <summary>The caption errors name the field by; the field label until set.</summary>
+    Public Property Caption() As String
+        Get
+            Return If(m_strCaption, m_strFieldLabel)
+        End Get
+        Set(ByVal Value As String)
+            m_strCaption = Value
+        End Set
+    End Property
+
+    ''' <summary>The auto-number format as errors show it.</summary>
+    Public Property FormatCaption() As String
+
+    Public Property SequentialNumberLastValue() As Integer
+
+    Public Property ValidUsing() As clsMaskConstants.ValidUsingTypes = clsMaskConstants.ValidUsingTypes.OvertypeMatch
+
+    ''' <summary>The error the value's check left, by number; the first when no number is given.</summary>
+    Public Property ValueAutoNumberError(Optional ByVal intIndex As Integer = 1) As Object
+        Get
+            Return m_colValueAutoNumberErrors(intIndex)
+        End Get
+        Set(ByVal Value As Object)
+            m_colValueAutoNumberErrors(intIndex) = Value
+        End Set
+    End Property
+
+    ''' <summary>Where in the value the sequence number starts (0-based).</summary>
+    Public Property CursorPosition() As Integer
+
+    ''' <summary>Whether SequenceNumber is read at CursorPosition rather than as the value's last run of digits.</summary>
+    Public Property UseCursorPositionForSequenceNumber() As Boolean
+
+    ''' <summary>Where an auto-number's sequence is read from when nothing else says: the value's start.</summary>
+    Public Shared Function AutoNumberCursorPosition() As Integer
+        Return 0
+    End Function
+
+    ''' <summary>The run of digits of the value that is its sequence number; empty when there is none.</summary>
+    Public ReadOnly Property SequenceNumber() As String
+        Get
+            If String.IsNullOrEmpty(Me.Value) Then Return ""
+            If Me.UseCursorPositionForSequenceNumber Then
+                If Me.CursorPosition >= Me.Value.Length Then Return ""
+                Return System.Text.RegularExpressions.Regex.Match(Me.Value.Substring(Me.CursorPosition), "^\D*(\d*)").Groups(1).Value
+            End If
+            Return Me.SequencePart
+        End Get
+    End Property
+
+    ''' <summary>The last run of digits in the value: its sequence.</summary>
+    Public ReadOnly Property SequencePart() As String
+        Get
+            If String.IsNullOrEmpty(Me.Value) Then Return ""
+            Return System.Text.RegularExpressions.Regex.Match(Me.Value, "(\d+)\D*$").Groups(1).Value
+        End Get
+    End Property
+
+    ''' <summary>The digits of the value before its sequence: the date it carries.</summary>
+    Public ReadOnly Property DatePart() As String
+        Get
+            If String.IsNullOrEmpty(Me.Value) Then Return ""
+            Dim objSequence As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(Me.Value, "(\d+)\D*$")
+            Dim strBefore As String = If(objSequence.Success, Me.Value.Substring(0, objSequence.Index), Me.Value)
+            Return System.Text.RegularExpressions.Regex.Replace(strBefore, "\D", "")
+        End Get
+    End Property
+
+    ''' <summary>Whether the mask holds the letters of a date keyword such as [DD] or [YYYY].</summary>
+    Public Function PartMatchesMask(ByVal strToken As String, ByVal strMask As String) As Boolean
+        Return strMask IsNot Nothing AndAlso strMask.ToUpper.Contains(strToken.Trim("["c, "]"c).ToUpper)
+    End Function
+
+    ''' <summary>The run of chrMask in strMask that starts at intStart (0-based); empty when it starts elsewhere.</summary>
+    Public Function GetConsecutiveMaskCharacters(ByVal chrMask As Char, ByVal intStart As Integer, ByVal strMask As String) As String
+        Dim intEnd As Integer = intStart
+        Do While intEnd < strMask.Length AndAlso strMask.Chars(intEnd) = chrMask
+            intEnd += 1
+        Loop
+        Return strMask.Substring(intStart, intEnd - intStart)
+    End Function
+#End Region
+
     Public Property MaskType() As clsMaskPageInfo.enumMaskType
         Get
             Return m_eMaskType

@@ -38,6 +38,11 @@ Public Class clsTableLinkInfo
 	''' Statuses are stored in the TLStatus column as their names via ToString, so renaming a
 	''' member changes what is written and what is compared.
 	''' </summary>
+	''' <summary>The column of a link row that holds its enumLinkStatus.</summary>
+	Public Enum enumTLStatus
+		TLStatus
+	End Enum
+
 	Public Enum enumLinkStatus
 		NewLink
 		Unchanged
@@ -344,7 +349,7 @@ Public Class clsTableLinkInfo
 															intSortOrder, _
 															objCaption)
 
-					colTableLinkInfos.Add(objTableLinkInfo, strFieldName)
+					colTableLinkInfos.Add(strFieldName, objTableLinkInfo)
 				Next
 
 				dt.Dispose()
@@ -356,7 +361,7 @@ Public Class clsTableLinkInfo
 
 	''' <summary>
 	''' Builds one entry for each field link of field intID, for the table that field points to,
-	''' keyed by the prime link field's friendly name. Returns an empty dictionary when the
+	''' keyed by the prime link field's name. Returns an empty dictionary when the
 	''' field is not in objTable or its foreign table is not in colTables.
 	''' </summary>
 	Public Shared Function CreateForeignTableInfoCollection(ByVal objTable As clsTable, ByVal intID As Integer, ByVal colTables As clsTableDictionary, ByVal intTypeID As Integer) As clsTableLinkInfoDictionary
@@ -374,11 +379,11 @@ Public Class clsTableLinkInfo
 
 				For Each objFieldLink In objField.FieldLinks
 
-					If Not (objFieldLink.LinkID = "-1") Then
+					If Not (objFieldLink.ID = -1) Then
 
 						' The caption comes from the exposed field's entry in the foreign
 						' table.
-						Dim objCaption As clsCaption = objTable2.Fields.Item(CType(objFieldLink.ExposedField, clsField).ID).Caption
+						Dim objCaption As clsCaption = objTable2.Fields.Item(objFieldLink.RightField.ID).Caption
 						objForeignTableInfo = clsTableLinkInfo.CreateForeignTableInfo( _
 																objTable2, _
 																objCaption, _
@@ -386,7 +391,7 @@ Public Class clsTableLinkInfo
 																colTables, _
 																objFieldLink)
 
-						colForeignTableInfos.Add(objForeignTableInfo, objForeignTableInfo.PrimeLinkField.FriendlyName)
+						colForeignTableInfos.Add(objForeignTableInfo.PrimeLinkField.Name, objForeignTableInfo)
 					End If
 				Next
 			End If
@@ -407,17 +412,17 @@ Public Class clsTableLinkInfo
 												  ByVal objFieldLink As clsFieldLink) As clsTableLinkInfo
 
 		Dim objForeignTableInfo As clsTableLinkInfo
-		Dim objTable2 As clsTable = CType(colTables.Item(CType(objFieldLink.ExposedField, clsField).TableID), clsTable)
+		Dim objTable2 As clsTable = CType(colTables.Item(objFieldLink.RightField.TableID), clsTable)
 		objForeignTableInfo = New clsTableLinkInfo( _
-								objFieldLink.PrimeLinkField, _
-								objFieldLink.ForeignLinkField, _
+								objFieldLink.LeftField, _
+								objFieldLink.RightField, _
 								objTable2, _
 								objTable, _
 								Nothing, _
 								Nothing, _
-								objFieldLink.FieldName, _
+								objFieldLink.RightField.Name, _
 								objFieldLink.ID, _
-								CType(objFieldLink.ExposedField, clsField).SortOrder, _
+								objFieldLink.RightField.SortOrder, _
 								objCaption)
 
 		objForeignTableInfo.IsExpanded = False
@@ -542,7 +547,7 @@ Public Class clsTableLinkInfo
 
 				' CType to Integer and CStr both throw on DBNull, so each row needs values in
 				' these four columns.
-				Dim intForeignKey As Integer = CType(dr.Item(Me.ForeignLinkField.TableField.FieldName), Integer)
+				Dim intForeignKey As Integer = CType(dr.Item(Me.ForeignLinkField.Name), Integer)
 				Dim intForeignField As Integer = CType(dr.Item("fiForeignFieldID"), Integer)
 				Dim intPrimeField As Integer = CType(dr.Item("fiPrimeFieldID"), Integer)
 				Dim strExposedField As String = CStr(dr.Item("fmExposedField"))
@@ -614,7 +619,7 @@ Public Class clsTableLinkInfo
 				For Each dr In dt3.Rows
 
 					' Get the linked field ID.
-					Dim intForeignKey As Integer = CType(dr.Item(Me.ForeignLinkField.TableField.FieldName), Integer)
+					Dim intForeignKey As Integer = CType(dr.Item(Me.ForeignLinkField.Name), Integer)
 					Dim intForeignField As Integer = CType(dr.Item("fiForeignFieldID"), Integer)
 					Dim intPrimeField As Integer = CType(dr.Item("fiPrimeFieldID"), Integer)
 
@@ -643,13 +648,13 @@ Public Class clsTableLinkInfo
 						If Me.ForeignLinkField.SourceTable.Name <> "" Then
 							If Not blnFixed Then
 								' Use display field to match.
-								If dr2.Item(objLinkField.FieldName) = dr.Item(objLinkField.FieldName) AndAlso _
-									dr2.Item(objDisplayField.FieldName) = dr.Item(objDisplayField.FieldName) Then
+								If dr2.Item(objLinkField.Name) = dr.Item(objLinkField.Name) AndAlso _
+									dr2.Item(objDisplayField.Name) = dr.Item(objDisplayField.Name) Then
 									dr2.Item(enumTLStatus.TLStatus.ToString) = eStatus.ToString()
 									Exit For
 								End If
 							Else
-								If dr2.Item(objLinkField.FieldName) = dr.Item(objLinkField.FieldName) Then
+								If dr2.Item(objLinkField.Name) = dr.Item(objLinkField.Name) Then
 									dr2.Item(enumTLStatus.TLStatus.ToString) = eStatus.ToString()
 									Exit For
 								End If
@@ -657,12 +662,12 @@ Public Class clsTableLinkInfo
 						Else
 							If Not blnFixed Then
 								' Use display field to match.
-								If CType(dr2.Item(objDisplayField.FieldName), Integer) = intForeignKey Then
+								If CType(dr2.Item(objDisplayField.Name), Integer) = intForeignKey Then
 									dr2.Item(enumTLStatus.TLStatus.ToString) = eStatus.ToString()
 									Exit For
 								End If
 							Else
-								If CType(dr2.Item(objLinkField.FieldName), Integer) = intForeignKey Then
+								If CType(dr2.Item(objLinkField.Name), Integer) = intForeignKey Then
 									dr2.Item(enumTLStatus.TLStatus.ToString) = eStatus.ToString()
 									Exit For
 								End If

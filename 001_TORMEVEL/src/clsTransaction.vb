@@ -57,4 +57,16 @@ Public Class clsTransaction
 	End Sub
 #End Region
 
+#Region " Saving "
+	''' <summary>Saves an object inside this transaction; False when the save fails.</summary>
+	Public Function SaveObject(ByVal objDBObj As clsDBObjBase) As Boolean
+		Try
+			objDBObj.Save(Me)
+			Return True
+		Catch ex As Exception
+			Return False
+		End Try
+	End Function
+#End Region
+
 End Class
