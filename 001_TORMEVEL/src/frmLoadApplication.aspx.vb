@@ -105,10 +105,10 @@ Public Class frmLoadApplication
         CreateViewDictionary(Application)
 
         '// Store the userfunctions dictionary
-        CreateUserFunctionDictionary(gadoDatabase, Application)
+        CreateUserFunctionDictionary(gobjDatabase, Application)
 
         '// Store the help dictionary
-        CreateHelpDictionary(gadoDatabase, Application)
+        CreateHelpDictionary(gobjDatabase, Application)
 
         '// Set the Max Request Length - that is the maximum upload filesize allowed
         pintUploadLimit = GetMaxRequestLength()
@@ -129,16 +129,43 @@ Public Class frmLoadApplication
     End Sub
 
     ''' <summary>
-    ''' Returns gadoDatabase, the object ThreadProcedure passes to the user function and help
+    ''' Returns gobjDatabase, the object ThreadProcedure passes to the user function and help
     ''' dictionaries.
     ''' </summary>
     Public Shared Function GetDatabase() As clsDatabaseBase
 
 
-        Return gadoDatabase
+        Return gobjDatabase
 
 
     End Function
+
+    ''' <summary>Keeps an object in application state under a name.</summary>
+    Private Sub RegisterApplicationObject(ByVal strName As String, ByVal objValue As Object)
+        Application.Lock()
+        Application(strName) = objValue
+        Application.UnLock()
+    End Sub
+
+    ''' <summary>The views of the tables, filled as they are opened.</summary>
+    Private Shared Sub CreateViewDictionary(ByVal Application As System.Web.HttpApplicationState)
+        Application("Views") = New Hashtable
+    End Sub
+
+    ''' <summary>The database's stored procedures, which users call as functions.</summary>
+    Private Shared Sub CreateUserFunctionDictionary(ByVal objDatabase As clsDatabaseBase, ByVal Application As System.Web.HttpApplicationState)
+        Application("UserFunctions") = clsStoredProcedure.GetList(objDatabase)
+    End Sub
+
+    ''' <summary>The help screens, which clsHelpScreen.GetHelpFile reads.</summary>
+    Private Shared Sub CreateHelpDictionary(ByVal objDatabase As clsDatabaseBase, ByVal Application As System.Web.HttpApplicationState)
+        Application("HelpScreens") = clsHelpScreen.GetList(objDatabase)
+    End Sub
+
+    ''' <summary>Keeps the application database object where the pages and services look for it.</summary>
+    Public Shared Sub UpdateCaches(ByVal Application As System.Web.HttpApplicationState, ByVal objDatabase As clsDatabaseBase)
+        Application("Database") = objDatabase
+    End Sub
 
     ''' <summary>
     ''' Returns at once if either AppVariables or AppVariablesXML is already in Application.

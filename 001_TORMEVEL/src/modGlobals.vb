@@ -15,6 +15,11 @@ Public Module modGlobals
 	''' clsWebServiceBase.GetDatabaseObject) hands on this one.
 	''' </summary>
 	Public gobjDatabase As clsDatabaseBase
+	' True when the application runs for the TORMEVEL desktop client rather than the browser.
+	Public gblnK1AccessMode As Boolean
+
+	''' <summary>When the application started.</summary>
+	Public ReadOnly gdatNow As Date = Now
 #End Region
 
 #Region "Null markers"
