@@ -1,8 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Data.SqlClient
-Imports System.Reflection
 
 ' **************************************************************************
 '	ObjectDBCommands : loads the database objects that are named by their

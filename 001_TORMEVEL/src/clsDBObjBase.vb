@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Data.SqlClient
 
 ' **************************************************************************
 '	clsDBObjBase : Base class of the objects kept in database tables. Holds

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Data.SqlClient
 
 ' **************************************************************************
 '	clsDatabaseSQL : the database gateway on SQL Server (SqlClient, T-SQL,

@@ -1,7 +1,3 @@
-Imports System.Drawing
-Imports System.Windows.Forms
-Imports Bar = AnimatedProgressBar.AnimatedProgressBar
-
 ' **************************************************************************
 '	modExample : shows the three shapes of the busy indicator, each with its
 '	own motion, on one form.

@@ -3,7 +3,6 @@
 '	available). No Oracle server can be had, so no transaction on one can be
 '	begun; committing one says so.
 ' **************************************************************************
-Imports System.Data
 
 Public Class OracleTransaction
     Implements IDbTransaction

@@ -5,10 +5,6 @@
 '	requests, reset-connection and attention, all handed on to one MariaDB
 '	connection.
 ' **************************************************************************
-Imports System.IO
-Imports System.Net.Sockets
-Imports System.Text
-Imports MySqlConnector
 
 Public Class clsTdsSession
     Implements IDisposable

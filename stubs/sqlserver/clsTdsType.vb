@@ -3,9 +3,6 @@
 '	One TDS TYPE_INFO: read from an RPC parameter or chosen for a MariaDB
 '	column, and the reading and writing of values of that type.
 ' **************************************************************************
-Imports System.IO
-Imports System.Numerics
-Imports System.Text
 
 Public Class clsTdsType
 

@@ -3,9 +3,6 @@
 '	Builds a TDS token stream (result sets, return values, errors, done
 '	tokens, environment changes) and sends it as packets.
 ' **************************************************************************
-Imports System.IO
-Imports System.Numerics
-Imports System.Text
 
 Public Class clsTdsWriter
 

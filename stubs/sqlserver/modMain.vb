@@ -6,9 +6,6 @@
 '	Started by start.sh, which also starts MariaDB.
 '	Arguments: --port N  --socket <MariaDB socket>  --database <default>
 ' **************************************************************************
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Threading
 
 Module modMain
 

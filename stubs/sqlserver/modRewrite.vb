@@ -6,7 +6,6 @@
 '	  'text' + x, x + 'text'       ->  'text' || x   (string concatenation)
 '	Text inside string literals is left as it is.
 ' **************************************************************************
-Imports System.Text.RegularExpressions
 
 Public Module modRewrite
 

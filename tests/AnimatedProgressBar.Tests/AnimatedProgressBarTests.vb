@@ -1,8 +1,3 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-Imports Xunit
-Imports Bar = AnimatedProgressBar.AnimatedProgressBar
-
 ' **************************************************************************
 '	AnimatedProgressBarTests : the shape count, timer and motion rules of the
 '	busy indicator. The timer and the highlighted item are private, so they

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Web.Services
 
 Namespace WebService
 
