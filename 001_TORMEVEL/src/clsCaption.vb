@@ -18,15 +18,9 @@ Public Class clsCaption
 
 	''' <summary>The caption with intCaptionID; an unknown ID leaves only the ID and database set.</summary>
 	Public Sub New(ByVal intCaptionID As Integer, ByVal objDatabase As clsDatabaseBase)
-		Me.New(FirstRow(objDatabase, intCaptionID), objDatabase)
+		Me.New(RowByID(objDatabase.SystemTable.cCAPTION, intCaptionID, objDatabase), objDatabase)
 		m_intID = intCaptionID
 	End Sub
-
-	Private Shared Function FirstRow(ByVal objDatabase As clsDatabaseBase, ByVal intCaptionID As Integer) As DataRow
-		Dim dtRows As DataTable = objDatabase.GetItem(objDatabase.SystemTable.cCAPTION, intCaptionID)
-		If dtRows Is Nothing OrElse dtRows.Rows.Count = 0 Then Return Nothing
-		Return dtRows.Rows(0)
-	End Function
 
 	''' <summary>The caption with intCaptionID, or Nothing when the link or field names none (ID 0).</summary>
 	Public Shared Function GetCaption(ByVal intCaptionID As Integer, ByVal intTableID As Integer, ByVal objDatabase As clsDatabaseBase) As clsCaption

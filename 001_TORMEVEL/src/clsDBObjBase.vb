@@ -149,6 +149,13 @@ Public MustInherit Class clsDBObjBase
 		Return CStr(objValue)
 	End Function
 
+	''' <summary>The row of strTableName with intID, or Nothing.</summary>
+	Protected Shared Function RowByID(ByVal strTableName As String, ByVal intID As Integer, ByVal objDatabase As clsDatabaseBase) As DataRow
+		Dim dtRows As DataTable = objDatabase.GetItem(strTableName, intID)
+		If dtRows Is Nothing OrElse dtRows.Rows.Count = 0 Then Return Nothing
+		Return dtRows.Rows(0)
+	End Function
+
 	Private Shared Function FirstObject(ByVal dtRows As DataTable, ByVal objCreator As CreatorDelegate, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
 		If dtRows Is Nothing OrElse dtRows.Rows.Count = 0 Then Return Nothing
 		Return objCreator(dtRows.Rows(0), objDatabase)
@@ -207,9 +214,9 @@ Public MustInherit Class clsDBObjBase
 
 	''' <summary>Loads the row with intID of the table objBlank's type lives in, as that type.</summary>
 	Protected Shared Function GetObjectByID(ByVal objBlank As clsDBObjBase, ByVal intID As Integer, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
-		Dim dtRows As DataTable = objDatabase.GetItem(objBlank.TableName, intID)
-		If dtRows Is Nothing OrElse dtRows.Rows.Count = 0 Then Return Nothing
-		Return ObjectDBCommands.CreateFromRow(objBlank.GetType, dtRows.Rows(0), objDatabase)
+		Dim objDR As DataRow = RowByID(objBlank.TableName, intID, objDatabase)
+		If objDR Is Nothing Then Return Nothing
+		Return ObjectDBCommands.CreateFromRow(objBlank.GetType, objDR, objDatabase)
 	End Function
 
 	''' <summary>A reader over every row of the table objType lives in; the caller closes it.</summary>

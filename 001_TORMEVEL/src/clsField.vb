@@ -56,16 +56,10 @@ Public Class clsField
 	End Sub
 
 	Public Sub New(ByVal intTableID As Integer, ByVal intFieldID As Integer, ByVal objDatabase As clsDatabaseBase)
-		Me.New(FieldRow(intFieldID, objDatabase), objDatabase)
+		Me.New(RowByID(objDatabase.SystemTable.cFIELD, intFieldID, objDatabase), objDatabase)
 		m_intID = intFieldID
 		If m_intTableID = 0 OrElse m_intTableID = IntegerNull Then m_intTableID = intTableID
 	End Sub
-
-	Private Shared Function FieldRow(ByVal intFieldID As Integer, ByVal objDatabase As clsDatabaseBase) As DataRow
-		Dim dtRows As DataTable = objDatabase.GetItem(objDatabase.SystemTable.cFIELD, intFieldID)
-		If dtRows Is Nothing OrElse dtRows.Rows.Count = 0 Then Return Nothing
-		Return dtRows.Rows(0)
-	End Function
 #End Region
 
 #Region "Properties"

@@ -33,7 +33,7 @@ Public Class clsTable
 	End Sub
 
 	Public Sub New(ByVal intTableID As Integer, ByVal objDatabase As clsDatabaseBase, ByVal eAccessType As enumTableAccessType)
-		Me.New(TableRow(intTableID, objDatabase), objDatabase)
+		Me.New(RowByID(objDatabase.SystemTable.cTABLE, intTableID, objDatabase), objDatabase)
 		m_intID = intTableID
 		m_eAccessType = eAccessType
 	End Sub
@@ -41,12 +41,6 @@ Public Class clsTable
 	Public Sub New(ByVal intTableID As Integer, ByVal objProfile As clsProfile, ByVal objDatabase As clsDatabaseBase, ByVal eAccessType As enumTableAccessType)
 		Me.New(intTableID, objDatabase, eAccessType)
 	End Sub
-
-	Private Shared Function TableRow(ByVal intTableID As Integer, ByVal objDatabase As clsDatabaseBase) As DataRow
-		Dim dtRows As DataTable = objDatabase.GetItem(objDatabase.SystemTable.cTABLE, intTableID)
-		If dtRows Is Nothing OrElse dtRows.Rows.Count = 0 Then Return Nothing
-		Return dtRows.Rows(0)
-	End Function
 
 	''' <summary>Builds a table from its row, for the table dictionary.</summary>
 	Friend Shared Function c_objCreator(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
