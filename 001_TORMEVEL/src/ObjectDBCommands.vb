@@ -34,9 +34,9 @@ Public Class ObjectDBCommands
 
 	''' <summary>The object of objType with intID, or Nothing.</summary>
 	Public Shared Function GetItem(ByVal intID As Integer, ByVal objType As Type) As clsDBObjBase
-		Dim dtRows As DataTable = DB.GetItem(TableName(objType), intID)
-		If dtRows Is Nothing OrElse dtRows.Rows.Count = 0 Then Return Nothing
-		Return CreateFromRow(objType, dtRows.Rows(0), DB)
+		Dim objDR As DataRow = FirstRow(DB.GetItem(TableName(objType), intID))
+		If objDR Is Nothing Then Return Nothing
+		Return CreateFromRow(objType, objDR, DB)
 	End Function
 
 	''' <summary>The first row a SQL text returns, or Nothing.</summary>
@@ -72,7 +72,8 @@ Public Class ObjectDBCommands
 		Return dtRows
 	End Function
 
-	Private Shared Function FirstRow(ByVal dtRows As DataTable) As DataRow
+	''' <summary>The first row of a result, or Nothing when there is none.</summary>
+	Friend Shared Function FirstRow(ByVal dtRows As DataTable) As DataRow
 		If dtRows Is Nothing OrElse dtRows.Rows.Count = 0 Then Return Nothing
 		Return dtRows.Rows(0)
 	End Function

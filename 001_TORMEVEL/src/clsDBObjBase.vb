@@ -151,14 +151,13 @@ Public MustInherit Class clsDBObjBase
 
 	''' <summary>The row of strTableName with intID, or Nothing.</summary>
 	Protected Shared Function RowByID(ByVal strTableName As String, ByVal intID As Integer, ByVal objDatabase As clsDatabaseBase) As DataRow
-		Dim dtRows As DataTable = objDatabase.GetItem(strTableName, intID)
-		If dtRows Is Nothing OrElse dtRows.Rows.Count = 0 Then Return Nothing
-		Return dtRows.Rows(0)
+		Return ObjectDBCommands.FirstRow(objDatabase.GetItem(strTableName, intID))
 	End Function
 
 	Private Shared Function FirstObject(ByVal dtRows As DataTable, ByVal objCreator As CreatorDelegate, ByVal objDatabase As clsDatabaseBase) As clsDBObjBase
-		If dtRows Is Nothing OrElse dtRows.Rows.Count = 0 Then Return Nothing
-		Return objCreator(dtRows.Rows(0), objDatabase)
+		Dim objDR As DataRow = ObjectDBCommands.FirstRow(dtRows)
+		If objDR Is Nothing Then Return Nothing
+		Return objCreator(objDR, objDatabase)
 	End Function
 
 	''' <summary>One row of strTableName by ID, built by objCreator; Nothing when there is none.</summary>

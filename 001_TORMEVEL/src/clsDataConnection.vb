@@ -60,16 +60,11 @@ Public Class clsDataConnection
 				objText.Append(chrNext)
 			End If
 		Next
-		Using objConnection As IDbConnection = m_objDatabase.CreateConnection()
-			Dim objCommand As IDbCommand = objConnection.CreateCommand()
-			objCommand.CommandText = objText.ToString
-			For intLoop As Integer = 0 To m_colParameters.Count - 1
-				objCommand.Parameters.Add(m_objDatabase.CreateCommandParameter("p" & intLoop.ToString, CType(m_colParameters(intLoop), IDataParameter).Value))
-			Next
-			objConnection.Open()
-			m_dtRows = New DataTable
-			m_dtRows.Load(objCommand.ExecuteReader())
-		End Using
+		Dim colValues As New ArrayList
+		For Each objParameter As IDataParameter In m_colParameters
+			colValues.Add(objParameter.Value)
+		Next
+		m_dtRows = m_objDatabase.GetDataTableByValues(objText.ToString, colValues)
 		m_intNextRow = 0
 		Return m_dtRows
 	End Function

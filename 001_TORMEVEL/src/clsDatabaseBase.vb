@@ -552,16 +552,22 @@ Public MustInherit Class clsDatabaseBase
 #Region "Tables and links"
 	''' <summary>The rows a clsSQL statement selects, its values passed as parameters.</summary>
 	Public Function GetDataRows(ByVal objSQL As clsSQL) As DataRowCollection
+		Dim strSQL As String = objSQL.ToString(Me)
+		Return GetDataTableByValues(strSQL, objSQL.Values).Rows
+	End Function
+
+	''' <summary>Runs a statement whose parameters are named p0, p1, ... with the values in that order.</summary>
+	Public Function GetDataTableByValues(ByVal strSQL As String, ByVal colValues As IList) As DataTable
 		Using objConnection As IDbConnection = CreateConnection()
 			Dim objCommand As IDbCommand = objConnection.CreateCommand()
-			objCommand.CommandText = objSQL.ToString(Me)
-			For intLoop As Integer = 0 To objSQL.Values.Count - 1
-				objCommand.Parameters.Add(CreateCommandParameter("p" & intLoop.ToString, objSQL.Values(intLoop)))
+			objCommand.CommandText = strSQL
+			For intLoop As Integer = 0 To colValues.Count - 1
+				objCommand.Parameters.Add(CreateCommandParameter("p" & intLoop.ToString, colValues(intLoop)))
 			Next
 			objConnection.Open()
 			Dim dtRows As New DataTable
 			dtRows.Load(objCommand.ExecuteReader())
-			Return dtRows.Rows
+			Return dtRows
 		End Using
 	End Function
 
@@ -614,8 +620,9 @@ Public MustInherit Class clsDatabaseBase
 	End Function
 
 	Private Function RowToObject(ByVal dtRows As DataTable, ByVal objType As Type) As clsDBObjBase
-		If dtRows.Rows.Count = 0 Then Return Nothing
-		Return ObjectDBCommands.CreateFromRow(objType, dtRows.Rows(0), Me)
+		Dim objDR As DataRow = ObjectDBCommands.FirstRow(dtRows)
+		If objDR Is Nothing Then Return Nothing
+		Return ObjectDBCommands.CreateFromRow(objType, objDR, Me)
 	End Function
 
 	Public Function ExecSPCol_fnclsAutoFills_Get(ByVal eOrigin As clsOrigin.OriginTypes) As clsAutoFillDictionary

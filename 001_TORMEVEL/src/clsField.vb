@@ -16,6 +16,7 @@ Public Class clsField
 	Private m_intSortOrder As Integer
 	Private m_intCaptionID As Integer
 	Private m_objCaption As clsCaption
+	Private m_objSourceTable As clsTable
 	Private m_blnIsFixedBackupSort As Boolean
 	Private m_intForeignTableID As Integer
 	Private m_blnIsFixedField As Boolean
@@ -114,10 +115,11 @@ Public Class clsField
 		End Get
 	End Property
 
-	''' <summary>The table the field belongs to.</summary>
+	''' <summary>The table the field belongs to, loaded on first use.</summary>
 	Public ReadOnly Property SourceTable() As clsTable
 		Get
-			Return New clsTable(m_intTableID, m_objDatabase, enumTableAccessType.Normal)
+			If m_objSourceTable Is Nothing Then m_objSourceTable = New clsTable(m_intTableID, m_objDatabase, enumTableAccessType.Normal)
+			Return m_objSourceTable
 		End Get
 	End Property
 

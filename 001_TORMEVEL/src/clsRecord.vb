@@ -25,8 +25,7 @@ Public Class clsRecord
 	End Function
 
 	Public Shared Function LoadRecord(ByVal objTable As clsTable, ByVal intID As Integer, ByVal objTransaction As clsTransaction) As clsRecord
-		Dim dtRows As DataTable = objTable.Database.GetItem(objTable.Name, intID, objTransaction)
-		Return New clsRecord(If(dtRows.Rows.Count = 0, Nothing, dtRows.Rows(0)))
+		Return New clsRecord(ObjectDBCommands.FirstRow(objTable.Database.GetItem(objTable.Name, intID, objTransaction)))
 	End Function
 
 End Class
