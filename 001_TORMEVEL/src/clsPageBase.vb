@@ -261,4 +261,78 @@ Public Class clsPageBase
 
     End Sub
 
+#Region " Top bar "
+
+    Private Const m_cSESSION_PREVOBJECTUNID As String = "PrevObjectUnid"
+    Private Const m_cSESSION_NOTEBOOKS As String = "ListOfNotebooks"
+    Private Const m_cSESSION_TRANSCOMMANDS As String = "TransCommands"
+
+    ''' <summary>The version of the running build, shown in the top bar.</summary>
+    Public ReadOnly Property ImplementationVersion() As String
+        Get
+            Return GetType(clsPageBase).Assembly.GetName().Version.ToString
+        End Get
+    End Property
+
+    ''' <summary>The address the browser came from; "" when there is none.</summary>
+    Public ReadOnly Property PrevPage() As String
+        Get
+            If Request.UrlReferrer Is Nothing Then Return ""
+            Return Request.UrlReferrer.PathAndQuery
+        End Get
+    End Property
+
+    ''' <summary>The unique identifier of the object shown before this one.</summary>
+    Public Property PrevObjectUnid() As String
+        Get
+            Return CStr(Session(m_cSESSION_PREVOBJECTUNID))
+        End Get
+        Set(ByVal Value As String)
+            Session(m_cSESSION_PREVOBJECTUNID) = Value
+        End Set
+    End Property
+
+    Public Property ListOfNotebooks() As ArrayList
+        Get
+            Return CType(Session(m_cSESSION_NOTEBOOKS), ArrayList)
+        End Get
+        Set(ByVal Value As ArrayList)
+            Session(m_cSESSION_NOTEBOOKS) = Value
+        End Set
+    End Property
+
+    ''' <summary>Drops the transaction commands the session holds.</summary>
+    Public Sub truncTransCommand()
+        Session.Remove(m_cSESSION_TRANSCOMMANDS)
+    End Sub
+
+    Public ReadOnly Property Logger() As clsLogger
+        Get
+            Return New clsLogger
+        End Get
+    End Property
+
+    Public Sub PreviousPage()
+        If PrevPage <> "" Then Response.Redirect(PrevPage)
+    End Sub
+
+    ''' <summary>Goes back to the previous page with the parameters in its query string.</summary>
+    Public Sub ObjectPreviousPage(ByVal arrParams As ArrayList)
+        Dim strURL As String = If(PrevPage = "", Request.Path, PrevPage.Split("?"c)(0))
+        Dim strSeparator As String = "?"
+
+        For Each objParam As UI.clsPageParams In arrParams
+            strURL &= strSeparator & HttpUtility.UrlEncode(objParam.Name) & "=" & HttpUtility.UrlEncode(objParam.Value)
+            strSeparator = "&"
+        Next
+        Response.Redirect(strURL)
+    End Sub
+
+    ''' <summary>Goes to the start page, where the user chooses again.</summary>
+    Public Sub ShowSpotChoices()
+        Response.Redirect(clsSystemUIForms.cMAIN)
+    End Sub
+
+#End Region
+
 End Class

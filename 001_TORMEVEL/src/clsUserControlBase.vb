@@ -8,6 +8,17 @@ Public Class clsUserControlBase
 
     Protected m_objPageBase As clsPageBase
 
+    Private Sub UserControlBase_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        m_objPageBase = TryCast(Me.Page, clsPageBase)
+    End Sub
+
+    ''' <summary>The page navigates: back, to the previous object, to the start page.</summary>
+    Protected ReadOnly Property mobjGUI() As clsPageBase
+        Get
+            Return Me.PageBase
+        End Get
+    End Property
+
     ''' <summary>The page the control sits on.</summary>
     Public ReadOnly Property PageBase() As clsPageBase
         Get

@@ -117,6 +117,25 @@ Public Class ucTopBar
 
     End Sub
 
+    Private Const m_cSESSION_TOPBAR As String = "TopBar"
+
+    ''' <summary>
+    ''' Shows each back button only where there is somewhere to go back to, and keeps that in the
+    ''' session for post backs.
+    ''' </summary>
+    Private Sub ShowTopBar()
+        Me.PageBase.Session(m_cSESSION_TOPBAR) = New Boolean() {Me.PageBase.PrevPage <> "", Me.PageBase.PrevObjectUnid <> ""}
+        RestoreTopBarFromSession()
+    End Sub
+
+    Private Sub RestoreTopBarFromSession()
+        Dim arrShow As Boolean() = CType(Me.PageBase.Session(m_cSESSION_TOPBAR), Boolean())
+
+        If arrShow Is Nothing Then Return
+        btnPrevPage.Visible = arrShow(0)
+        btnPrevObj.Visible = arrShow(1)
+    End Sub
+
     Private Sub btnHistoryIcon_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
 
     End Sub
