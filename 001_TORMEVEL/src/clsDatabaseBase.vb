@@ -142,14 +142,18 @@ Public MustInherit Class clsDatabaseBase
 #Region "Public Properties"
 	Public Overridable Property ConnectionString() As String
 		Get
+			Return m_strConnectionString
 		End Get
 		Set(ByVal Value As String)
+			m_strConnectionString = Value
 		End Set
 	End Property
 	Public Property TableInfo() As clsTableInfo
 		Get
+			Return m_objTableInfo
 		End Get
 		Set(ByVal Value As clsTableInfo)
+			m_objTableInfo = Value
 		End Set
 	End Property
 	''' <summary>
@@ -158,11 +162,13 @@ Public MustInherit Class clsDatabaseBase
 	''' </summary>
 	Public ReadOnly Property DatabaseType() As enumDatabaseType
 		Get
+			Return m_eDatabaseType
 		End Get
 	End Property
 	
 	Public ReadOnly Property ConnectionFileExists() As Boolean
 		Get
+			Return m_blnConnectionFile
 		End Get
 	End Property
 
@@ -171,8 +177,10 @@ Public MustInherit Class clsDatabaseBase
 	''' </summary>
 	Public Property Connection() As IDbConnection
 		Get
+			Return m_objConnection
 		End Get
 		Set(ByVal Value As IDbConnection)
+			m_objConnection = Value
 		End Set
 	End Property
 
@@ -182,47 +190,58 @@ Public MustInherit Class clsDatabaseBase
 	''' </summary>
 	Public Property Transaction() As IDbTransaction
 		Get
+			Return m_objTransaction
 		End Get
 		Set(ByVal Value As IDbTransaction)
+			m_objTransaction = Value
 		End Set
 	End Property
 	
 	Public ReadOnly Property SystemTable() As clsSystemTableBase
 		Get
+			Return m_objSystemTable
 		End Get
 	End Property
 
 	Public ReadOnly Property SystemField() As clsSystemFieldBase
 		Get
+			Return m_objSystemField
 		End Get
 	End Property
 	
 	Public ReadOnly Property SystemStoredProcedure() As clsSystemStoredProcedureBase
 		Get
+			Return m_objSystemStoredProcedure
 		End Get
 	End Property
 	
 	' Training Version: True if in training mode, False otherwise
 	Public Property TrainingVersion() As Boolean
 		Get
+			Return m_blnTrainingVersion
 		End Get
 		Set(ByVal Value As Boolean)
+			m_blnTrainingVersion = Value
 		End Set
 	End Property
 
 	' Total records that can be enter in training mode
 	Public Property TrainingMaxRecord() As Integer
 		Get
+			Return m_intTrainingMaxRecords
 		End Get
 		Set(ByVal Value As Integer)
+			m_intTrainingMaxRecords = Value
 		End Set
 	End Property
 
 	' Get or set the SQL command timeout in seconds
 	Public Property CommandTimeout() As Integer
 		Get
+			Return m_cCOMMAND_TIMEOUT
 		End Get
 		Set(ByVal Value As Integer)
+			m_cCOMMAND_TIMEOUT = Value
 		End Set
 	End Property
 #End Region
@@ -234,34 +253,76 @@ Public MustInherit Class clsDatabaseBase
 	''' type and so depend only on members declared here.
 	''' </summary>
 	Public Shared Function GetInstance(ByVal objDatabaseType As enumDatabaseType, ByVal strConn As String) As clsDatabaseBase
-
+		Select Case objDatabaseType
+			Case enumDatabaseType.SQLServer
+				Return New clsDatabaseSQL(strConn)
+			Case Else
+				Throw New NotSupportedException("There is no database class for " & objDatabaseType.ToString & ".")
+		End Select
 	End Function
 
 	''' <summary>
 	''' This overload takes neither a database type nor a connection string.
 	''' </summary>
 	Public Shared Function GetInstance() As clsDatabaseBase
+		' The type and connection string come from the application's settings; where the
+		' encrypted connection file exists, its connection string is used instead.
+		Dim strFile As String = gSysDir & clsSystemFiles.cstrCONNECTION_FILE
+		Dim strType As String = ConfigurationManager.AppSettings(clsSystemSettings.cCONNECTIONTYPE)
+		Dim eType As enumDatabaseType = enumDatabaseType.SQLServer
+		Dim objDatabase As clsDatabaseBase
 
+		If strType <> "" Then eType = CType([Enum].Parse(GetType(enumDatabaseType), strType, True), enumDatabaseType)
+		If System.IO.File.Exists(strFile) Then
+			objDatabase = GetInstance(eType, CStr(GetConnectionString(System.IO.File.ReadAllText(strFile).Trim)))
+			objDatabase.m_blnConnectionFile = True
+		Else
+			objDatabase = GetInstance(eType, ConfigurationManager.AppSettings(clsSystemSettings.cCONNECTIONSTRING))
+		End If
+		Return objDatabase
 	End Function
 	' **************************************************************************
 	'	BeginTransaction
 	' **************************************************************************
 	Public Function BeginTransaction() As clsTransaction
-
+		' The object keeps this transaction as its current one, for EndTransaction(blnCommit).
+		Dim objTransaction As clsTransaction = BeginTransaction(IsolationLevel.ReadCommitted)
+		m_objConnection = objTransaction.Connection
+		m_objTransaction = objTransaction.Transaction
+		Return objTransaction
 	End Function
 
 	' **************************************************************************
 	'	CreateTransaction: Begin a database transaction
 	' **************************************************************************
 	Public Function CreateTransaction(ByVal objConnection As IDbConnection, ByVal eIsolationLevel As System.Data.IsolationLevel) As IDbTransaction
-
+		If objConnection.State <> ConnectionState.Open Then objConnection.Open()
+		Return objConnection.BeginTransaction(eIsolationLevel)
 	End Function
 
 	''' <summary>
 	''' Overridable, so a subclass may replace how a transaction is ended.
 	''' </summary>
 	Public Overridable Sub EndTransaction(ByVal objTransaction As clsTransaction, ByVal blnCommit As Boolean)
-	
+		If blnCommit Then
+			objTransaction.Transaction.Commit()
+		Else
+			objTransaction.Transaction.Rollback()
+		End If
+		If objTransaction.Transaction Is m_objTransaction Then
+			m_objTransaction = Nothing
+			m_objConnection = Nothing
+		End If
+		objTransaction.Transaction.Dispose()
+		objTransaction.Connection.Close()
+	End Sub
+
+	''' <summary>Ends the current transaction, the one BeginTransaction() started.</summary>
+	Public Sub EndTransaction(ByVal blnCommit As Boolean)
+		Dim objTransaction As New clsTransaction
+		objTransaction.Connection = m_objConnection
+		objTransaction.Transaction = m_objTransaction
+		EndTransaction(objTransaction, blnCommit)
 	End Sub
 
 	' **************************************************************************
@@ -269,7 +330,7 @@ Public MustInherit Class clsDatabaseBase
 	' Purpose: Get information about a udf
 	' **************************************************************************
 	Public Function GetItem(ByVal strTable As String, ByVal intID As Integer) As DataTable
-
+		Return GetItem(strTable, intID, Nothing)
 	End Function
 
 	''' <summary>
@@ -277,7 +338,10 @@ Public MustInherit Class clsDatabaseBase
 	''' returned by BeginTransaction.
 	''' </summary>
 	Public Function GetItem(ByVal strTable As String, ByVal intID As Integer, ByVal objTransaction As clsTransaction) As DataTable
-
+		Dim colParams As New clsDBIParameterCollection
+		colParams.Add(CreateCommandParameter("TableName", strTable))
+		colParams.Add(CreateCommandParameter("ID", intID))
+		Return GetDataTable(SystemStoredProcedure.cGETITEM, colParams, objTransaction)
 	End Function
 
 	' ***********************************************************************************
@@ -285,26 +349,32 @@ Public MustInherit Class clsDatabaseBase
 	' Purpose: Returns a list of udfs
 	' ***********************************************************************************
 	Public Function GetList(ByVal strTable As String, ByVal strFieldName As String, ByVal objField As clsDBObjBase) As DataTable
-
+		Return GetList(strTable, strFieldName, objField, Nothing)
 	End Function
 
 	Public Function GetList(ByVal strTable As String, ByVal strFieldName As String, ByVal objField As clsDBObjBase, ByVal objTransaction As clsTransaction) As DataTable
-
+		Return GetList(strTable, strFieldName, If(objField Is Nothing, 0, objField.ID), objTransaction)
 	End Function
 
 	Public Function GetList(ByVal strTable As String, ByVal strFieldName As String, ByVal intByID As Integer) As DataTable
-
+		Return GetList(strTable, strFieldName, intByID, Nothing)
 	End Function
 
 	Public Function GetList(ByVal strTable As String, ByVal strFieldName As String, ByVal intByID As Integer, ByVal objTransaction As clsTransaction) As DataTable
-
+		' With no field name every row of the table is listed.
+		Dim colParams As New clsDBIParameterCollection
+		colParams.Add(CreateCommandParameter("TableName", strTable))
+		colParams.Add(CreateCommandParameter("FieldName", strFieldName))
+		colParams.Add(CreateCommandParameter("ID", intByID))
+		Return GetDataTable(SystemStoredProcedure.cGETLIST, colParams, objTransaction)
 	End Function
 
 	' ********************************************************************************
 	' DataRowValue: Returns the value of field ' strKey' in DataRow ' objDR'
 	' ********************************************************************************
 	Public Shared Function DataRowValue(ByVal objDR As DataRow, ByVal strKey As String, ByVal objNullValue As Object) As Object
-
+		If objDR.IsNull(strKey) Then Return objNullValue
+		Return objDR(strKey)
 	End Function
 
 	' *************************************************************************************************
@@ -313,7 +383,8 @@ Public MustInherit Class clsDatabaseBase
 	'			to DBNull.Value
 	' *************************************************************************************************
 	Public Shared Function NullValue(ByVal objValue As Object, ByVal objNull As Object) As Object
-
+		If objValue Is Nothing OrElse IsDBNull(objValue) Then Return objNull
+		Return objValue
 	End Function
 
 	' *************************************************************************************************
@@ -321,7 +392,8 @@ Public MustInherit Class clsDatabaseBase
 	' Purpose : Return Null value if passed value is the same, otherwise the value itself
 	' *************************************************************************************************
 	Public Shared Function CheckNullValue(ByVal objValue As Object, ByVal objCompare As Object) As Object
-
+		If objValue Is Nothing OrElse objValue.Equals(objCompare) Then Return DBNull.Value
+		Return objValue
 	End Function
 
 	' *************************************************************************************************
@@ -336,7 +408,10 @@ Public MustInherit Class clsDatabaseBase
 	'Purpose: Executes a stored procedure and returns a DataTable.
 	'============================================================================
 	Public Function GetDataTableByField(ByVal objDatabase As clsDatabaseBase, ByVal strStoredProcedure As String, ByVal strTable As String, ByVal strField As String, ByVal objValue As Object, Optional ByVal objTransaction As clsTransaction = Nothing) As DataTable
-
+		Dim colParams As New clsDBIParameterCollection
+		colParams.Add(objDatabase.CreateCommandParameter("TableName", strTable))
+		colParams.Add(objDatabase.CreateCommandParameter(strField, objValue))
+		Return objDatabase.GetDataTable(strStoredProcedure, colParams, objTransaction)
 	End Function
 
 	' **************************************************************************
@@ -345,7 +420,10 @@ Public MustInherit Class clsDatabaseBase
 	' **************************************************************************
 
 	Public Function Login(ByVal strUserName As String, ByVal strPassword As String) As DataTable
-
+		Dim colParams As New clsDBIParameterCollection
+		colParams.Add(CreateCommandParameter("UserName", strUserName))
+		colParams.Add(CreateCommandParameter("Password", strPassword))
+		Return GetDataTable(SystemStoredProcedure.cLOGIN, colParams)
 	End Function
 
 	'****************************************************************************
@@ -372,7 +450,7 @@ Public MustInherit Class clsDatabaseBase
 	' Purpose : Return the database version.  Used by clsBackupRestore and clsDatabaseUpgrade.
 	' *************************************************************************************************
 	Public Function GetDatabaseVersion(ByVal objTransaction As clsTransaction) As Integer
-
+		Return ExecuteScalar("SELECT MAX(Version) FROM DatabaseVersion", objTransaction)
 	End Function
 
 	''' <summary>
@@ -380,11 +458,16 @@ Public MustInherit Class clsDatabaseBase
 	''' class can reach only the Public array overload below.
 	''' </summary>
 	Private Function GetParamCollection(ByVal strStoredProcedure As String, ByVal objTable As clsTable, ByVal strFieldName As String, ByVal objValue As Object) As clsDBIParameterCollection
-
-
+		Return GetParamCollection(strStoredProcedure, objTable, New String() {strFieldName}, New Object() {objValue})
 	End Function
 	Public Function GetParamCollection(ByVal strStoredProcedure As String, ByVal objTable As clsTable, ByVal arrFieldName() As String, ByVal arrValue() As Object) As clsDBIParameterCollection
-
+		' The table's name, then one parameter named after each field.
+		Dim colParams As New clsDBIParameterCollection
+		colParams.Add(CreateCommandParameter("TableName", objTable.Name))
+		For intLoop As Integer = 0 To arrFieldName.Length - 1
+			colParams.Add(CreateCommandParameter(arrFieldName(intLoop), arrValue(intLoop)))
+		Next
+		Return colParams
 	End Function
 
 	''' <summary>
@@ -513,7 +596,8 @@ Public MustInherit Class clsDatabaseBase
 	'			It handles NULLs (empty strings will be saved as Null)
 	' *************************************************************************************************
 	Public Shared Function SQLString(ByVal strText As String) As String
-
+		If strText Is Nothing OrElse strText = "" Then Return "NULL"
+		Return "'" & strText.Replace("'", "''") & "'"
 	End Function
 	' **************************************************************************
 	' Name :	GetSecureDataTable
@@ -529,14 +613,18 @@ Public MustInherit Class clsDatabaseBase
 	'			value passed to the var in comma delimited fashion
 	' **************************************************************************
 	Public Sub AppendToCommaString(ByRef strString As String, ByVal strValue As String)
-
+		If strString = "" Then
+			strString = strValue
+		Else
+			strString &= "," & strValue
+		End If
 	End Sub
 	'*****************************************************************************
 	' Name: GetConnectionString
 	' Purpose: Decrypt the connection string.
 	'*****************************************************************************
 	Friend Shared Function GetConnectionString(ByVal strEncrypted As String) As Object
-
+		Return New clsEncryption().DecryptBase64(strEncrypted)
 	End Function
 	'****************************************************************************
 	' clsDatabaseBase.GetSequenceInfo
@@ -544,7 +632,9 @@ Public MustInherit Class clsDatabaseBase
 	'****************************************************************************
 	
 	Public Function GetSequenceInfo(ByVal intAutoNumberID As Integer, ByVal colMasks As clsMaskObjDictionary) As DataTable
-
+		Dim colParams As New clsDBIParameterCollection
+		colParams.Add(CreateCommandParameter("AutoNumberID", intAutoNumberID))
+		Return GetDataTable(SystemStoredProcedure.cGETMULTIPLESEQUENCE, colParams)
 	End Function
 
 #End Region
@@ -661,7 +751,8 @@ Public MustInherit Class clsDatabaseBase
 	''' Overridable lets each subclass add its own cleanup.
 	''' </summary>
 	Public Overridable Sub Dispose() Implements IDisposable.Dispose
-
+		' An open current transaction is rolled back with its connection closed.
+		If m_objTransaction IsNot Nothing Then EndTransaction(False)
 	End Sub
 
 #End Region

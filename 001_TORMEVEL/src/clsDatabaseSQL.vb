@@ -19,7 +19,11 @@ Public Class clsDatabaseSQL
 	Public Sub New(ByVal strConnectionString As String)
 		MyBase.New()
 		m_eDatabaseType = enumDatabaseType.SQLServer
-		m_strConnectionString = strConnectionString
+		' A connection string in OLE DB form names its provider, which SqlClient does not take.
+		Dim objBuilder As New System.Data.Common.DbConnectionStringBuilder
+		objBuilder.ConnectionString = strConnectionString
+		objBuilder.Remove("Provider")
+		m_strConnectionString = objBuilder.ConnectionString
 		m_cCOMMAND_TIMEOUT = cDEFAULT_COMMAND_TIMEOUT
 		m_objSystemTable = New clsSystemTableBase
 		m_objSystemField = New clsSystemFieldBase
@@ -303,7 +307,7 @@ Public Class clsDatabaseSQL
 	End Function
 
 	''' <summary>
-	''' The SELECT of a list page: the requested fields (all when none) of the table, the first
+	''' The SELECT of a list page, or the count of its records: the requested fields (all when none) of the table, the first
 	''' NumRecords rows when a count is set, filtered by the mask values and the where text, in
 	''' the sort order.
 	''' </summary>
@@ -317,12 +321,15 @@ Public Class clsDatabaseSQL
 				Next
 				strFields = String.Join(", ", CType(colFields.ToArray(GetType(String)), String()))
 			End If
-			Dim strSQL As String = "SELECT " & If(.NumRecords > 0, "TOP " & .NumRecords.ToString & " ", "") & strFields & " FROM " & SQLWord(.Table.Name)
+			Dim blnCount As Boolean = (.SelectType = clsSelectInfo.enumSelectType.COUNT)
+			If blnCount Then strFields = "COUNT(*)"
+			Dim strSQL As String = "SELECT " & If(.NumRecords > 0 AndAlso Not blnCount, "TOP " & .NumRecords.ToString & " ", "") & strFields & " FROM " & SQLWord(.Table.Name)
 			Dim colWhere As New ArrayList
 			Dim strMetadata As String = MetadataWhere(.Table, .Metadata)
 			If strMetadata <> "" Then colWhere.Add(strMetadata)
 			If .WhereString <> "" Then colWhere.Add("(" & .WhereString & ")")
 			If colWhere.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", CType(colWhere.ToArray(GetType(String)), String()))
+			If blnCount Then Return strSQL
 			Return strSQL & OrderBySQL(.SortObjs)
 		End With
 	End Function

@@ -74,12 +74,12 @@ Friend Class clsEncryption
     Dim objStreamWriter As System.IO.StreamWriter
 
     objRijndaelManaged = New System.Security.Cryptography.RijndaelManaged
+    objRijndaelManaged.BlockSize = 256
     objCryptoTransform = objRijndaelManaged.CreateEncryptor(m_bytKey, GetDefaultIV())
     objCryptoStream = New System.Security.Cryptography.CryptoStream(outStream, objCryptoTransform, System.Security.Cryptography.CryptoStreamMode.Write)
     objStreamWriter = New System.IO.StreamWriter(objCryptoStream)
 
-    objStreamWriter.Write(inStream)
-    objCryptoStream.Write(m_bytKey, 0, m_bytKey.Length - 1)
+    inStream.CopyTo(objCryptoStream)
     objStreamWriter.Dispose()
     objCryptoStream.Dispose()
 
@@ -93,10 +93,11 @@ Friend Class clsEncryption
     Dim objStreamWriter As System.IO.StreamWriter
 
     objRijndaelManaged = New System.Security.Cryptography.RijndaelManaged
+    objRijndaelManaged.BlockSize = 256
     objCryptoTransform = objRijndaelManaged.CreateDecryptor(m_bytKey, GetDefaultIV())
     objCryptoStream = New System.Security.Cryptography.CryptoStream(inStream, objCryptoTransform, System.Security.Cryptography.CryptoStreamMode.Read)
     objStreamWriter = New System.IO.StreamWriter(outStream)
-    objStreamWriter.Write(objCryptoStream)
+    objCryptoStream.CopyTo(outStream)
     objStreamWriter.Dispose()
     objCryptoStream.Dispose()
 

@@ -2,11 +2,10 @@ Option Strict On
 Option Explicit On
 
 ''' <summary>
-''' Base type whose every member returns Nothing. It holds no fields, so no getter has side effects
-''' and every instance answers the same way. The class is not MustInherit, so it can be created
-''' directly, and such an instance returns Nothing from every member. A derived class supplies
-''' values only for the members it overrides. Every member it leaves alone still returns Nothing, so
-''' code holding this type must be ready for Nothing from any member.
+''' Base type whose every member returns the SQL Server column name. It holds no fields, so no
+''' getter has side effects and every instance answers the same way. The class is not MustInherit,
+''' so it can be created directly. A derived class supplies values only for the members it
+''' overrides; every member it leaves alone keeps the name here.
 ''' </summary>
 Public Class clsSystemFieldBase
     ''' <summary>
@@ -17,788 +16,783 @@ Public Class clsSystemFieldBase
     ''' </summary>
     Public Overridable ReadOnly Property cID() As String
         Get
-            ' Assigning to the property's own name sets the value the getter returns, and Get ends
-            ' on the next line, so the result is Nothing. Every getter in this class follows this
-            ' pattern. Nothing is not the same as an empty string. The = and <> operators treat
-            ' the two as equal, but calling a String member such as Length or Trim on the result
-            ' raises NullReferenceException.
-            cID = Nothing
+            ' Assigning to the property's own name sets the value the getter returns. Every
+            ' getter in this class follows this pattern.
+            cID = "ID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cTYPEID() As String
         Get
-            cTYPEID = Nothing
+            cTYPEID = "TYPEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cEXTERNALID() As String
         Get
-            cEXTERNALID = Nothing
+            cEXTERNALID = "EXTERNALID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSECURITYID() As String
         Get
-            cSECURITYID = Nothing
+            cSECURITYID = "SECURITYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cBARCODE() As String
         Get
-            cBARCODE = Nothing
+            cBARCODE = "BARCODE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cENTITYID() As String
         Get
-            cENTITYID = Nothing
+            cENTITYID = "ENTITYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDEPARTMENTID() As String
         Get
-            cDEPARTMENTID = Nothing
+            cDEPARTMENTID = "DEPARTMENTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDEPARTMENTDIVSIONID() As String
         Get
-            cDEPARTMENTDIVSIONID = Nothing
+            cDEPARTMENTDIVSIONID = "DEPARTMENTDIVSIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLOCATIONID() As String
         Get
-            cLOCATIONID = Nothing
+            cLOCATIONID = "LOCATIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDIVISIONID() As String
         Get
-            cDIVISIONID = Nothing
+            cDIVISIONID = "DIVISIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDESCRIPTION() As String
         Get
-            cDESCRIPTION = Nothing
+            cDESCRIPTION = "DESCRIPTION"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSUPPLEMENTALMARKUPID() As String
         Get
-            cSUPPLEMENTALMARKUPID = Nothing
+            cSUPPLEMENTALMARKUPID = "SUPPLEMENTALMARKUPID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPREREQUISITEWORKFLOWID() As String
         Get
-            cPREREQUISITEWORKFLOWID = Nothing
+            cPREREQUISITEWORKFLOWID = "PREREQUISITEWORKFLOWID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDATATYPE() As String
         Get
-            cDATATYPE = Nothing
+            cDATATYPE = "DATATYPE"
         End Get
     End Property
 
     ''' <summary>
     ''' The type is String even though other code may use the value as a number. Under Option Strict
-    ''' On any numeric use needs an explicit conversion, and the caller must handle Nothing before
-    ''' converting.
+    ''' On any numeric use needs an explicit conversion.
     ''' </summary>
     Public Overridable ReadOnly Property cLENGTH() As String
         Get
-            cLENGTH = Nothing
+            cLENGTH = "LENGTH"
         End Get
     End Property
 
     ''' <summary>
     ''' Like every member here, this returns String, not Boolean. Under Option Strict On, a caller
-    ''' that needs a Boolean must convert the text explicitly, and must check for Nothing first in
-    ''' case no override supplies a value.
+    ''' that needs a Boolean must convert the text explicitly.
     ''' </summary>
     Public Overridable ReadOnly Property cISMANDATORY() As String
         Get
-            cISMANDATORY = Nothing
+            cISMANDATORY = "ISMANDATORY"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDATETYPE() As String
         Get
-            cDATETYPE = Nothing
+            cDATETYPE = "DATETYPE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISENCRYPTED() As String
         Get
-            cISENCRYPTED = Nothing
+            cISENCRYPTED = "ISENCRYPTED"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISMULTILINE() As String
         Get
-            cISMULTILINE = Nothing
+            cISMULTILINE = "ISMULTILINE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISSYSTEMLOCKED() As String
         Get
-            cISSYSTEMLOCKED = Nothing
+            cISSYSTEMLOCKED = "ISSYSTEMLOCKED"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISSYSTEMESSENTIAL() As String
         Get
-            cISSYSTEMESSENTIAL = Nothing
+            cISSYSTEMESSENTIAL = "ISSYSTEMESSENTIAL"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPARENTCAPTIONID() As String
         Get
-            cPARENTCAPTIONID = Nothing
+            cPARENTCAPTIONID = "PARENTCAPTIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCOLUMNHEADINGCAPTIONID() As String
         Get
-            cCOLUMNHEADINGCAPTIONID = Nothing
+            cCOLUMNHEADINGCAPTIONID = "COLUMNHEADINGCAPTIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSORTORDER() As String
         Get
-            cSORTORDER = Nothing
+            cSORTORDER = "SORTORDER"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSCALE() As String
         Get
-            cSCALE = Nothing
+            cSCALE = "SCALE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCOLUMNWIDTH() As String
         Get
-            cCOLUMNWIDTH = Nothing
+            cCOLUMNWIDTH = "COLUMNWIDTH"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISCOLUMN() As String
         Get
-            cISCOLUMN = Nothing
+            cISCOLUMN = "ISCOLUMN"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISPERCENTAGE() As String
         Get
-            cISPERCENTAGE = Nothing
+            cISPERCENTAGE = "ISPERCENTAGE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cAUTOFILLID() As String
         Get
-            cAUTOFILLID = Nothing
+            cAUTOFILLID = "AUTOFILLID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cIMAGE() As String
         Get
-            cIMAGE = Nothing
+            cIMAGE = "IMAGE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFILENAME() As String
         Get
-            cFILENAME = Nothing
+            cFILENAME = "FILENAME"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCONTENTTYPE() As String
         Get
-            cCONTENTTYPE = Nothing
+            cCONTENTTYPE = "CONTENTTYPE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSUFFIX() As String
         Get
-            cSUFFIX = Nothing
+            cSUFFIX = "SUFFIX"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPUBLISHEDDATE() As String
         Get
-            cPUBLISHEDDATE = Nothing
+            cPUBLISHEDDATE = "PUBLISHEDDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cVERSIONNUMBER() As String
         Get
-            cVERSIONNUMBER = Nothing
+            cVERSIONNUMBER = "VERSIONNUMBER"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cORIGINALCOPY() As String
         Get
-            cORIGINALCOPY = Nothing
+            cORIGINALCOPY = "ORIGINALCOPY"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCHECKEDOUT() As String
         Get
-            cCHECKEDOUT = Nothing
+            cCHECKEDOUT = "CHECKEDOUT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLASTCHECKOUTPERSONID() As String
         Get
-            cLASTCHECKOUTPERSONID = Nothing
+            cLASTCHECKOUTPERSONID = "LASTCHECKOUTPERSONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLASTCHECKOUTTIME() As String
         Get
-            cLASTCHECKOUTTIME = Nothing
+            cLASTCHECKOUTTIME = "LASTCHECKOUTTIME"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPREVIOUSEDOCID() As String
         Get
-            cPREVIOUSEDOCID = Nothing
+            cPREVIOUSEDOCID = "PREVIOUSEDOCID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCHECKEDINPERSONID() As String
         Get
-            cCHECKEDINPERSONID = Nothing
+            cCHECKEDINPERSONID = "CHECKEDINPERSONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cORIGINALPATH() As String
         Get
-            cORIGINALPATH = Nothing
+            cORIGINALPATH = "ORIGINALPATH"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cRECEIVEDDATE() As String
         Get
-            cRECEIVEDDATE = Nothing
+            cRECEIVEDDATE = "RECEIVEDDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cABSTRACT() As String
         Get
-            cABSTRACT = Nothing
+            cABSTRACT = "ABSTRACT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDOCUMENTTYPEID() As String
         Get
-            cDOCUMENTTYPEID = Nothing
+            cDOCUMENTTYPEID = "DOCUMENTTYPEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCCLIST() As String
         Get
-            cCCLIST = Nothing
+            cCCLIST = "CCLIST"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cBCCLIST() As String
         Get
-            cBCCLIST = Nothing
+            cBCCLIST = "BCCLIST"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSENDER() As String
         Get
-            cSENDER = Nothing
+            cSENDER = "SENDER"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cRECIPIENT() As String
         Get
-            cRECIPIENT = Nothing
+            cRECIPIENT = "RECIPIENT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSUBJECT() As String
         Get
-            cSUBJECT = Nothing
+            cSUBJECT = "SUBJECT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISLATESTVERSION() As String
         Get
-            cISLATESTVERSION = Nothing
+            cISLATESTVERSION = "ISLATESTVERSION"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPARENTEDOCID() As String
         Get
-            cPARENTEDOCID = Nothing
+            cPARENTEDOCID = "PARENTEDOCID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cEDOCID() As String
         Get
-            cEDOCID = Nothing
+            cEDOCID = "EDOCID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cOVEREDOCID() As String
         Get
-            cOVEREDOCID = Nothing
+            cOVEREDOCID = "OVEREDOCID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDOWNEDOCID() As String
         Get
-            cDOWNEDOCID = Nothing
+            cDOWNEDOCID = "DOWNEDOCID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cBUTTONEDOCID() As String
         Get
-            cBUTTONEDOCID = Nothing
+            cBUTTONEDOCID = "BUTTONEDOCID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCLASS() As String
         Get
-            cCLASS = Nothing
+            cCLASS = "CLASS"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cICONID() As String
         Get
-            cICONID = Nothing
+            cICONID = "ICONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cAUDIT() As String
         Get
-            cAUDIT = Nothing
+            cAUDIT = "AUDIT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISTYPEDEPENDENT() As String
         Get
-            cISTYPEDEPENDENT = Nothing
+            cISTYPEDEPENDENT = "ISTYPEDEPENDENT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSTRINGID() As String
         Get
-            cSTRINGID = Nothing
+            cSTRINGID = "STRINGID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLANGUAGEID() As String
         Get
-            cLANGUAGEID = Nothing
+            cLANGUAGEID = "LANGUAGEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCAPTIONID() As String
         Get
-            cCAPTIONID = Nothing
+            cCAPTIONID = "CAPTIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cERRORMESSAGEID() As String
         Get
-            cERRORMESSAGEID = Nothing
+            cERRORMESSAGEID = "ERRORMESSAGEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cBUTTONID() As String
         Get
-            cBUTTONID = Nothing
+            cBUTTONID = "BUTTONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cTABLEID() As String
         Get
-            cTABLEID = Nothing
+            cTABLEID = "TABLEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cUIFORMID() As String
         Get
-            cUIFORMID = Nothing
+            cUIFORMID = "UIFORMID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cMETHODID() As String
         Get
-            cMETHODID = Nothing
+            cMETHODID = "METHODID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFIELDID() As String
         Get
-            cFIELDID = Nothing
+            cFIELDID = "FIELDID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSTOREDPROCEDUREID() As String
         Get
-            cSTOREDPROCEDUREID = Nothing
+            cSTOREDPROCEDUREID = "STOREDPROCEDUREID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cAPPLICATIONID() As String
         Get
-            cAPPLICATIONID = Nothing
+            cAPPLICATIONID = "APPLICATIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPROFILEID() As String
         Get
-            cPROFILEID = Nothing
+            cPROFILEID = "PROFILEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cAPPLICATIONGROUPID() As String
         Get
-            cAPPLICATIONGROUPID = Nothing
+            cAPPLICATIONGROUPID = "APPLICATIONGROUPID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cACCESSSECURITYID() As String
         Get
-            cACCESSSECURITYID = Nothing
+            cACCESSSECURITYID = "ACCESSSECURITYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cACCESSGROUPID() As String
         Get
-            cACCESSGROUPID = Nothing
+            cACCESSGROUPID = "ACCESSGROUPID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPERSONID() As String
         Get
-            cPERSONID = Nothing
+            cPERSONID = "PERSONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPASSWORD() As String
         Get
-            cPASSWORD = Nothing
+            cPASSWORD = "PASSWORD"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cBACKGROUNDID() As String
         Get
-            cBACKGROUNDID = Nothing
+            cBACKGROUNDID = "BACKGROUNDID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFONTID() As String
         Get
-            cFONTID = Nothing
+            cFONTID = "FONTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cHEADINGFONTID() As String
         Get
-            cHEADINGFONTID = Nothing
+            cHEADINGFONTID = "HEADINGFONTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cBUTTONFONTID() As String
         Get
-            cBUTTONFONTID = Nothing
+            cBUTTONFONTID = "BUTTONFONTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cNOMINATEDSECURITYID() As String
         Get
-            cNOMINATEDSECURITYID = Nothing
+            cNOMINATEDSECURITYID = "NOMINATEDSECURITYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cUSERGROUPID() As String
         Get
-            cUSERGROUPID = Nothing
+            cUSERGROUPID = "USERGROUPID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cUSERID() As String
         Get
-            cUSERID = Nothing
+            cUSERID = "USERID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFIRSTNAME() As String
         Get
-            cFIRSTNAME = Nothing
+            cFIRSTNAME = "FIRSTNAME"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLASTNAME() As String
         Get
-            cLASTNAME = Nothing
+            cLASTNAME = "LASTNAME"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cUSERNAME() As String
         Get
-            cUSERNAME = Nothing
+            cUSERNAME = "USERNAME"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLASTSIGNON() As String
         Get
-            cLASTSIGNON = Nothing
+            cLASTSIGNON = "LASTSIGNON"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLASTSIGNOFF() As String
         Get
-            cLASTSIGNOFF = Nothing
+            cLASTSIGNOFF = "LASTSIGNOFF"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISADMINISTRATOR() As String
         Get
-            cISADMINISTRATOR = Nothing
+            cISADMINISTRATOR = "ISADMINISTRATOR"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISDEFAULT() As String
         Get
-            cISDEFAULT = Nothing
+            cISDEFAULT = "ISDEFAULT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDISPLAYTABLELIST() As String
         Get
-            cDISPLAYTABLELIST = Nothing
+            cDISPLAYTABLELIST = "DISPLAYTABLELIST"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSIZE() As String
         Get
-            cSIZE = Nothing
+            cSIZE = "SIZE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCOLOR() As String
         Get
-            cCOLOR = Nothing
+            cCOLOR = "COLOR"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISBOLD() As String
         Get
-            cISBOLD = Nothing
+            cISBOLD = "ISBOLD"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISITALIC() As String
         Get
-            cISITALIC = Nothing
+            cISITALIC = "ISITALIC"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFONTNAME() As String
         Get
-            cFONTNAME = Nothing
+            cFONTNAME = "FONTNAME"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cHASDROPSHADOW() As String
         Get
-            cHASDROPSHADOW = Nothing
+            cHASDROPSHADOW = "HASDROPSHADOW"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDROPSHADOWCOLORID() As String
         Get
-            cDROPSHADOWCOLORID = Nothing
+            cDROPSHADOWCOLORID = "DROPSHADOWCOLORID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDROPSHADOWPIXELOFFSET() As String
         Get
-            cDROPSHADOWPIXELOFFSET = Nothing
+            cDROPSHADOWPIXELOFFSET = "DROPSHADOWPIXELOFFSET"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSTRING() As String
         Get
-            cSTRING = Nothing
+            cSTRING = "STRING"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFOREIGNFIELDID() As String
         Get
-            cFOREIGNFIELDID = Nothing
+            cFOREIGNFIELDID = "FOREIGNFIELDID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPRIMARYFIELDID() As String
         Get
-            cPRIMARYFIELDID = Nothing
+            cPRIMARYFIELDID = "PRIMARYFIELDID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFILLTYPE() As String
         Get
-            cFILLTYPE = Nothing
+            cFILLTYPE = "FILLTYPE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISREADONLY() As String
         Get
-            cISREADONLY = Nothing
+            cISREADONLY = "ISREADONLY"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPHYSICALID() As String
         Get
-            cPHYSICALID = Nothing
+            cPHYSICALID = "PHYSICALID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cMOVEDDATE() As String
         Get
-            cMOVEDDATE = Nothing
+            cMOVEDDATE = "MOVEDDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cNEWLOCATIONID() As String
         Get
-            cNEWLOCATIONID = Nothing
+            cNEWLOCATIONID = "NEWLOCATIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cARRIVEDDATE() As String
         Get
-            cARRIVEDDATE = Nothing
+            cARRIVEDDATE = "ARRIVEDDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSATISFIEDREQUESTID() As String
         Get
-            cSATISFIEDREQUESTID = Nothing
+            cSATISFIEDREQUESTID = "SATISFIEDREQUESTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cRECIPIENTPERSONID() As String
         Get
-            cRECIPIENTPERSONID = Nothing
+            cRECIPIENTPERSONID = "RECIPIENTPERSONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cMOVERPERSONID() As String
         Get
-            cMOVERPERSONID = Nothing
+            cMOVERPERSONID = "MOVERPERSONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPREVIOUSMOVEMENTID() As String
         Get
-            cPREVIOUSMOVEMENTID = Nothing
+            cPREVIOUSMOVEMENTID = "PREVIOUSMOVEMENTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cNEWMETADATAPROFILEID() As String
         Get
-            cNEWMETADATAPROFILEID = Nothing
+            cNEWMETADATAPROFILEID = "NEWMETADATAPROFILEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFROMBARCODEREADER() As String
         Get
-            cFROMBARCODEREADER = Nothing
+            cFROMBARCODEREADER = "FROMBARCODEREADER"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cREQUESTDATE() As String
         Get
-            cREQUESTDATE = Nothing
+            cREQUESTDATE = "REQUESTDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cREQUIREDDATE() As String
         Get
-            cREQUIREDDATE = Nothing
+            cREQUIREDDATE = "REQUIREDDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSATISFIEDDATE() As String
         Get
-            cSATISFIEDDATE = Nothing
+            cSATISFIEDDATE = "SATISFIEDDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cREQUESTORPERSONID() As String
         Get
-            cREQUESTORPERSONID = Nothing
+            cREQUESTORPERSONID = "REQUESTORPERSONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cREQUESTREASON() As String
         Get
-            cREQUESTREASON = Nothing
+            cREQUESTREASON = "REQUESTREASON"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCREATORPERSONID() As String
         Get
-            cCREATORPERSONID = Nothing
+            cCREATORPERSONID = "CREATORPERSONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFILTERBYTABLEID() As String
         Get
-            cFILTERBYTABLEID = Nothing
+            cFILTERBYTABLEID = "FILTERBYTABLEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFILTERBYFIELDID() As String
         Get
-            cFILTERBYFIELDID = Nothing
+            cFILTERBYFIELDID = "FILTERBYFIELDID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFILTERTYPE() As String
         Get
-            cFILTERTYPE = Nothing
+            cFILTERTYPE = "FILTERTYPE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFOREIGNKEYFIELDID() As String
         Get
-            cFOREIGNKEYFIELDID = Nothing
+            cFOREIGNKEYFIELDID = "FOREIGNKEYFIELDID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPRIMETABLEID() As String
         Get
-            cPRIMETABLEID = Nothing
+            cPRIMETABLEID = "PRIMETABLEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFOREIGNTABLEID() As String
         Get
-            cFOREIGNTABLEID = Nothing
+            cFOREIGNTABLEID = "FOREIGNTABLEID"
         End Get
     End Property
 
     ''' <summary>
     ''' This is separate from cPRIMETABLEID and cPRIMETABLESECURITYID. Overriding any one of the
-    ''' three leaves the other two returning Nothing.
+    ''' three leaves the other two as they are.
     ''' </summary>
     Public Overridable ReadOnly Property cPRIMETABLE() As String
         Get
-            cPRIMETABLE = Nothing
+            cPRIMETABLE = "PRIMETABLE"
         End Get
     End Property
 
@@ -808,125 +802,124 @@ Public Class clsSystemFieldBase
     ''' </summary>
     Public Overridable ReadOnly Property cFOREIGNTABLE() As String
         Get
-            cFOREIGNTABLE = Nothing
+            cFOREIGNTABLE = "FOREIGNTABLE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPRIMETABLESECURITYID() As String
         Get
-            cPRIMETABLESECURITYID = Nothing
+            cPRIMETABLESECURITYID = "PRIMETABLESECURITYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFOREIGNTABLESECURITYID() As String
         Get
-            cFOREIGNTABLESECURITYID = Nothing
+            cFOREIGNTABLESECURITYID = "FOREIGNTABLESECURITYID"
         End Get
     End Property
 
     ''' <summary>
-    ''' These four metadata profile members are separate properties, and each returns Nothing until
-    ''' a derived class overrides it.
+    ''' These four metadata profile members are separate properties, each overridden on its own.
     ''' </summary>
     Public Overridable ReadOnly Property cMETADATAPROFILEID() As String
         Get
-            cMETADATAPROFILEID = Nothing
+            cMETADATAPROFILEID = "METADATAPROFILEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSOURCEMETADATAPROFILEID() As String
         Get
-            cSOURCEMETADATAPROFILEID = Nothing
+            cSOURCEMETADATAPROFILEID = "SOURCEMETADATAPROFILEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLINKMETADATAPROFILEID() As String
         Get
-            cLINKMETADATAPROFILEID = Nothing
+            cLINKMETADATAPROFILEID = "LINKMETADATAPROFILEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPARENTMETADATAPROFILEID() As String
         Get
-            cPARENTMETADATAPROFILEID = Nothing
+            cPARENTMETADATAPROFILEID = "PARENTMETADATAPROFILEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPARENTRETENTIONCODEID() As String
         Get
-            cPARENTRETENTIONCODEID = Nothing
+            cPARENTRETENTIONCODEID = "PARENTRETENTIONCODEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCHILDRETENTIONCODEID() As String
         Get
-            cCHILDRETENTIONCODEID = Nothing
+            cCHILDRETENTIONCODEID = "CHILDRETENTIONCODEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFILLTABLEID() As String
         Get
-            cFILLTABLEID = Nothing
+            cFILLTABLEID = "FILLTABLEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cRECORDCATEGORYID() As String
         Get
-            cRECORDCATEGORYID = Nothing
+            cRECORDCATEGORYID = "RECORDCATEGORYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISVISIBLE() As String
         Get
-            cISVISIBLE = Nothing
+            cISVISIBLE = "ISVISIBLE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cTACITID() As String
         Get
-            cTACITID = Nothing
+            cTACITID = "TACITID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSOLICITATIONID() As String
         Get
-            cSOLICITATIONID = Nothing
+            cSOLICITATIONID = "SOLICITATIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDETAILS() As String
         Get
-            cDETAILS = Nothing
+            cDETAILS = "DETAILS"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cKEYWORDS() As String
         Get
-            cKEYWORDS = Nothing
+            cKEYWORDS = "KEYWORDS"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCREATEDDATE() As String
         Get
-            cCREATEDDATE = Nothing
+            cCREATEDDATE = "CREATEDDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCURRENCYDATE() As String
         Get
-            cCURRENCYDATE = Nothing
+            cCURRENCYDATE = "CURRENCYDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cRTF() As String
         Get
-            cRTF = Nothing
+            cRTF = "RTF"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cWEIGHTINGID() As String
         Get
-            cWEIGHTINGID = Nothing
+            cWEIGHTINGID = "WEIGHTINGID"
         End Get
     End Property
 
@@ -935,7 +928,7 @@ Public Class clsSystemFieldBase
     ''' </summary>
     Public Overridable ReadOnly Property cREAD() As String
         Get
-            cREAD = Nothing
+            cREAD = "READ"
         End Get
     End Property
 
@@ -945,148 +938,147 @@ Public Class clsSystemFieldBase
     ''' </summary>
     Public Overridable ReadOnly Property cVISIBLE() As String
         Get
-            cVISIBLE = Nothing
+            cVISIBLE = "VISIBLE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cREPLIED() As String
         Get
-            cREPLIED = Nothing
+            cREPLIED = "REPLIED"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISDRAFT() As String
         Get
-            cISDRAFT = Nothing
+            cISDRAFT = "ISDRAFT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCREATORPERSONFULLNAME() As String
         Get
-            cCREATORPERSONFULLNAME = Nothing
+            cCREATORPERSONFULLNAME = "CREATORPERSONFULLNAME"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCHILDCOUNT() As String
         Get
-            cCHILDCOUNT = Nothing
+            cCHILDCOUNT = "CHILDCOUNT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPARENTID() As String
         Get
-            cPARENTID = Nothing
+            cPARENTID = "PARENTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSTATUSID() As String
         Get
-            cSTATUSID = Nothing
+            cSTATUSID = "STATUSID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCORPORATEVOCABULARYID() As String
         Get
-            cCORPORATEVOCABULARYID = Nothing
+            cCORPORATEVOCABULARYID = "CORPORATEVOCABULARYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cMAILLISTID() As String
         Get
-            cMAILLISTID = Nothing
+            cMAILLISTID = "MAILLISTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFORMAT() As String
         Get
-            cFORMAT = Nothing
+            cFORMAT = "FORMAT"
         End Get
     End Property
 
     ''' <summary>
     ''' The SEQUENTIALNUMBER members and the MULTIPLESEQUENCE members below are typed String like
-    ''' the rest. A caller that treats one as a number must convert it explicitly and must handle
-    ''' Nothing.
+    ''' the rest. A caller that treats one as a number must convert it explicitly.
     ''' </summary>
     Public Overridable ReadOnly Property cSEQUENTIALNUMBERLENGTH() As String
         Get
-            cSEQUENTIALNUMBERLENGTH = Nothing
+            cSEQUENTIALNUMBERLENGTH = "SEQUENTIALNUMBERLENGTH"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSEQUENTIALNUMBERPAD() As String
         Get
-            cSEQUENTIALNUMBERPAD = Nothing
+            cSEQUENTIALNUMBERPAD = "SEQUENTIALNUMBERPAD"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSEQUENTIALNUMBERLASTVALUE() As String
         Get
-            cSEQUENTIALNUMBERLASTVALUE = Nothing
+            cSEQUENTIALNUMBERLASTVALUE = "SEQUENTIALNUMBERLASTVALUE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cMULTIPLESEQUENCEMASK() As String
         Get
-            cMULTIPLESEQUENCEMASK = Nothing
+            cMULTIPLESEQUENCEMASK = "MULTIPLESEQUENCEMASK"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cAUTONUMBERFORMATID() As String
         Get
-            cAUTONUMBERFORMATID = Nothing
+            cAUTONUMBERFORMATID = "AUTONUMBERFORMATID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cMULTIPLESEQUENCELASTVALUE() As String
         Get
-            cMULTIPLESEQUENCELASTVALUE = Nothing
+            cMULTIPLESEQUENCELASTVALUE = "MULTIPLESEQUENCELASTVALUE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSECURITYGROUPID() As String
         Get
-            cSECURITYGROUPID = Nothing
+            cSECURITYGROUPID = "SECURITYGROUPID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cIMPORTANCEORDER() As String
         Get
-            cIMPORTANCEORDER = Nothing
+            cIMPORTANCEORDER = "IMPORTANCEORDER"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cMANAGERPERSONID() As String
         Get
-            cMANAGERPERSONID = Nothing
+            cMANAGERPERSONID = "MANAGERPERSONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cWORKEMAIL() As String
         Get
-            cWORKEMAIL = Nothing
+            cWORKEMAIL = "WORKEMAIL"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cHOMEEMAIL() As String
         Get
-            cHOMEEMAIL = Nothing
+            cHOMEEMAIL = "HOMEEMAIL"
         End Get
     End Property
 
     ''' <summary>
     ''' cBEGINDATE and cENDDATE are independent here. No check links them, and overriding one leaves
-    ''' the other returning Nothing.
+    ''' the other as it is.
     ''' </summary>
     Public Overridable ReadOnly Property cBEGINDATE() As String
         Get
-            cBEGINDATE = Nothing
+            cBEGINDATE = "BEGINDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cENDDATE() As String
         Get
-            cENDDATE = Nothing
+            cENDDATE = "ENDDATE"
         End Get
     End Property
 
@@ -1096,13 +1088,13 @@ Public Class clsSystemFieldBase
     ''' </summary>
     Public Overridable ReadOnly Property cTIME_DUE() As String
         Get
-            cTIME_DUE = Nothing
+            cTIME_DUE = "TIME_DUE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPERIODID() As String
         Get
-            cPERIODID = Nothing
+            cPERIODID = "PERIODID"
         End Get
     End Property
 
@@ -1112,137 +1104,137 @@ Public Class clsSystemFieldBase
     ''' </summary>
     Public Overridable ReadOnly Property cDATE_LAST_RUN() As String
         Get
-            cDATE_LAST_RUN = Nothing
+            cDATE_LAST_RUN = "DATE_LAST_RUN"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cRETURNS_MAILLIST() As String
         Get
-            cRETURNS_MAILLIST = Nothing
+            cRETURNS_MAILLIST = "RETURNS_MAILLIST"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSENDER_EMAIL() As String
         Get
-            cSENDER_EMAIL = Nothing
+            cSENDER_EMAIL = "SENDER_EMAIL"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSMTP_SERVER() As String
         Get
-            cSMTP_SERVER = Nothing
+            cSMTP_SERVER = "SMTP_SERVER"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISACTIVE() As String
         Get
-            cISACTIVE = Nothing
+            cISACTIVE = "ISACTIVE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCODE() As String
         Get
-            cCODE = Nothing
+            cCODE = "CODE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cUIID() As String
         Get
-            cUIID = Nothing
+            cUIID = "UIID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDATABASENAME() As String
         Get
-            cDATABASENAME = Nothing
+            cDATABASENAME = "DATABASENAME"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cTABLEMETHODID() As String
         Get
-            cTABLEMETHODID = Nothing
+            cTABLEMETHODID = "TABLEMETHODID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSQL() As String
         Get
-            cSQL = Nothing
+            cSQL = "SQL"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cONINSERT() As String
         Get
-            cONINSERT = Nothing
+            cONINSERT = "ONINSERT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cONUPDATE() As String
         Get
-            cONUPDATE = Nothing
+            cONUPDATE = "ONUPDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cONDELETE() As String
         Get
-            cONDELETE = Nothing
+            cONDELETE = "ONDELETE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cTRIGGERACTION() As String
         Get
-            cTRIGGERACTION = Nothing
+            cTRIGGERACTION = "TRIGGERACTION"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFOREACHROW() As String
         Get
-            cFOREACHROW = Nothing
+            cFOREACHROW = "FOREACHROW"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cOLDAS() As String
         Get
-            cOLDAS = Nothing
+            cOLDAS = "OLDAS"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cNEWAS() As String
         Get
-            cNEWAS = Nothing
+            cNEWAS = "NEWAS"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCONDITION() As String
         Get
-            cCONDITION = Nothing
+            cCONDITION = "CONDITION"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cTRIGGERID() As String
         Get
-            cTRIGGERID = Nothing
+            cTRIGGERID = "TRIGGERID"
         End Get
     End Property
 
     ''' <summary>
     ''' The type is String, as in every member of this class. Any numeric use needs an explicit
-    ''' conversion under Option Strict On, with Nothing handled first.
+    ''' conversion under Option Strict On.
     ''' </summary>
     Public Overridable ReadOnly Property cSESSIONTIMEOUT() As String
         Get
-            cSESSIONTIMEOUT = Nothing
+            cSESSIONTIMEOUT = "SESSIONTIMEOUT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSESSIONTIMEOUTSCANNING() As String
         Get
-            cSESSIONTIMEOUTSCANNING = Nothing
+            cSESSIONTIMEOUTSCANNING = "SESSIONTIMEOUTSCANNING"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cRECORDLOCKTIMEOUT() As String
         Get
-            cRECORDLOCKTIMEOUT = Nothing
+            cRECORDLOCKTIMEOUT = "RECORDLOCKTIMEOUT"
         End Get
     End Property
 
@@ -1252,47 +1244,47 @@ Public Class clsSystemFieldBase
     ''' </summary>
     Public Overridable ReadOnly Property cAUDITLOGINS() As String
         Get
-            cAUDITLOGINS = Nothing
+            cAUDITLOGINS = "AUDITLOGINS"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cAUDITLOGOFFS() As String
         Get
-            cAUDITLOGOFFS = Nothing
+            cAUDITLOGOFFS = "AUDITLOGOFFS"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cAUDITUNSUCCESSFULLOGINS() As String
         Get
-            cAUDITUNSUCCESSFULLOGINS = Nothing
+            cAUDITUNSUCCESSFULLOGINS = "AUDITUNSUCCESSFULLOGINS"
         End Get
     End Property
 
     ''' <summary>
     ''' This class does not tie cMINCAPTIONWIDTH to cMAXCAPTIONWIDTH. Nothing here checks that one
-    ''' value is not above the other, and either may be Nothing while the other is overridden.
+    ''' value is not above the other.
     ''' </summary>
     Public Overridable ReadOnly Property cMINCAPTIONWIDTH() As String
         Get
-            cMINCAPTIONWIDTH = Nothing
+            cMINCAPTIONWIDTH = "MINCAPTIONWIDTH"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cMAXCAPTIONWIDTH() As String
         Get
-            cMAXCAPTIONWIDTH = Nothing
+            cMAXCAPTIONWIDTH = "MAXCAPTIONWIDTH"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cRECORDSPERPAGE() As String
         Get
-            cRECORDSPERPAGE = Nothing
+            cRECORDSPERPAGE = "RECORDSPERPAGE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cTACITREFRESHINTERVAL() As String
         Get
-            cTACITREFRESHINTERVAL = Nothing
+            cTACITREFRESHINTERVAL = "TACITREFRESHINTERVAL"
         End Get
     End Property
 
@@ -1302,67 +1294,67 @@ Public Class clsSystemFieldBase
     ''' </summary>
     Public Overridable ReadOnly Property cTACITCURRENCYPERIODID() As String
         Get
-            cTACITCURRENCYPERIODID = Nothing
+            cTACITCURRENCYPERIODID = "TACITCURRENCYPERIODID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSOLICITCURRENCYPERIODID() As String
         Get
-            cSOLICITCURRENCYPERIODID = Nothing
+            cSOLICITCURRENCYPERIODID = "SOLICITCURRENCYPERIODID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cTACITCURRENCYPERIODUNIT() As String
         Get
-            cTACITCURRENCYPERIODUNIT = Nothing
+            cTACITCURRENCYPERIODUNIT = "TACITCURRENCYPERIODUNIT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSOLICITCURRENCYPERIODUNIT() As String
         Get
-            cSOLICITCURRENCYPERIODUNIT = Nothing
+            cSOLICITCURRENCYPERIODUNIT = "SOLICITCURRENCYPERIODUNIT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cTACITDEFAULTWEIGHTINGID() As String
         Get
-            cTACITDEFAULTWEIGHTINGID = Nothing
+            cTACITDEFAULTWEIGHTINGID = "TACITDEFAULTWEIGHTINGID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cINSTALLDATE() As String
         Get
-            cINSTALLDATE = Nothing
+            cINSTALLDATE = "INSTALLDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cADMINEMAIL() As String
         Get
-            cADMINEMAIL = Nothing
+            cADMINEMAIL = "ADMINEMAIL"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cINSTALLDIR() As String
         Get
-            cINSTALLDIR = Nothing
+            cINSTALLDIR = "INSTALLDIR"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cRECORDSETLIMIT() As String
         Get
-            cRECORDSETLIMIT = Nothing
+            cRECORDSETLIMIT = "RECORDSETLIMIT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cAPPLIESTOTYPEID() As String
         Get
-            cAPPLIESTOTYPEID = Nothing
+            cAPPLIESTOTYPEID = "APPLIESTOTYPEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFIELDLINKID() As String
         Get
-            cFIELDLINKID = Nothing
+            cFIELDLINKID = "FIELDLINKID"
         End Get
     End Property
 
@@ -1377,7 +1369,7 @@ Public Class clsSystemFieldBase
             ' The brackets are needed here too. The getter's implicit return variable has the same
             ' name as the property, and without brackets that name is the conversion keyword
             ' again, so the line would no longer set the returned value.
-            [cDATE] = Nothing
+            [cDATE] = "DATE"
         End Get
     End Property
 
@@ -1386,394 +1378,394 @@ Public Class clsSystemFieldBase
     ''' </summary>
     Public Overridable ReadOnly Property cRECORDID() As String
         Get
-            cRECORDID = Nothing
+            cRECORDID = "RECORDID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cRECORDEXTERNALID() As String
         Get
-            cRECORDEXTERNALID = Nothing
+            cRECORDEXTERNALID = "RECORDEXTERNALID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCREATEDBYAPPLICATION() As String
         Get
-            cCREATEDBYAPPLICATION = Nothing
+            cCREATEDBYAPPLICATION = "CREATEDBYAPPLICATION"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cERRORDATE() As String
         Get
-            cERRORDATE = Nothing
+            cERRORDATE = "ERRORDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cERROR() As String
         Get
-            cERROR = Nothing
+            cERROR = "ERROR"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cOCCURREDIN() As String
         Get
-            cOCCURREDIN = Nothing
+            cOCCURREDIN = "OCCURREDIN"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSTACKTRACE() As String
         Get
-            cSTACKTRACE = Nothing
+            cSTACKTRACE = "STACKTRACE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPARTNUMBER() As String
         Get
-            cPARTNUMBER = Nothing
+            cPARTNUMBER = "PARTNUMBER"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cORIGINATINGORGANISATIONENTITYID() As String
         Get
-            cORIGINATINGORGANISATIONENTITYID = Nothing
+            cORIGINATINGORGANISATIONENTITYID = "ORIGINATINGORGANISATIONENTITYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cHELPFILE() As String
         Get
-            cHELPFILE = Nothing
+            cHELPFILE = "HELPFILE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPRODUCTSERIALNUMBER() As String
         Get
-            cPRODUCTSERIALNUMBER = Nothing
+            cPRODUCTSERIALNUMBER = "PRODUCTSERIALNUMBER"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISYSINDEXED() As String
         Get
-            cISYSINDEXED = Nothing
+            cISYSINDEXED = "ISYSINDEXED"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cTITLEBASE() As String
         Get
-            cTITLEBASE = Nothing
+            cTITLEBASE = "TITLEBASE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDATAOBJECTS() As String
         Get
-            cDATAOBJECTS = Nothing
+            cDATAOBJECTS = "DATAOBJECTS"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFORMATXML() As String
         Get
-            cFORMATXML = Nothing
+            cFORMATXML = "FORMATXML"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDBTYPE() As String
         Get
-            cDBTYPE = Nothing
+            cDBTYPE = "DBTYPE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cCONNECTION() As String
         Get
-            cCONNECTION = Nothing
+            cCONNECTION = "CONNECTION"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDATASOURCE() As String
         Get
-            cDATASOURCE = Nothing
+            cDATASOURCE = "DATASOURCE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDAYSTORETURN() As String
         Get
-            cDAYSTORETURN = Nothing
+            cDAYSTORETURN = "DAYSTORETURN"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cDATETORETURN() As String
         Get
-            cDATETORETURN = Nothing
+            cDATETORETURN = "DATETORETURN"
         End Get
     End Property
 
     ''' <summary>
     ''' This starts seven blocks of four parallel members, running from ONE to FOUR within each
     ''' block. Each member is a separate Overridable property. Overriding one leaves the other three
-    ''' in its block returning Nothing, so a derived class must override each one it needs.
+    ''' in its block as they are, so a derived class must override each one it needs.
     ''' </summary>
     Public Overridable ReadOnly Property cLIFECYCLEONEPERIODID() As String
         Get
-            cLIFECYCLEONEPERIODID = Nothing
+            cLIFECYCLEONEPERIODID = "LIFECYCLEONEPERIODID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETWOPERIODID() As String
         Get
-            cLIFECYCLETWOPERIODID = Nothing
+            cLIFECYCLETWOPERIODID = "LIFECYCLETWOPERIODID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETHREEPERIODID() As String
         Get
-            cLIFECYCLETHREEPERIODID = Nothing
+            cLIFECYCLETHREEPERIODID = "LIFECYCLETHREEPERIODID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEFOURPERIODID() As String
         Get
-            cLIFECYCLEFOURPERIODID = Nothing
+            cLIFECYCLEFOURPERIODID = "LIFECYCLEFOURPERIODID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEONESTARTINGEVENTID() As String
         Get
-            cLIFECYCLEONESTARTINGEVENTID = Nothing
+            cLIFECYCLEONESTARTINGEVENTID = "LIFECYCLEONESTARTINGEVENTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETWOSTARTINGEVENTID() As String
         Get
-            cLIFECYCLETWOSTARTINGEVENTID = Nothing
+            cLIFECYCLETWOSTARTINGEVENTID = "LIFECYCLETWOSTARTINGEVENTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETHREESTARTINGEVENTID() As String
         Get
-            cLIFECYCLETHREESTARTINGEVENTID = Nothing
+            cLIFECYCLETHREESTARTINGEVENTID = "LIFECYCLETHREESTARTINGEVENTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEFOURSTARTINGEVENTID() As String
         Get
-            cLIFECYCLEFOURSTARTINGEVENTID = Nothing
+            cLIFECYCLEFOURSTARTINGEVENTID = "LIFECYCLEFOURSTARTINGEVENTID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEONEPERIODAFTERSTARTINGEVENT() As String
         Get
-            cLIFECYCLEONEPERIODAFTERSTARTINGEVENT = Nothing
+            cLIFECYCLEONEPERIODAFTERSTARTINGEVENT = "LIFECYCLEONEPERIODAFTERSTARTINGEVENT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETWOPERIODAFTERSTARTINGEVENT() As String
         Get
-            cLIFECYCLETWOPERIODAFTERSTARTINGEVENT = Nothing
+            cLIFECYCLETWOPERIODAFTERSTARTINGEVENT = "LIFECYCLETWOPERIODAFTERSTARTINGEVENT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETHREEPERIODAFTERSTARTINGEVENT() As String
         Get
-            cLIFECYCLETHREEPERIODAFTERSTARTINGEVENT = Nothing
+            cLIFECYCLETHREEPERIODAFTERSTARTINGEVENT = "LIFECYCLETHREEPERIODAFTERSTARTINGEVENT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEFOURPERIODAFTERSTARTINGEVENT() As String
         Get
-            cLIFECYCLEFOURPERIODAFTERSTARTINGEVENT = Nothing
+            cLIFECYCLEFOURPERIODAFTERSTARTINGEVENT = "LIFECYCLEFOURPERIODAFTERSTARTINGEVENT"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEONERACTIONID() As String
         Get
-            cLIFECYCLEONERACTIONID = Nothing
+            cLIFECYCLEONERACTIONID = "LIFECYCLEONERACTIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETWORACTIONID() As String
         Get
-            cLIFECYCLETWORACTIONID = Nothing
+            cLIFECYCLETWORACTIONID = "LIFECYCLETWORACTIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETHREERACTIONID() As String
         Get
-            cLIFECYCLETHREERACTIONID = Nothing
+            cLIFECYCLETHREERACTIONID = "LIFECYCLETHREERACTIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEFOURRACTIONID() As String
         Get
-            cLIFECYCLEFOURRACTIONID = Nothing
+            cLIFECYCLEFOURRACTIONID = "LIFECYCLEFOURRACTIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEONECUSTODYENTITYID() As String
         Get
-            cLIFECYCLEONECUSTODYENTITYID = Nothing
+            cLIFECYCLEONECUSTODYENTITYID = "LIFECYCLEONECUSTODYENTITYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETWOCUSTODYENTITYID() As String
         Get
-            cLIFECYCLETWOCUSTODYENTITYID = Nothing
+            cLIFECYCLETWOCUSTODYENTITYID = "LIFECYCLETWOCUSTODYENTITYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETHREECUSTODYENTITYID() As String
         Get
-            cLIFECYCLETHREECUSTODYENTITYID = Nothing
+            cLIFECYCLETHREECUSTODYENTITYID = "LIFECYCLETHREECUSTODYENTITYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEFOURCUSTODYENTITYID() As String
         Get
-            cLIFECYCLEFOURCUSTODYENTITYID = Nothing
+            cLIFECYCLEFOURCUSTODYENTITYID = "LIFECYCLEFOURCUSTODYENTITYID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEONEDUEDATE() As String
         Get
-            cLIFECYCLEONEDUEDATE = Nothing
+            cLIFECYCLEONEDUEDATE = "LIFECYCLEONEDUEDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETWODUEDATE() As String
         Get
-            cLIFECYCLETWODUEDATE = Nothing
+            cLIFECYCLETWODUEDATE = "LIFECYCLETWODUEDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETHREEDUEDATE() As String
         Get
-            cLIFECYCLETHREEDUEDATE = Nothing
+            cLIFECYCLETHREEDUEDATE = "LIFECYCLETHREEDUEDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEFOURDUEDATE() As String
         Get
-            cLIFECYCLEFOURDUEDATE = Nothing
+            cLIFECYCLEFOURDUEDATE = "LIFECYCLEFOURDUEDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEONEACTUALDATE() As String
         Get
-            cLIFECYCLEONEACTUALDATE = Nothing
+            cLIFECYCLEONEACTUALDATE = "LIFECYCLEONEACTUALDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETWOACTUALDATE() As String
         Get
-            cLIFECYCLETWOACTUALDATE = Nothing
+            cLIFECYCLETWOACTUALDATE = "LIFECYCLETWOACTUALDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLETHREEACTUALDATE() As String
         Get
-            cLIFECYCLETHREEACTUALDATE = Nothing
+            cLIFECYCLETHREEACTUALDATE = "LIFECYCLETHREEACTUALDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLIFECYCLEFOURACTUALDATE() As String
         Get
-            cLIFECYCLEFOURACTUALDATE = Nothing
+            cLIFECYCLEFOURACTUALDATE = "LIFECYCLEFOURACTUALDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cRETENTIONCODEID() As String
         Get
-            cRETENTIONCODEID = Nothing
+            cRETENTIONCODEID = "RETENTIONCODEID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLEVEL() As String
         Get
-            cLEVEL = Nothing
+            cLEVEL = "LEVEL"
         End Get
     End Property
 
     ''' <summary>
     ''' A derived class must use this long name exactly as it stands. Any other spelling declares a
-    ''' new member and leaves this one returning Nothing.
+    ''' new member and leaves this one as it is.
     ''' </summary>
     Public Overridable ReadOnly Property cDEPARTMENTREPORTSTODEPARTMENTDIVISIONID() As String
         Get
-            cDEPARTMENTREPORTSTODEPARTMENTDIVISIONID = Nothing
+            cDEPARTMENTREPORTSTODEPARTMENTDIVISIONID = "DEPARTMENTREPORTSTODEPARTMENTDIVISIONID"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cROW() As String
         Get
-            cROW = Nothing
+            cROW = "ROW"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cAUTOFILLVALUE() As String
         Get
-            cAUTOFILLVALUE = Nothing
+            cAUTOFILLVALUE = "AUTOFILLVALUE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cFILTERVALUE() As String
         Get
-            cFILTERVALUE = Nothing
+            cFILTERVALUE = "FILTERVALUE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cAUTOFILLTYPE() As String
         Get
-            cAUTOFILLTYPE = Nothing
+            cAUTOFILLTYPE = "AUTOFILLTYPE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cSHOWICON() As String
         Get
-            cSHOWICON = Nothing
+            cSHOWICON = "SHOWICON"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISGEMADMIN() As String
         Get
-            cISGEMADMIN = Nothing
+            cISGEMADMIN = "ISGEMADMIN"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISCAPTUREADMIN() As String
         Get
-            cISCAPTUREADMIN = Nothing
+            cISCAPTUREADMIN = "ISCAPTUREADMIN"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cTACITLASTSIGNIN() As String
         Get
-            cTACITLASTSIGNIN = Nothing
+            cTACITLASTSIGNIN = "TACITLASTSIGNIN"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPEOPLE() As String
         Get
-            cPEOPLE = Nothing
+            cPEOPLE = "PEOPLE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cORGANIZATIONS() As String
         Get
-            cORGANIZATIONS = Nothing
+            cORGANIZATIONS = "ORGANIZATIONS"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cPRODUCTS() As String
         Get
-            cPRODUCTS = Nothing
+            cPRODUCTS = "PRODUCTS"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cLASTMODIFIEDDATE() As String
         Get
-            cLASTMODIFIEDDATE = Nothing
+            cLASTMODIFIEDDATE = "LASTMODIFIEDDATE"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cISREAD() As String
         Get
-            cISREAD = Nothing
+            cISREAD = "ISREAD"
         End Get
     End Property
 
@@ -1784,37 +1776,37 @@ Public Class clsSystemFieldBase
     ''' </summary>
     Public Overridable ReadOnly Property cIS50PERCENTUSED() As String
         Get
-            cIS50PERCENTUSED = Nothing
+            cIS50PERCENTUSED = "IS50PERCENTUSED"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cIS60PERCENTUSED() As String
         Get
-            cIS60PERCENTUSED = Nothing
+            cIS60PERCENTUSED = "IS60PERCENTUSED"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cIS70PERCENTUSED() As String
         Get
-            cIS70PERCENTUSED = Nothing
+            cIS70PERCENTUSED = "IS70PERCENTUSED"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cIS80PERCENTUSED() As String
         Get
-            cIS80PERCENTUSED = Nothing
+            cIS80PERCENTUSED = "IS80PERCENTUSED"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cIS90PERCENTUSED() As String
         Get
-            cIS90PERCENTUSED = Nothing
+            cIS90PERCENTUSED = "IS90PERCENTUSED"
         End Get
     End Property
 
     Public Overridable ReadOnly Property cIS100PERCENTUSED() As String
         Get
-            cIS100PERCENTUSED = Nothing
+            cIS100PERCENTUSED = "IS100PERCENTUSED"
         End Get
     End Property
 

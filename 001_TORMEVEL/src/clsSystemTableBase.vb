@@ -3,53 +3,48 @@ Imports System.Xml.Serialization
 
 
 ''' <summary>
-''' This is the base for the table-name lookup. It is not MustInherit, so it can be created
-''' directly, and then every name below comes back as Nothing. Each property is Overridable rather
-''' than MustOverride, so a derived class that leaves one out still compiles and quietly inherits
-''' Nothing for that table.
+''' This is the base for the table-name lookup and gives the SQL Server names. It is not
+''' MustInherit, so it can be created directly. Each property is Overridable rather than
+''' MustOverride, so a derived class that leaves one out still compiles and inherits the name here.
 ''' </summary>
 Public Class clsSystemTableBase
 
 #Region " Table names "
     ''' <summary>
     ''' Every property in this region has the same shape: an instance member, ReadOnly, with no
-    ''' parameters, returning Nothing. An override must keep that shape, because VB will not let a
+    ''' parameters, returning the table's name. An override must keep that shape, because VB will not let a
     ''' read-write or parameterised property override a ReadOnly one that takes no arguments. Calls
     ''' made through a reference typed as this base still reach the derived override at run time.
     ''' </summary>
     Public overridable ReadOnly  Property 	cACCESSGROUP() as string 
 	    Get
-		    ' When Nothing is joined to other text with &, the result is just the other text. A
-		    ' statement built from a name that was never overridden is therefore missing its table
-		    ' name instead of failing here. Using a String member such as Length or Trim on the
-		    ' result throws a NullReferenceException.
-		    Return Nothing
+		    Return "ACCESSGROUP"
 	    End Get
     End Property
     
     Public  overridable ReadOnly  Property 	cACCESSRIGHT() as string 
 	    Get
-		    Return Nothing
+		    Return "ACCESSRIGHT"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cAUTOFILL() as string 
 	    Get
-		    Return Nothing
+		    Return "AUTOFILL"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cAUTONUMBERFORMAT() as string 
 	    Get
-		    Return Nothing
+		    Return "AUTONUMBERFORMAT"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cAUTONUMBERFORMATMULTIPLESEQUENCE() as string 
 	    Get
-		    Return Nothing
+		    Return "AUTONUMBERFORMATMULTIPLESEQUENCE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cBACKGROUND() as string 
 	    Get
-		    Return Nothing
+		    Return "BACKGROUND"
 	    End Get
     End Property
     ''' <summary>
@@ -59,112 +54,112 @@ Public Class clsSystemTableBase
     ''' </summary>
     Public  overridable ReadOnly  Property 	cBoxType() as string 
 	    Get
-		    Return Nothing
+		    Return "BoxType"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cBUTTON() as string 
 	    Get
-		    Return Nothing
+		    Return "BUTTON"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTION() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTION"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCLOSETYPE() as string 
 	    Get
-		    Return Nothing
+		    Return "CLOSETYPE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCOLOR() as string 
 	    Get
-		    Return Nothing
+		    Return "tblPROSKColor"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCORPORATEVOCABULARY() as string 
 	    Get
-		    Return Nothing
+		    Return "CORPORATEVOCABULARY"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cDEPARTMENT() as string 
 	    Get
-		    Return Nothing
+		    Return "DEPARTMENT"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cDEPARTMENTDIVISION() as string 
 	    Get
-		    Return Nothing
+		    Return "DEPARTMENTDIVISION"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cDIVISION() as string 
 	    Get
-		    Return Nothing
+		    Return "DIVISION"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cDOCUMENTTYPE() as string 
 	    Get
-		    Return Nothing
+		    Return "DOCUMENTTYPE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cEDOC() as string 
 	    Get
-		    Return Nothing
+		    Return "tblEDOC"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cEMAILNOTIFICATION() as string 
 	    Get
-		    Return Nothing
+		    Return "EMAILNOTIFICATION"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cENTITY() as string 
 	    Get
-		    Return Nothing
+		    Return "ENTITY"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cERRORMESSAGE() as string 
 	    Get
-		    Return Nothing
+		    Return "ERRORMESSAGE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cFIELD() as string 
 	    Get
-		    Return Nothing
+		    Return "FIELD"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cFIELDLINK() as string 
 	    Get
-		    Return Nothing
+		    Return "FIELDLINK"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cFILTER() as string 
 	    Get
-		    Return Nothing
+		    Return "tblPROSKFILTER"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cFONT() as string 
 	    Get
-		    Return Nothing
+		    Return "FONT"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cICON() as string 
 	    Get
-		    Return Nothing
+		    Return "ICON"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cINCIDENT() as string 
 	    Get
-		    Return Nothing
+		    Return "INCIDENT"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLANGUAGE() as string 
 	    Get
-		    Return Nothing
+		    Return "LANGUAGE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLANGUAGESTRING() as string 
 	    Get
-		    Return Nothing
+		    Return "LANGUAGESTRING"
 	    End Get
     End Property
     ''' <summary>
@@ -174,61 +169,61 @@ Public Class clsSystemTableBase
     ''' </summary>
     Public  overridable ReadOnly  Property 	cLINKMAILLISTDEPARTMENT() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKMAILLISTDEPARTMENT"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKMAILLISTPERSON() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKMAILLISTPERSON"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKMETADATAPROFILE() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKMETADATAPROFILE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKMETADATAPROFILESUPPLEMENTALMARKUP() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKMETADATAPROFILESUPPLEMENTALMARKUP"
 	    End Get
     End Property
     
     Public  overridable ReadOnly  Property 	cLINKMETADATAPROFILECODES() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKMETADATAPROFILECODES"
 	    End Get
     End Property
 
     Public  overridable ReadOnly  Property 	cLINKPROFILEACCESSGROUP() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKPROFILEACCESSGROUP"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKTITLETITLE() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKTITLETITLE"
 	    End Get
     End Property
 
     Public  overridable ReadOnly  Property 	cLINKRETENTIONCODERETENTIONCODE() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKRETENTIONCODERETENTIONCODE"
 	    End Get
     End Property
 
     Public  overridable ReadOnly  Property 	cLINKCORPORATEVOCABULARYPREFERREDTERMS() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKCORPORATEVOCABULARYPREFERREDTERMS"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKCORPORATEVOCABULARYBROADERNARROWER() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKCORPORATEVOCABULARYBROADERNARROWER"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKCORPORATEVOCABULARYRELATEDTERMS() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKCORPORATEVOCABULARYRELATEDTERMS"
 	    End Get
     End Property
     ''' <summary>
@@ -237,232 +232,232 @@ Public Class clsSystemTableBase
     ''' </summary>
     Public  overridable ReadOnly  Property 	cTABLEMETHOD() as string 
 	    Get
-		    Return Nothing
+		    Return "TABLEMETHOD"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKTACITCORPORATEVOCABULARY() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKTACITCORPORATEVOCABULARY"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKTACITENTITY() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKTACITENTITY"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKTACITPERSON() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKTACITPERSON"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKDEPARTMENTDIVISIONLOCATION() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKDEPARTMENTDIVISIONLOCATION"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKMETADATAPROFILEWORKFLOW() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKMETADATAPROFILEWORKFLOW"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKTACITPRODUCTSERVICE() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKTACITPRODUCTSERVICE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKTACITWWW() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKTACITWWW"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKSECURITYGROUPTABLE() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKSECURITYGROUPTABLE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKSECURITYGROUPTABLEMETHOD() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKSECURITYGROUPTABLEMETHOD"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKSECURITYGROUPFIELD() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKSECURITYGROUPFIELD"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKSECURITYGROUPSECURITY() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKSECURITYGROUPSECURITY"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKSOLICITATIONCORPORATEVOCABULARY() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKSOLICITATIONCORPORATEVOCABULARY"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKSOLICITATIONMAILLIST() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKSOLICITATIONMAILLIST"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKUIFORMBUTTON() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKUIFORMBUTTON"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKUIFORMCAPTION() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKUIFORMCAPTION"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKUIFORMERRORMESSAGE() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKUIFORMERRORMESSAGE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLINKUIFORMMETHOD() as string 
 	    Get
-		    Return Nothing
+		    Return "LINKUIFORMMETHOD"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLOCATION() as string 
 	    Get
-		    Return Nothing
+		    Return "LOCATION"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cMAILLIST() as string 
 	    Get
-		    Return Nothing
+		    Return "MAILLIST"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cMEDIATYPE() as string 
 	    Get
-		    Return Nothing
+		    Return "MEDIATYPE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cMETADATAPROFILE() as string 
 	    Get
-		    Return Nothing
+		    Return "METADATAPROFILE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cMETHOD() as string 
 	    Get
-		    Return Nothing
+		    Return "METHOD"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cMOVEMENT() as string 
 	    Get
-		    Return Nothing
+		    Return "MOVEMENT"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cPARAMETER() as string 
 	    Get
-		    Return Nothing
+		    Return "PARAMETER"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cPERIOD() as string 
 	    Get
-		    Return Nothing
+		    Return "PERIOD"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cPERSON() as string 
 	    Get
-		    Return Nothing
+		    Return "PERSON"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cPRODUCT() as string 
 	    Get
-		    Return Nothing
+		    Return "PRODUCT"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cPRODUCTSERVICE() as string 
 	    Get
-		    Return Nothing
+		    Return "PRODUCTSERVICE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cRECORDCATEGORY() as string 
 	    Get
-		    Return Nothing
+		    Return "RECORDCATEGORY"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cREQUEST() as string 
 	    Get
-		    Return Nothing
+		    Return "REQUEST"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cRETENTIONCODE() as string 
 	    Get
-		    Return Nothing
+		    Return "RETENTIONCODE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSECURITY() as string 
 	    Get
-		    Return Nothing
+		    Return "SECURITY"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSECURITYGROUP() as string 
 	    Get
-		    Return Nothing
+		    Return "SECURITYGROUP"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSECURITYGROUPMETHOD() as string 
 	    Get
-		    Return Nothing
+		    Return "SECURITYGROUPMETHOD"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSERIES() as string 
 	    Get
-		    Return Nothing
+		    Return "SERIES"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSERVICE() as string 
 	    Get
-		    Return Nothing
+		    Return "SERVICE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSOLICITATION() as string 
 	    Get
-		    Return Nothing
+		    Return "SOLICITATION"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSPACE() as string 
 	    Get
-		    Return Nothing
+		    Return "SPACE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSUPPLEMENTALMARKUP() as string 
 	    Get
-		    Return Nothing
+		    Return "SUPPLEMENTALMARKUP"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCODES() as string 
 	    Get
-		    Return Nothing
+		    Return "CODES"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSTOREDPROCEDURE() as string 
 	    Get
-		    Return Nothing
+		    Return "STOREDPROCEDURE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSTRING() as string 
 	    Get
-		    Return Nothing
+		    Return "STRING"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cTABLE() as string 
 	    Get
-		    Return Nothing
+		    Return "TABLE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cTACIT() as string 
 	    Get
-		    Return Nothing
+		    Return "TACIT"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cTKQUEUE() as string 
 	    Get
-		    Return Nothing
+		    Return "TKQUEUE"
 	    End Get
     End Property
     ''' <summary>
@@ -471,89 +466,89 @@ Public Class clsSystemTableBase
     ''' </summary>
     Public  overridable ReadOnly  Property 	[cTYPE]() as string 
 	    Get
-		    Return Nothing
+		    Return "TYPE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cUIFORM() as string 
 	    Get
-		    Return Nothing
+		    Return "UIFORM"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cUSERGROUP() as string 
 	    Get
-		    Return Nothing
+		    Return "USERGROUP"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cUSERPROFILE() as string 
 	    Get
-		    Return Nothing
+		    Return "USERPROFILE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cWEIGHTING() as string 
 	    Get
-		    Return Nothing
+		    Return "WEIGHTING"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cWWW() as string 
 	    Get
-		    Return Nothing
+		    Return "WWW"
 	    End Get
     End Property
     
     ''' <summary>
     ''' The underscore is part of this name, and it is the only name in the region that has one. An
     ''' override spelled without the underscore matches nothing here. Declared with Overrides it
-    ''' fails to compile, and declared without it, the base version here keeps returning Nothing.
+    ''' fails to compile, and declared without it, the base version here keeps its own name.
     ''' </summary>
     Public  overridable ReadOnly  Property 	cSCHEDULED_TASK() as string 
 	    Get
-		    Return Nothing
+		    Return "SCHEDULED_TASK"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cTRIGGER() as string 
 	    Get
-		    Return Nothing
+		    Return "TRIGGER"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cTRIGGERCOLUMN() as string 
 	    Get
-		    Return Nothing
+		    Return "TRIGGERCOLUMN"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cTYPEFIELDINFO() as string 
 	    Get
-		    Return Nothing
+		    Return "TYPEFIELDINFO"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cTYPEFIELDLINKINFO() as string 
 	    Get
-		    Return Nothing
+		    Return "TYPEFIELDLINKINFO"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cK1CONFIGURATION() as string 
 	    Get
-		    Return Nothing
+		    Return "K1CONFIGURATION"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSAVEDREPORT() as string 
 	    Get
-		    Return Nothing
+		    Return "SAVEDREPORT"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cSAVEDSEARCH() as string 
 	    Get
-		    Return Nothing
+		    Return "SAVEDSEARCH"
 	    End Get
     End Property
 
 	Public  overridable ReadOnly  Property 	cAUDITTRAIL() as string 
 	    Get
-		    Return Nothing
+		    Return "AUDITTRAIL"
 	    End Get
     End Property
 	Public  overridable ReadOnly  Property 	cERROR() as string 
 	    Get
-		    Return Nothing
+		    Return "ERROR"
 	    End Get
     End Property
 	''' <summary>
@@ -562,138 +557,138 @@ Public Class clsSystemTableBase
 	''' </summary>
 	Public  overridable ReadOnly  Property 	cTask() as string 
 	    Get
-		    Return Nothing
+		    Return "Task"
 	    End Get
     End Property
 
     Public  overridable ReadOnly  Property 	cTITLE() as string 
 	    Get
-		    Return Nothing
+		    Return "TITLE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cHELPSCREEN() as string 
 	    Get
-		    Return Nothing
+		    Return "HELPSCREEN"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cLICENCEFILE() as string 
 	    Get
-		    Return Nothing
+		    Return "LICENCEFILE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cVITALRECORD() as string 
 	    Get
-		    Return Nothing
+		    Return "VITALRECORD"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cXCHANGEIMPORT() as string 
 	    Get
-		    Return Nothing
+		    Return "XCHANGEIMPORT"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cXCHANGEEXPORT() as string 
 	    Get
-		    Return Nothing
+		    Return "XCHANGEEXPORT"
 	    End Get
     End Property
 
     ''' <summary>
     ''' The cCAPTURE names below are separate members from cCAPTION and cEDOC, even though they
-    ''' share leading letters. Each one returns Nothing until it is overridden on its own.
+    ''' share leading letters. Each one is overridden on its own.
     ''' </summary>
     Public  overridable ReadOnly  Property 	cCAPTUREADMINEMAILS() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTUREADMINEMAILS"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTUREAGENTS() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTUREAGENTS"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTURECONFIGURATION() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTURECONFIGURATION"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTUREEDOCATTRIBUTES() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTUREEDOCATTRIBUTES"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTUREEXCEPTIONS() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTUREEXCEPTIONS"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTUREEXTENSIONS() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTUREEXTENSIONS"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTUREFILTERS() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTUREFILTERS"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTUREFILTERRULES() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTUREFILTERRULES"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTUREKEYWORDS() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTUREKEYWORDS"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTURELINEPARAGRAPH() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTURELINEPARAGRAPH"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTURELINKRULETAGS() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTURELINKRULETAGS"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTUREQUEUE() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTUREQUEUE"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTURERULES() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTURERULES"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTURERULESSEEDLIST() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTURERULESSEEDLIST"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTURESEEDLIST() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTURESEEDLIST"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTURESTATISTICS() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTURESTATISTICS"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTURESTOPWORDS() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTURESTOPWORDS"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTURETAGS() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTURETAGS"
 	    End Get
     End Property
     Public  overridable ReadOnly  Property 	cCAPTURESYSINFO() as string 
 	    Get
-		    Return Nothing
+		    Return "CAPTURESYSINFO"
 	    End Get
     End Property
 

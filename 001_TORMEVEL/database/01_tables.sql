@@ -1,0 +1,66 @@
+-- TORMEVEL schema (MariaDB dialect, sql_mode=MSSQL): the tables the data layer itself reads and
+-- writes. Loaded in name order by stubs/sqlserver/start.sh --load.
+
+-- The users who sign in (clsProfile; SPSys_Login_Get_Item, SPSys_Profile_Get_Default).
+CREATE TABLE UserProfile (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  UserName NVARCHAR(50) NOT NULL UNIQUE,
+  Password NVARCHAR(50) NOT NULL,
+  FirstName NVARCHAR(50) NULL,
+  LastName NVARCHAR(50) NULL,
+  Language INT NULL,
+  EnableScan BIT NOT NULL DEFAULT 0,
+  IsAdministrator BIT NOT NULL DEFAULT 0,
+  DisplayTableList BIT NOT NULL DEFAULT 0,
+  IsGEMAdmin BIT NOT NULL DEFAULT 0,
+  IsCaptureAdmin BIT NOT NULL DEFAULT 0,
+  IsDefault BIT NOT NULL DEFAULT 0
+);
+
+-- Values the application shows or reads by ID (clsSystemVariables).
+CREATE TABLE SystemVariable (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  Value NVARCHAR(4000) NULL
+);
+
+-- The schema version (clsDatabaseBase.GetDatabaseVersion).
+CREATE TABLE DatabaseVersion (
+  Version INT NOT NULL
+);
+
+-- The server and versions each audit record was written under (clsAuditTrail).
+CREATE TABLE SystemInformation (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  DatabaseName NVARCHAR(255) NULL,
+  ServerName NVARCHAR(255) NULL,
+  DBName NVARCHAR(255) NULL,
+  Template NVARCHAR(50) NULL,
+  Version NVARCHAR(50) NULL,
+  VersionType NVARCHAR(50) NULL
+);
+
+-- One record per log on, log off, failed log on or audited table method (clsAuditTrail).
+CREATE TABLE AuditTrail (
+  ID INT PRIMARY KEY,
+  UserName NVARCHAR(50) NULL,
+  Date DATE NULL,
+  Time NVARCHAR(5) NULL,
+  ExternalID NVARCHAR(50) NULL,
+  DatabaseName NVARCHAR(255) NULL,
+  ApplicationVersion NVARCHAR(50) NULL,
+  CreatedByApplication NVARCHAR(100) NULL,
+  UserFullName NVARCHAR(110) NULL,
+  Operation NVARCHAR(20) NULL,
+  MethodID INT NULL,
+  TableID INT NULL
+);

@@ -1,0 +1,72 @@
+-- The generic SPSys_ procedures of clsSystemStoredProcedureBase, called by clsDatabaseBase with
+-- @-parameters of the same names. Table and field names arrive as values and are quoted here.
+DELIMITER //
+
+-- One row of any table by ID.
+CREATE PROCEDURE SPSys_Get_Item(IN TableName VARCHAR(128), IN ID INT)
+BEGIN
+  SET @sql = CONCAT('SELECT * FROM `', REPLACE(TableName, '`', ''), '` WHERE ID = ?');
+  SET @id = ID;
+  PREPARE stmt FROM @sql;
+  EXECUTE stmt USING @id;
+  DEALLOCATE PREPARE stmt;
+END //
+
+-- The rows of a table whose FieldName holds ID; every row when no field is named.
+CREATE PROCEDURE SPSys_Get_List(IN TableName VARCHAR(128), IN FieldName VARCHAR(128), IN ID INT)
+BEGIN
+  IF FieldName IS NULL OR FieldName = '' THEN
+    SET @sql = CONCAT('SELECT * FROM `', REPLACE(TableName, '`', ''), '` ORDER BY ID');
+    PREPARE stmt FROM @sql;
+    EXECUTE stmt;
+  ELSE
+    SET @sql = CONCAT('SELECT * FROM `', REPLACE(TableName, '`', ''), '` WHERE `', REPLACE(FieldName, '`', ''), '` = ? ORDER BY ID');
+    SET @id = ID;
+    PREPARE stmt FROM @sql;
+    EXECUTE stmt USING @id;
+  END IF;
+  DEALLOCATE PREPARE stmt;
+END //
+
+-- The profile whose user name and password both match; no row otherwise.
+CREATE PROCEDURE SPSys_Login_Get_Item(IN UserName VARCHAR(50), IN Password VARCHAR(50))
+BEGIN
+  SELECT * FROM UserProfile p WHERE p.UserName = UserName AND BINARY p.Password = BINARY Password;
+END //
+
+-- The profile marked as the default one.
+CREATE PROCEDURE SPSys_Profile_Get_Default(IN ReturnType VARCHAR(50))
+BEGIN
+  SELECT * FROM UserProfile p WHERE p.IsDefault = 1 ORDER BY p.ID LIMIT 1;
+END //
+
+-- A new row with the columns every data object has; the new row comes back.
+CREATE PROCEDURE SPSys_Insert(IN TableName VARCHAR(128), IN ID INT, IN ExternalID VARCHAR(50), IN SecurityID INT, IN TypeID INT)
+BEGIN
+  SET @sql = CONCAT('INSERT INTO `', REPLACE(TableName, '`', ''), '` (ExternalID, SecurityID, TypeID) VALUES (?, ?, ?)');
+  SET @ext = ExternalID, @sec = SecurityID, @typ = TypeID;
+  PREPARE stmt FROM @sql;
+  EXECUTE stmt USING @ext, @sec, @typ;
+  DEALLOCATE PREPARE stmt;
+  SET @id = LAST_INSERT_ID();
+  SET @sql = CONCAT('SELECT * FROM `', REPLACE(TableName, '`', ''), '` WHERE ID = ?');
+  PREPARE stmt FROM @sql;
+  EXECUTE stmt USING @id;
+  DEALLOCATE PREPARE stmt;
+END //
+
+-- The common columns of one row by ID; the row comes back.
+CREATE PROCEDURE SPSys_Update(IN TableName VARCHAR(128), IN ID INT, IN ExternalID VARCHAR(50), IN SecurityID INT, IN TypeID INT)
+BEGIN
+  SET @sql = CONCAT('UPDATE `', REPLACE(TableName, '`', ''), '` SET ExternalID = ?, SecurityID = ?, TypeID = ? WHERE ID = ?');
+  SET @ext = ExternalID, @sec = SecurityID, @typ = TypeID, @id = ID;
+  PREPARE stmt FROM @sql;
+  EXECUTE stmt USING @ext, @sec, @typ, @id;
+  DEALLOCATE PREPARE stmt;
+  SET @sql = CONCAT('SELECT * FROM `', REPLACE(TableName, '`', ''), '` WHERE ID = ?');
+  PREPARE stmt FROM @sql;
+  EXECUTE stmt USING @id;
+  DEALLOCATE PREPARE stmt;
+END //
+
+DELIMITER ;
