@@ -10,7 +10,7 @@ CREATE TABLE UserProfile (
   TypeID INT NULL,
   UniqueIdentifier NVARCHAR(50) NULL,
   UserName NVARCHAR(50) NOT NULL UNIQUE,
-  Password NVARCHAR(50) NOT NULL,
+  Password NVARCHAR(50) NULL,
   FirstName NVARCHAR(50) NULL,
   LastName NVARCHAR(50) NULL,
   Language INT NULL,
@@ -63,4 +63,44 @@ CREATE TABLE AuditTrail (
   Operation NVARCHAR(20) NULL,
   MethodID INT NULL,
   TableID INT NULL
+);
+
+-- The tables and fields the application describes (clsTable, clsField; loaded at start into
+-- clsTableInfo by frmLoadApplication.LoadTableInfo).
+CREATE TABLE `Table` (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(128) NOT NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  CaptionID INT NULL
+);
+
+CREATE TABLE Field (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(128) NOT NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  TableID INT NOT NULL,
+  DataType INT NOT NULL,
+  Length INT NOT NULL DEFAULT 0,
+  Scale INT NOT NULL DEFAULT 0,
+  SortOrder INT NOT NULL DEFAULT 0,
+  CaptionID INT NULL
+);
+
+-- The help file of each page, per language (clsHelpScreen; loaded at start).
+CREATE TABLE HelpScreen (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(255) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  Language INT NULL,
+  ProjectName NVARCHAR(100) NULL,
+  ModuleName NVARCHAR(255) NULL
 );

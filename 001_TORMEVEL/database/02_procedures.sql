@@ -69,4 +69,10 @@ BEGIN
   DEALLOCATE PREPARE stmt;
 END //
 
+-- The link tables among the described tables.
+CREATE PROCEDURE SPSys_LinkTable_Get_List()
+BEGIN
+  SELECT * FROM `Table` t WHERE t.Name LIKE 'Link%' ORDER BY t.ID;
+END //
+
 DELIMITER ;

@@ -59,11 +59,11 @@ Public Class clsFormError
         Session.Remove("ERROR_COLLECTION")
 
 #If gcDEBUG Then
-		Me.lblTrace.Text = Me.lblTrace.Text & ",btnLogin_Click:Redirecting To /clsFormError.aspx"
+		Me.lblTrace.Text = Me.lblTrace.Text & ",btnLogin_Click:Redirecting To " & clsSystemUIForms.cERROR
 #End If
 
 		' Response.Redirect ends the current response, so nothing after this line runs.
-		Response.Redirect("/clsFormError.aspx")
+		Response.Redirect(clsSystemUIForms.cERROR)
 	End Sub
 
 End Class

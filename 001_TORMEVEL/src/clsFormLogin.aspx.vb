@@ -38,15 +38,19 @@ Partial Public Class clsFormLogin
 
 	End Sub
 
-	Protected Sub UpdateUIControls()
+	Private Sub Page_PreInit(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreInit
 
-		'load colouring
+		'load colouring (ASP.NET takes a page's theme only until PreInit)
 
 		If Not Session("K1THEME") Is Nothing Then
 			Page.Theme = CStr(Session("K1THEME"))
 		Else
 			Page.Theme = gcsSTANDARDTHEME
 		End If
+
+	End Sub
+
+	Protected Sub UpdateUIControls()
 
 		Me.Page.Title = "ELi Login"
 
@@ -79,6 +83,19 @@ Partial Public Class clsFormLogin
 	End Sub
 
     Private Sub btnLogin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogin.Click
+
+		Dim objProfile As clsProfile = clsProfile.Login(Me.txtUserName.Text, Me.txtPassword.Text, gobjDatabase)
+
+		If objProfile Is Nothing Then
+			' A failed log on is recorded under the default profile, and the user stays here.
+			clsAuditTrail.CreateAuditTrailRecord(clsProfile.GetDefault(gobjDatabase), clsAuditTrail.enumAuditType.UNSUCCESSFULLOGIN)
+			Me.lblMessage.Text = "The user name or password is not correct."
+			Me.trMessage.Visible = True
+		Else
+			Session(gcsSESSION_PROFILE) = objProfile
+			clsAuditTrail.CreateAuditTrailRecord(objProfile, Me.txtUserName.Text)
+			Response.Redirect(clsSystemUIForms.cMAIN)
+		End If
 
     End Sub
 End Class

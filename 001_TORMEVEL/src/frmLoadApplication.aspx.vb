@@ -148,17 +148,17 @@ Public Class frmLoadApplication
     End Sub
 
     ''' <summary>The views of the tables, filled as they are opened.</summary>
-    Private Shared Sub CreateViewDictionary(ByVal Application As System.Web.HttpApplicationState)
+    Friend Shared Sub CreateViewDictionary(ByVal Application As System.Web.HttpApplicationState)
         Application("Views") = New Hashtable
     End Sub
 
     ''' <summary>The database's stored procedures, which users call as functions.</summary>
-    Private Shared Sub CreateUserFunctionDictionary(ByVal objDatabase As clsDatabaseBase, ByVal Application As System.Web.HttpApplicationState)
+    Friend Shared Sub CreateUserFunctionDictionary(ByVal objDatabase As clsDatabaseBase, ByVal Application As System.Web.HttpApplicationState)
         Application("UserFunctions") = clsStoredProcedure.GetList(objDatabase)
     End Sub
 
     ''' <summary>The help screens, which clsHelpScreen.GetHelpFile reads.</summary>
-    Private Shared Sub CreateHelpDictionary(ByVal objDatabase As clsDatabaseBase, ByVal Application As System.Web.HttpApplicationState)
+    Friend Shared Sub CreateHelpDictionary(ByVal objDatabase As clsDatabaseBase, ByVal Application As System.Web.HttpApplicationState)
         Application("HelpScreens") = clsHelpScreen.GetList(objDatabase)
     End Sub
 
@@ -175,6 +175,15 @@ Public Class frmLoadApplication
         '// If appvariables exists then exit
         If Not Application("AppVariables") Is Nothing Then Exit Sub
         If Not Application("AppVariablesXML") Is Nothing Then Exit Sub
+
+        '// The variables are the SystemVariable rows: one element per variable, named by it,
+        '// holding its value.
+        Dim objXMLDoc As New XmlDocument
+        objXMLDoc.AppendChild(objXMLDoc.CreateElement("AppVariables"))
+        For Each objDR As DataRow In gobjDatabase.GetList(clsSystemVariables.cTABLE_NAME, "", 0).Rows
+            objXMLDoc.DocumentElement.AppendChild(objXMLDoc.CreateElement(XmlConvert.EncodeName(CStr(objDR("Name"))))).InnerText = CStr(IfNull(objDR("Value"), ""))
+        Next
+        Application("AppVariablesXML") = objXMLDoc
 
     End Sub
 
@@ -194,6 +203,16 @@ Public Class frmLoadApplication
     End Function
 
     Public Shared Sub LoadTableInfo(ByVal objDatabase As TORMEVEL.clsDatabaseBase, ByVal objTableInfo As TORMEVEL.clsTableInfo)
+
+        '// Tables and fields of the database, its stored procedures and link tables.
+        objTableInfo.Tables = New clsTableDictionary
+        objTableInfo.Tables.LoadAll()
+        objTableInfo.Fields = New clsFieldDictionary
+        For Each objDR As DataRow In objDatabase.GetList(objDatabase.SystemTable.cFIELD, "", 0).Rows
+            objTableInfo.Fields.Add(objDR("ID").ToString, CType(ObjectDBCommands.CreateFromRow(GetType(clsField), objDR, objDatabase), clsField))
+        Next
+        objTableInfo.StoredProcedures = clsStoredProcedure.GetList(objDatabase)
+        objTableInfo.LinkTables = objDatabase.GetDataTable(objDatabase.SystemStoredProcedure.cLINKTABLE_GETLIST)
 
     End Sub
 
