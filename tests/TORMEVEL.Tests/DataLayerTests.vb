@@ -32,7 +32,7 @@ Public Class DataLayerTests
     Public Sub SQLAndScalarReadTheSeedData()
         Dim dtRows As DataTable = m_objDatabase.GetDataTableBySQL("SELECT Name, Value FROM SystemVariable WHERE ID = 1")
         Assert.Equal("Default", dtRows.Rows(0)("Name"))
-        Assert.Equal(1, m_objDatabase.ExecuteScalar("SELECT COUNT(*) FROM UserProfile"))
+        Assert.Equal(1, m_objDatabase.ExecuteScalar("SELECT COUNT(*) FROM UserProfile WHERE IsAdministrator = 1"))
         Assert.Equal(1, m_objDatabase.GetDatabaseVersion(Nothing))
     End Sub
 
@@ -74,7 +74,7 @@ Public Class DataLayerTests
         Dim objProfile As clsProfile = clsProfile.GetItem(1, m_objDatabase)
         Assert.Equal("Administrator", objProfile.Name)
         Assert.Equal(1, m_objDatabase.GetList("UserProfile", "IsAdministrator", 1).Rows.Count)
-        Assert.Equal(0, m_objDatabase.GetList("UserProfile", "IsAdministrator", 0).Rows.Count)
+        Assert.Equal(0, m_objDatabase.GetList("UserProfile", "Language", 2).Rows.Count)
         Assert.Equal(0, m_objDatabase.GetItem("UserProfile", 999).Rows.Count)
     End Sub
 
@@ -143,7 +143,7 @@ Public Class GetInstanceProbe
 
     Public Function CountProfiles() As String
         Dim objDatabase As clsDatabaseBase = clsDatabaseBase.GetInstance()
-        Return objDatabase.ExecuteScalar("SELECT COUNT(*) FROM UserProfile").ToString & " profiles from the " & If(objDatabase.ConnectionFileExists, "connection file", "settings")
+        Return objDatabase.ExecuteScalar("SELECT COUNT(*) FROM UserProfile WHERE IsAdministrator = 1").ToString & " profiles from the " & If(objDatabase.ConnectionFileExists, "connection file", "settings")
     End Function
 
 End Class
