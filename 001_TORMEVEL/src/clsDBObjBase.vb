@@ -184,12 +184,7 @@ Public MustInherit Class clsDBObjBase
 				Throw New ArgumentException("Unknown query " & strQueryName, "strQueryName")
 		End Select
 
-		Dim strProcedure As String = objDatabase.SystemStoredProcedure.cPROFILE_GETDEFAULT
-		Dim colParams As New clsDBIParameterCollection
-		For Each objEntry As DictionaryEntry In colValues
-			colParams.Add(objDatabase.CreateCommandParameter(CStr(objEntry.Key), objEntry.Value))
-		Next
-		Return FirstObject(objDatabase.GetDataTable(strProcedure, colParams), objCreator, objDatabase)
+		Return FirstObject(objDatabase.GetDataTable(objDatabase.SystemStoredProcedure.cPROFILE_GETDEFAULT, objDatabase.ParameterCollection(arrNameValues)), objCreator, objDatabase)
 	End Function
 
 	''' <summary>
@@ -238,13 +233,11 @@ Public MustInherit Class clsDBObjBase
 
 	Public Overridable Sub Save(ByVal objTransaction As clsTransaction)
 		Dim blnInsert As Boolean = (m_intID = 0 OrElse m_intID = clsDBConstants.cintNULL_INT)
-		Dim colParams As New clsDBIParameterCollection
 		With m_objDatabase
-			colParams.Add(.CreateCommandParameter("TableName", Me.TableName))
-			colParams.Add(.CreateCommandParameter("ID", If(blnInsert, 0, m_intID)))
-			colParams.Add(.CreateCommandParameter("ExternalID", clsDatabaseBase.CheckNullValue(m_strExternalID, clsDBConstants.cstrNULL_STR)))
-			colParams.Add(.CreateCommandParameter("SecurityID", clsDatabaseBase.CheckNullValue(m_intSecurityID, clsDBConstants.cintNULL_INT)))
-			colParams.Add(.CreateCommandParameter("TypeID", clsDatabaseBase.CheckNullValue(m_intTypeID, clsDBConstants.cintNULL_INT)))
+			Dim colParams As clsDBIParameterCollection = .ParameterCollection("TableName", Me.TableName, "ID", If(blnInsert, 0, m_intID), _
+			 "ExternalID", clsDatabaseBase.CheckNullValue(m_strExternalID, clsDBConstants.cstrNULL_STR), _
+			 "SecurityID", clsDatabaseBase.CheckNullValue(m_intSecurityID, clsDBConstants.cintNULL_INT), _
+			 "TypeID", clsDatabaseBase.CheckNullValue(m_intTypeID, clsDBConstants.cintNULL_INT))
 			Dim dtResult As DataTable = .GetDataTable(If(blnInsert, .SystemStoredProcedure.cINSERT, .SystemStoredProcedure.cUPDATE), colParams, objTransaction)
 			If blnInsert AndAlso dtResult IsNot Nothing AndAlso dtResult.Rows.Count > 0 Then m_intID = CInt(dtResult.Rows(0)(0))
 		End With

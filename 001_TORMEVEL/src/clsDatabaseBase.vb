@@ -338,10 +338,7 @@ Public MustInherit Class clsDatabaseBase
 	''' returned by BeginTransaction.
 	''' </summary>
 	Public Function GetItem(ByVal strTable As String, ByVal intID As Integer, ByVal objTransaction As clsTransaction) As DataTable
-		Dim colParams As New clsDBIParameterCollection
-		colParams.Add(CreateCommandParameter("TableName", strTable))
-		colParams.Add(CreateCommandParameter("ID", intID))
-		Return GetDataTable(SystemStoredProcedure.cGETITEM, colParams, objTransaction)
+		Return GetDataTable(SystemStoredProcedure.cGETITEM, ParameterCollection("TableName", strTable, "ID", intID), objTransaction)
 	End Function
 
 	' ***********************************************************************************
@@ -362,11 +359,7 @@ Public MustInherit Class clsDatabaseBase
 
 	Public Function GetList(ByVal strTable As String, ByVal strFieldName As String, ByVal intByID As Integer, ByVal objTransaction As clsTransaction) As DataTable
 		' With no field name every row of the table is listed.
-		Dim colParams As New clsDBIParameterCollection
-		colParams.Add(CreateCommandParameter("TableName", strTable))
-		colParams.Add(CreateCommandParameter("FieldName", strFieldName))
-		colParams.Add(CreateCommandParameter("ID", intByID))
-		Return GetDataTable(SystemStoredProcedure.cGETLIST, colParams, objTransaction)
+		Return GetDataTable(SystemStoredProcedure.cGETLIST, ParameterCollection("TableName", strTable, "FieldName", strFieldName, "ID", intByID), objTransaction)
 	End Function
 
 	' ********************************************************************************
@@ -408,10 +401,7 @@ Public MustInherit Class clsDatabaseBase
 	'Purpose: Executes a stored procedure and returns a DataTable.
 	'============================================================================
 	Public Function GetDataTableByField(ByVal objDatabase As clsDatabaseBase, ByVal strStoredProcedure As String, ByVal strTable As String, ByVal strField As String, ByVal objValue As Object, Optional ByVal objTransaction As clsTransaction = Nothing) As DataTable
-		Dim colParams As New clsDBIParameterCollection
-		colParams.Add(objDatabase.CreateCommandParameter("TableName", strTable))
-		colParams.Add(objDatabase.CreateCommandParameter(strField, objValue))
-		Return objDatabase.GetDataTable(strStoredProcedure, colParams, objTransaction)
+		Return objDatabase.GetDataTable(strStoredProcedure, objDatabase.ParameterCollection("TableName", strTable, strField, objValue), objTransaction)
 	End Function
 
 	' **************************************************************************
@@ -420,10 +410,7 @@ Public MustInherit Class clsDatabaseBase
 	' **************************************************************************
 
 	Public Function Login(ByVal strUserName As String, ByVal strPassword As String) As DataTable
-		Dim colParams As New clsDBIParameterCollection
-		colParams.Add(CreateCommandParameter("UserName", strUserName))
-		colParams.Add(CreateCommandParameter("Password", strPassword))
-		Return GetDataTable(SystemStoredProcedure.cLOGIN, colParams)
+		Return GetDataTable(SystemStoredProcedure.cLOGIN, ParameterCollection("UserName", strUserName, "Password", strPassword))
 	End Function
 
 	'****************************************************************************
@@ -632,9 +619,7 @@ Public MustInherit Class clsDatabaseBase
 	'****************************************************************************
 	
 	Public Function GetSequenceInfo(ByVal intAutoNumberID As Integer, ByVal colMasks As clsMaskObjDictionary) As DataTable
-		Dim colParams As New clsDBIParameterCollection
-		colParams.Add(CreateCommandParameter("AutoNumberID", intAutoNumberID))
-		Return GetDataTable(SystemStoredProcedure.cGETMULTIPLESEQUENCE, colParams)
+		Return GetDataTable(SystemStoredProcedure.cGETMULTIPLESEQUENCE, ParameterCollection("AutoNumberID", intAutoNumberID))
 	End Function
 
 #End Region
@@ -691,12 +676,18 @@ Public MustInherit Class clsDatabaseBase
 #Region "Auto-number and auto-fill procedures"
 	''' <summary>Runs one of the auto-number or auto-fill procedures with its origin and values.</summary>
 	Private Function ExecStoredFunction(ByVal strName As String, ByVal eOrigin As clsOrigin.OriginTypes, ByVal ParamArray arrNameValues() As Object) As DataTable
-		Dim colParams As New clsDBIParameterCollection
+		Dim colParams As clsDBIParameterCollection = ParameterCollection(arrNameValues)
 		colParams.Add(CreateCommandParameter("Origin", CInt(eOrigin)))
+		Return GetDataTable(strName, colParams)
+	End Function
+
+	''' <summary>Command parameters from name, value pairs, in that order.</summary>
+	Public Function ParameterCollection(ByVal ParamArray arrNameValues() As Object) As clsDBIParameterCollection
+		Dim colParams As New clsDBIParameterCollection
 		For intLoop As Integer = 0 To arrNameValues.Length - 2 Step 2
 			colParams.Add(CreateCommandParameter(CStr(arrNameValues(intLoop)), arrNameValues(intLoop + 1)))
 		Next
-		Return GetDataTable(strName, colParams)
+		Return colParams
 	End Function
 
 	''' <summary>The objects of objType built from the rows, in a new dictionary of objDictionaryType keyed by ID.</summary>
