@@ -11,3 +11,6 @@ INSERT INTO UserProfile (Name, UserName, Password, FirstName, LastName, Language
 VALUES ('Default', 'default', NULL, '', 'Not logged on', 1, 1);
 
 INSERT INTO SystemVariable (ID, Name, Value) VALUES (1, 'Default', 'Welcome to TORMEVEL. Please log in to continue.');
+
+-- The tables the start page lists (their captions are their names until a caption is given).
+INSERT INTO `Table` (Name) VALUES ('AuditTrail'), ('SystemVariable');

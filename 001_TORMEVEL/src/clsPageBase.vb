@@ -238,8 +238,11 @@ Public Class clsPageBase
 
     End Function
 
-    Public Sub NavigateToPage(ByVal strURL As String)
+    ''' <summary>The page's form name (for example "frmMain").</summary>
+    Public Property FormID() As String
 
+    Public Sub NavigateToPage(ByVal strURL As String)
+        Response.Redirect(strURL)
     End Sub
 
     Public Sub NavigateToPage(ByVal strURL As String, ByVal strTable As String)

@@ -87,6 +87,33 @@ Public Class clsString
   ''' <param name="objDatabase">The database object.</param>
   ''' <returns>The string object.</returns>
   ''' <remarks></remarks>
+  ''' <summary>How many times strPattern occurs in strText from the zero-based position intStart on.</summary>
+  Public Shared Function PatternsCount(ByVal strText As String, ByVal strPattern As String, ByVal intStart As Integer) As Integer
+    Dim intCount As Integer = 0
+    Dim intPos As Integer = strText.IndexOf(strPattern, intStart, StringComparison.Ordinal)
+    While intPos >= 0
+      intCount += 1
+      intPos = strText.IndexOf(strPattern, intPos + strPattern.Length, StringComparison.Ordinal)
+    End While
+    Return intCount
+  End Function
+
+  ''' <summary>
+  ''' Replaces in strText up to intOccurrences occurrences of strPattern found from the zero-based
+  ''' position intStart on with strReplacement, and returns where the first one stood (-1 when there
+  ''' is none). intPass is the caller's pass count, which the replacement itself does not need.
+  ''' </summary>
+  Public Shared Function ReplacePatternFirstOccurrence(ByRef strText As String, ByVal intPass As Integer, ByVal strPattern As String, ByVal intStart As Integer, ByVal strReplacement As String, ByVal intOccurrences As Integer) As Integer
+    Dim intFirst As Integer = strText.IndexOf(strPattern, intStart, StringComparison.Ordinal)
+    Dim intPos As Integer = intFirst
+    While intPos >= 0 AndAlso intOccurrences > 0
+      strText = strText.Substring(0, intPos) & strReplacement & strText.Substring(intPos + strPattern.Length)
+      intOccurrences -= 1
+      intPos = strText.IndexOf(strPattern, intPos + strReplacement.Length, StringComparison.Ordinal)
+    End While
+    Return intFirst
+  End Function
+
   Public Shared Function GetItem(ByVal intID As Integer, ByVal objDatabase As clsDatabaseBase) As clsString
 
     ' CType throws InvalidCastException if GetObjectByID returns anything other than a

@@ -36,6 +36,7 @@ Public Class clsFormMain
 
 	Const m_cCOL_CAPTION As String = "K1_TempCol_Caption"
 	Const m_cCOL_TABLESECURITY As String = "HasTableSecurity"
+	Const m_cCOL_LINKURL As String = "MenuItemLinkUrl"
 
 #Region " Web Form Designer Generated Code "
 
@@ -58,53 +59,87 @@ Public Class clsFormMain
 
 		' Administrators and tool admins see the log-off button relabeled as the admin link.
 		' The click handler below decides where it actually goes.
-		If Me.Security.IsAdmin = True _
-		  OrElse (Me.Security.IsMember(RoleNames.ToolAdmins) = True) Then
-			Me.btnLogoff.ImageUrl = CurrentTheme.ImagePath & "ToolLink.gif"
+		If Me.Profile.IsAdministrator = True _
+		  OrElse (Me.Profile.IsGEMAdministrator = True OrElse Me.Profile.IsCaptureAdministrator = True) Then
+			Me.btnLogoff.ImageUrl = "App_Themes/" & Me.Theme & "/ToolLink.gif"
 			Me.btnLogoff.ToolTip = "K1 Administration."
 			Me.btnLogoff.Text = "K1 Admin"
 		End If
 
 		' This runs on every load. The table list below is bound only on the first load, and
 		' postbacks do not rebind it here.
-		Me.DoUpdateUIControls()
+		Me.PageBase_Load()
 
 		'only update the UI the first time a page is loaded.
 		'IMPORTANT: To avoid session data inconsistency, each page should inherit from clsPageBase() and
 		'our change the properties of each of its controls based on the properties of the relevant components
 		'in the application object during Page_Load().
-		If MyBase.IsFirstLoad() Then
+		If Not MyBase.IsPostBack Then
 			Me.UpdateUIControls()
 		End If
 
 	End Sub
 
 	Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-		clsValidation.SetFocus(Me, "lblList")
+		Me.SetFocus("lblList")
 	End Sub
 
 	Protected Sub UpdateUIControls()
 
-		Dim dtrProfile As Data.DataRow = Me.Security.ProfileDataRow
-		Dim strUnspecifiedLink As String
-
 		Me.lblList.Text = "The following tables were found:"
 
-		'determine a link to use when no partner link is specified.
-		strUnspecifiedLink = TORMEVEL.UnspecifiedLink
-
-		'bind the menu items in the menu structure to the database
-		Me.dgTables.DataSource = Me.TableControls(Tables.Tables_TABLEPREF)
+		'bind the tables the user may open to the grid
+		Me.dgTables.DataSource = Me.TableControls(CType(Application("Tables"), clsTableDictionary))
 		Me.dgTables.DataBind()
 
 	End Sub
 
+	''' <summary>
+	''' The tables the signed-in profile may open, ordered by caption: ID, name, caption, whether the
+	''' table is secured and the link that opens it (its export). Empty when the profile does not
+	''' display the table list.
+	''' </summary>
+	Private Function TableControls(ByVal colTables As clsTableDictionary) As DataView
+
+		Dim dtTables As New DataTable
+		Dim objTable As clsTable
+
+		dtTables.Columns.Add("ID", GetType(Integer))
+		dtTables.Columns.Add("Name", GetType(String))
+		dtTables.Columns.Add(m_cCOL_CAPTION, GetType(String))
+		dtTables.Columns.Add(m_cCOL_TABLESECURITY, GetType(Boolean))
+		dtTables.Columns.Add(m_cCOL_LINKURL, GetType(String))
+
+		If Me.Profile.DisplayTableList Then
+			For Each objTable In colTables.Values
+				If objTable.SecurityID <= 0 OrElse Me.Profile.HasAccess(objTable.SecurityID) Then
+					dtTables.Rows.Add(objTable.ID, objTable.Name, _
+					 If(objTable.CaptionClass Is Nothing, objTable.Name, objTable.CaptionClass.Name), _
+					 objTable.SecurityID > 0, "frmExport.aspx?tableid=" & objTable.ID)
+				End If
+			Next
+		End If
+
+		dtTables.DefaultView.Sort = m_cCOL_CAPTION
+		Return dtTables.DefaultView
+
+	End Function
+
+	''' <summary>The link that opens a table: its caption, titled with its name, to the given address.</summary>
+	Private Function FormatHrefLink(ByVal objTable As clsTable, ByVal strPhysicalName As String, ByVal strURL As String) As String
+
+		Dim strCaption As String = If(objTable.CaptionClass Is Nothing, strPhysicalName, objTable.CaptionClass.Name)
+
+		Return "<a href=""" & HtmlAttributeEncode(strURL) & """ title=""" & HtmlAttributeEncode(strPhysicalName) _
+		 & """ target=""_new"">" & HtmlEncode(strCaption) & "</a>"
+
+	End Function
+
 	Private Sub AddClientScripts()
 
-		Dim strScript As String = "<script language='javascript'  src='../client/" & MyBase.GetClientScriptLanguage() & "frmMain.js" _
-		  & C_CLIENT_SCRIPT_TIMESTAMP & "'></script>"
+		Dim strScript As String = "<script language='javascript'  src='../client/frmMain.js'></script>"
 
-		clsWeb.RegisterClientScriptOnce(Me, "ClientScript_frmMain_ClientScripts", strScript)
+		ClientScript.RegisterClientScriptBlock(Me.GetType(), "ClientScript_frmMain_ClientScripts", strScript)
 
 	End Sub
 
@@ -124,65 +159,36 @@ Public Class clsFormMain
 		Dim intIndex As Integer = Me.dgTables.SelectedIndex
 		Dim strURL As String
 
-		Dim alstTablesAccess As ArrayList = Me.Security.TablePermissions _
-		 .GetDistinctAccessGroupNames(TORMEVEL.Tables.GetConstant(TORMEVEL.Tables.Tables_TABLEPREF))
-
-		' This test also admits members of the tables tool-manager access group, whose button
-		' was not relabeled in Page_Init. They still land on table setup.
-		If (Me.Security.IsAdmin = True) _
-		  OrElse (Me.Security.IsMember(RoleNames.ToolAdmins) = True) _
-		  OrElse (alstTablesAccess.Contains(Groups.ToolMgr_Tables) = True) Then
-			Me.GoToURL("./Admin/frmTableSetup.aspx")
+		' Administrators and tool administrators, whose button was relabeled in Page_Init, land
+		' on table setup.
+		If (Me.Profile.IsAdministrator = True) _
+		  OrElse (Me.Profile.IsGEMAdministrator = True OrElse Me.Profile.IsCaptureAdministrator = True) Then
+			Me.NavigateToPage("./Admin/frmTableSetup.aspx")
 		Else
 
-			' Only an impersonating user is logged off here, under the real profile rather
-			' than the impersonated one. Other users go straight to the new-login page with
-			' their session intact.
-			If Me.Security.Impersonating = True Then
-				Dim objProfile As clsProfile = Me.Security.ProfileSansImpersonation
-				LogOffUser(Me.Application, Me.Session, objProfile, True)
-			End If
+			' Other users are logged off and go to the login page.
+			LogOffUser(Me.Application, Me.Session, Me.Profile, True)
 
-			strURL = "Login/add-new-login.aspx"
-			Me.GoToURL(strURL)
+			strURL = clsSystemUIForms.cLOGIN
+			Me.NavigateToPage(strURL)
 		End If
 
 	End Sub
 
 
 	''' <summary>
-	''' Removes the user's cached entries, session registration and record locks, then clears
-	''' the session. Clear and LogOut run even when the application or session objects are
-	''' missing.
+	''' Ends the user's session (abandoned when asked), clears it and writes the profile's LOGOFF
+	''' audit record. Clear and the audit record run even when the application or session objects
+	''' are missing.
 	''' </summary>
 	Public Shared Sub LogOffUser(ByVal Application As System.Web.HttpApplicationState, ByVal Session As System.Web.SessionState.HttpSessionState, ByVal objProfile As clsProfile, ByVal blnAbandonSession As Boolean)
 
-		Dim appValue As clsApplication = CType(Application(TORMEVEL.Names.Application), clsApplication)
-		Dim udtHash As clsHash = CType(Application(TORMEVEL.Names.GroupHash), clsHash)
-		Dim sessionValue As clsSession = CType(Session(TORMEVEL.Names.Session), clsSession)
-		Dim objSecurity As clsUserInfo = CType(Session("Security"), clsUserInfo)
-
-		If Not (appValue Is Nothing) Then
-			If Not (sessionValue Is Nothing) Then
-				If Not (objSecurity Is Nothing) Then
-					' The role and profile caches are keyed by the UserId of the profile
-					' passed in, which need not be the current session's user.
-					objSecurity.RoleHash.Remove(objProfile.UserId)
-
-					If Not (objSecurity.ProfileHash Is Nothing) Then
-						objSecurity.ProfileHash.Remove(objProfile.UserId)
-					End If
-				End If
-
-				' Locks are released while the session object is still reachable, before any
-				' abandon or clear.
-				appValue.SessionHash.Remove(Session.SessionID)
-				clsDataLayer.CleanUpLockedRecord(sessionValue)
-
+		If Not (Application Is Nothing) Then
+			If Not (Session Is Nothing) Then
 				If (blnAbandonSession) Then
 					Dim strKey As String
 
-					For Each strKey In Session.Keys
+					For Each strKey In New ArrayList(Session.Keys)
 						Session.Item(strKey) = Nothing
 					Next
 
@@ -192,7 +198,7 @@ Public Class clsFormMain
 		End If
 
 		Session.Clear()
-		clsWeb.LogOut()
+		clsAuditTrail.CreateAuditTrailRecord(objProfile, clsAuditTrail.enumAuditType.LOGOFF)
 
 	End Sub
 
@@ -211,7 +217,7 @@ Public Class clsFormMain
 				.Cells(3).Enabled = False
 				.Cells(4).Enabled = False
 
-				.Cells(0).Text = clsK1MenuItem.ReplaceVirtualReferences(.Cells(0).Text, Me.BasePath, Me.AppRelativeVirtualPath)
+				.Cells(0).Text = Me.ResolveClientUrl(.Cells(0).Text)
 
 				' rev#7 code fix
 				' resolve use of "../../../../xxx" by checking number of "../" patterns
@@ -260,8 +266,7 @@ Public Class clsFormMain
 
 	Private Sub dgTables_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles dgTables.ItemDataBound
 
-		Dim lclTableCaption As Tables.Columns.Item
-		Dim objColumn As Tables.Columns.Item
+		Dim lclTableCaption As clsTable
 
 		With e.Item
 
@@ -271,12 +276,12 @@ Public Class clsFormMain
 			OrElse .ItemType = ListItemType.EditItem _
 			OrElse .ItemType = ListItemType.SelectedItem Then
 
-				lclTableCaption = Tables.Columns.Item(CType(e.Item.DataItem, System.Data.DataRowView).Row)
+				lclTableCaption = CType(Application("Tables"), clsTableDictionary).Item(CType(e.Item.DataItem, System.Data.DataRowView).Row()("ID"))
 
 				'Force the icons to be in a table and
 				'add caption to the grid
-				.Cells(0).Text = Me.FormatHrefLink(lclTableCaption, lclTableCaption.PhysicalName, _
-				 CType(CType(e.Item.DataItem, System.Data.DataRowView).Row()(Names.db.MenuItem & Names.db.LinkUrl), String))
+				.Cells(0).Text = Me.FormatHrefLink(lclTableCaption, lclTableCaption.Name, _
+				 CType(CType(e.Item.DataItem, System.Data.DataRowView).Row()(m_cCOL_LINKURL), String))
 			End If
 
 		End With

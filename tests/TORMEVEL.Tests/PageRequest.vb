@@ -1,0 +1,49 @@
+
+' **************************************************************************
+'	PageRequest : runs one handler of a page on a request of its own with a
+'	session, as ProcessRequest would have the page answer it.
+' **************************************************************************
+Public Module PageRequest
+
+    Private Const m_cFLAGS As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    ''' <summary>
+    ''' Gives the page a request for strPage with an empty session, and returns the session. The
+    ''' process is first made the web application at 001_TORMEVEL/src, as its host would, so that
+    ''' the page reads the application's web configuration.
+    ''' </summary>
+    Public Function Open(ByVal objPage As Page, ByVal strPage As String) As SessionState.IHttpSessionState
+        If AppDomain.CurrentDomain.GetData(".appVPath") Is Nothing Then
+            Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
+            Do Until IO.File.Exists(IO.Path.Combine(strRoot, "001_TORMEVEL", "src", "web.config"))
+                strRoot = IO.Path.GetDirectoryName(strRoot.TrimEnd("/"c))
+            Loop
+            AppDomain.CurrentDomain.SetData(".appPath", IO.Path.Combine(strRoot, "001_TORMEVEL", "src") & "/")
+            AppDomain.CurrentDomain.SetData(".appVPath", "/")
+        End If
+        Dim objContext As New HttpContext(New HttpRequest(strPage, "http://127.0.0.1/" & strPage, ""), New HttpResponse(New IO.StringWriter))
+        Dim objSession As New SessionState.HttpSessionStateContainer("test", _
+         New SessionState.SessionStateItemCollection, New HttpStaticObjectsCollection, 20, True, HttpCookieMode.UseCookies, SessionState.SessionStateMode.InProc, False)
+        SessionState.SessionStateUtility.AddHttpSessionStateToContext(objContext, objSession)
+        HttpContext.Current = objContext
+        GetType(Page).GetMethod("SetContext", m_cFLAGS).Invoke(objPage, New Object() {objContext})
+        Return objSession
+    End Function
+
+    ''' <summary>Puts a control where the markup would have put it.</summary>
+    Public Sub SetControl(ByVal objPage As Page, ByVal strName As String, ByVal objControl As Object)
+        objPage.GetType().GetProperty(strName, m_cFLAGS).SetValue(objPage, objControl, Nothing)
+    End Sub
+
+    Public Function GetControl(ByVal objPage As Page, ByVal strName As String) As Object
+        Return objPage.GetType().GetProperty(strName, m_cFLAGS).GetValue(objPage, Nothing)
+    End Function
+
+    ''' <summary>Runs the page's method; returns where it sent the user, or "" when the page stayed.</summary>
+    Public Function Run(ByVal objPage As Page, ByVal strMethod As String, ByVal ParamArray arrArguments() As Object) As String
+        objPage.GetType().GetMethod(strMethod, m_cFLAGS).Invoke(objPage, arrArguments)
+        If objPage.Response.StatusCode <> 302 Then Return ""
+        Return objPage.Response.RedirectLocation
+    End Function
+
+End Module
