@@ -232,6 +232,15 @@ Public Class clsTableLinkInfo
 		End Set
 	End Property
 
+	''' <summary>Whether the link is a read-only one-to-one link, whose selection cannot be changed.</summary>
+	Public Property ReadOnly1to1() As Boolean
+
+	''' <summary>How deep the link stands in the mask (a link of a linked record is one deeper).</summary>
+	Public Property Level() As Integer
+
+	''' <summary>How the link list may be used; "BrowseOnly" lists the records without opening them.</summary>
+	Public Property Mode() As String
+
 	''' <summary>
 	''' Disposes every field, table and caption this object references. That includes tables
 	''' taken from the caller's dictionary in CreateForeignTableInfo, so call this only when

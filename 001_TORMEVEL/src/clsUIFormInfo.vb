@@ -11,4 +11,7 @@ Public Class clsUIFormInfo
         BUTTON = 3
     End Enum
 
+    ''' <summary>The columns a form shows for related records, for link lists that have none of their own.</summary>
+    Public Property RelationDataTable() As DataTable
+
 End Class

@@ -86,10 +86,10 @@ Public Class ucLinkTable
     ''' </summary>
     Private Sub LoadDataTable()
         'Load the table for the current class instance
-        Me.m_objTableLinkInfo.Load()
+        Me.m_objTableLinkInfo.UpdateDataTable()
 
-        If Me.m_objTableLinkInfo.LinkedObjList.TableDefinition.Columns.Count = 0 Then
-            Me.m_objTableLinkInfo.LinkedObjList.TableDefinition = Me.UIFormInfo.RelationDataTable
+        If Me.m_objTableLinkInfo.LinkValues.Columns.Count = 0 Then
+            Me.m_objTableLinkInfo.LinkValues = Me.UIFormInfo.RelationDataTable
         End If
 
     End Sub
@@ -100,11 +100,11 @@ Public Class ucLinkTable
     ''' </summary>
     Public Sub CreateScripts()
         'Lookup onclick
-        Me.btnChangeSelection.Attributes.Add("onclick", "NewSelectTableLink(""" & Me.m_objTableLinkInfo.strLinkName & """, """ & Me.m_objTableLinkInfo.strLinkItemKey & """ ,""" & Me.m_objTableLinkInfo.objStartingObject.objObjectInfo.FieldInDB & """, """ & Me.m_objTableLinkInfo.blnReadOnly1to1 & """, ""Edit"")")
+        Me.btnChangeSelection.Attributes.Add("onclick", "NewSelectTableLink(""" & Me.m_objTableLinkInfo.FieldName & """, """ & Me.m_objTableLinkInfo.ID & """ ,""" & Me.m_objTableLinkInfo.PrimeLinkField.Name & """, """ & Me.m_objTableLinkInfo.ReadOnly1to1 & """, ""Edit"")")
     End Sub
     Private Sub btnChangeSelection_ServerClick(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnChangeSelection.ServerClick
         ' In read-only mode only a message is shown and the selection dialog is not opened.
-        If Me.Page.Session("mediator").controlmode = TORMEVEL.ControlModeTypes.ReadOnly Then
+        If CType(Me.PageBase.PageInfo, clsMaskPageInfo).MaskType = clsMaskPageInfo.enumMaskType.View Then
             Me.m_objPageBase.RegisterStartupScript("TableLinkDialog.ReadOnly", "<script>TableLinkDialog.ReadOnly('Cannot select related record within a search results record!');</script>")
         Else
             ' Clicking btnShowHide from script posts back to its ServerClick, so the selection
@@ -116,20 +116,18 @@ Public Class ucLinkTable
         'We only need to load a new ILinkedObjList if we are rebinding;
         'if this is the first bind then the content must already be available
 
-        Dim objMaskObjList As New clsMaskObjList
-
         ' When the list is Nothing, nothing is bound and the grid keeps what it showed before.
-        If Not Me.m_objTableLinkInfo.LinkedObjList Is Nothing Then      'We are rebinding or we have just loaded the table for the first time
+        If Not Me.m_objTableLinkInfo.LinkValues Is Nothing Then      'We are rebinding or we have just loaded the table for the first time
             'In the rebind, the link may have changed which would change the original select ILinkedObjList
             'If security is set to no access or browse, maskcontrol.ucSearch is hidden and the user is told they have no authority
-            If Me.PageBase.HasSecurity Then
+            Me.m_blnHasSecurity = Me.PageBase.Profile.HasAccess(Me.m_objTableLinkInfo.ForeignTable.SecurityID)
+            If Me.m_blnHasSecurity Then
 
-                objMaskObjList.ConstructDataView(Me.m_objTableLinkInfo.LinkedObjList)
                 ' The view is kept in a field because the paging handlers and ItemCreated read its
                 ' Count. Fields do not survive a postback, so this must run on each request before
                 ' they use it.
-                Me.m_objDataView = objMaskObjList.DataView
-                Me.dgLT_List.DataSource = objMaskObjList.DataView
+                Me.m_objDataView = New DataView(Me.m_objTableLinkInfo.LinkValues)
+                Me.dgLT_List.DataSource = Me.m_objDataView
 
                 ' Runs before DataBind and uses CurrentPageIndex as it stands.
                 Me.EnableDisableTableNavigation()
@@ -179,8 +177,8 @@ Public Class ucLinkTable
             ' This expects the view ImageButton to be the second control in the last column's
             ' cell. The cast fails if the template differs.
             btnViewTableLink = CType(e.Item.Cells(intName).Controls(1), System.Web.UI.WebControls.ImageButton)
-            btnViewTableLink.CommandArgument = Me.m_objTableLinkInfo.objStartingObject.objObjectInfo.FieldInDB
-            btnViewTableLink.Attributes.Add("onclick", "ViewTableLink(""" & Me.TableLinkInfo.strLinkName & """ , """ & Me.TableLinkInfo.strLinkChildFieldName & """, """ & "View" & """, """ & Me.TableLinkInfo.intLevel & """)")
+            btnViewTableLink.CommandArgument = Me.m_objTableLinkInfo.PrimeLinkField.Name
+            btnViewTableLink.Attributes.Add("onclick", "ViewTableLink(""" & Me.TableLinkInfo.FieldName & """ , """ & Me.TableLinkInfo.ForeignLinkField.Name & """, """ & "View" & """, """ & Me.TableLinkInfo.Level & """)")
         End If
     End Sub
 
@@ -193,16 +191,16 @@ Public Class ucLinkTable
     Private Sub dgLT_List_ItemCreated(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles dgLT_List.ItemCreated
         'If this is the pager row and we are allowed to use the details view, add ViewTable to the customcolumn
         'Rather than having an empty row if there is no such column.
-        Dim controlmode As TORMEVEL.ControlModeTypes
+        Dim objMaskPageInfo As clsMaskPageInfo
 
-        controlmode = CType(Me.Page.Session("mediator").controlmode, TORMEVEL.ControlModeTypes)
+        objMaskPageInfo = CType(Me.PageBase.PageInfo, clsMaskPageInfo)
 
-        ' The view button is added to the pager row only when rows exist, the starting object has
-        ' SearchID 0, the mode is not read-only and srtmode is not "BrowseOnly".
-        If e.Item.ItemType = ListItemType.Pager AndAlso Me.m_blnHasSecurity AndAlso Me.m_objDataView.Count <> 0 AndAlso Me.m_objTableLinkInfo.objStartingObject.objObjectInfo.SearchID = 0 AndAlso (controlmode <> ControlModeTypes.ReadOnly AndAlso Me.m_objTableLinkInfo.srtmode <> "BrowseOnly") Then
+        ' The view button is added to the pager row only when rows exist, the mask was not opened
+        ' from search results, the mask is not a view and the link's mode is not "BrowseOnly".
+        If e.Item.ItemType = ListItemType.Pager AndAlso Me.m_blnHasSecurity AndAlso Me.m_objDataView.Count <> 0 AndAlso objMaskPageInfo.SearchPageInfo Is Nothing AndAlso (objMaskPageInfo.MaskType <> clsMaskPageInfo.enumMaskType.View AndAlso Me.m_objTableLinkInfo.Mode <> "BrowseOnly") Then
             Me.m_objButton = New System.Web.UI.WebControls.ImageButton
             m_objButton.ImageUrl = "view.gif"
-            m_objButton.Attributes.Add("onclick", "ViewTableLink(""" & Me.TableLinkInfo.strLinkName & """ , """ & Me.TableLinkInfo.strLinkChildFieldName & """, ""View"",""1"")")
+            m_objButton.Attributes.Add("onclick", "ViewTableLink(""" & Me.TableLinkInfo.FieldName & """ , """ & Me.TableLinkInfo.ForeignLinkField.Name & """, ""View"",""1"")")
             ' The button is rebuilt each time the pager item is created, so its Click handler is
             ' wired again on every postback.
             AddHandler Me.m_objButton.Click, AddressOf btnViewMask_Click
@@ -255,7 +253,7 @@ Public Class ucLinkTable
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' A read-only one-to-one link hides both selection buttons.
-        If Me.m_objTableLinkInfo.blnReadOnly1to1 = True Then
+        If Me.m_objTableLinkInfo.ReadOnly1to1 = True Then
             Me.btnChangeSelection.Visible = False
             Me.btnShowHide.Visible = False
         End If
