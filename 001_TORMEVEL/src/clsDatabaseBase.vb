@@ -592,7 +592,15 @@ Public MustInherit Class clsDatabaseBase
 	'			applied to it
 	' **************************************************************************
 	Public Shared Function GetSecureDataTable(ByVal objTable As clsTable, ByVal objProfile As clsProfile, ByVal colMetadata As clsMaskObjDictionary) As DataTable
+		Dim dtRows As DataTable = objTable.Database.GetDataTableBySQL("SELECT * FROM [" & objTable.Name & "]")
 
+		' A row that carries a security ID is kept only where the profile has that access.
+		If dtRows.Columns.Contains("SecurityID") Then
+			For Each objDR As DataRow In dtRows.Select("SecurityID > 0")
+				If Not objProfile.HasAccess(CInt(objDR("SecurityID"))) Then dtRows.Rows.Remove(objDR)
+			Next
+		End If
+		Return dtRows
 	End Function
 	' **************************************************************************
 	' Name : AppendToCommaString
