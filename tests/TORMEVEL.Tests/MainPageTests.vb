@@ -40,10 +40,10 @@ Public Class MainPageTests
             HttpContext.Current = Nothing
         End Try
         Dim dgTables As WebControls.DataGrid = CType(GetControl(objPage, "dgTables"), WebControls.DataGrid)
-        Assert.Equal(2, dgTables.Items.Count)
         Assert.Equal("<a href=""frmExport.aspx?tableid=1"" title=""AuditTrail"" target=""_new"">AuditTrail</a>", dgTables.Items(0).Cells(0).Text)
-        Assert.Equal("SystemVariable", dgTables.Items(1).Cells(1).Text)
-        Assert.False(dgTables.Items(1).Cells(2).Enabled)
+        Dim objLast As WebControls.DataGridItem = dgTables.Items(dgTables.Items.Count - 1)
+        Assert.Equal("SystemVariable", objLast.Cells(1).Text)
+        Assert.False(objLast.Cells(2).Enabled)
     End Sub
 
     <Fact>

@@ -5,14 +5,17 @@
 ' **************************************************************************
 Public Module PageRequest
 
+    ''' <summary>What the page of the last request wrote.</summary>
+    Public Output As IO.StringWriter
+
     Private Const m_cFLAGS As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
     ''' <summary>
-    ''' Gives the page a request for strPage with an empty session, and returns the session. The
+    ''' Gives the page a request for strPage (with its query) and an empty session, and returns the session. The
     ''' process is first made the web application at 001_TORMEVEL/src, as its host would, so that
     ''' the page reads the application's web configuration.
     ''' </summary>
-    Public Function Open(ByVal objPage As Page, ByVal strPage As String) As SessionState.IHttpSessionState
+    Public Function Open(ByVal objPage As Page, ByVal strPage As String, Optional ByVal strQuery As String = "") As SessionState.IHttpSessionState
         If AppDomain.CurrentDomain.GetData(".appVPath") Is Nothing Then
             Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
             Do Until IO.File.Exists(IO.Path.Combine(strRoot, "001_TORMEVEL", "src", "web.config"))
@@ -21,7 +24,8 @@ Public Module PageRequest
             AppDomain.CurrentDomain.SetData(".appPath", IO.Path.Combine(strRoot, "001_TORMEVEL", "src") & "/")
             AppDomain.CurrentDomain.SetData(".appVPath", "/")
         End If
-        Dim objContext As New HttpContext(New HttpRequest(strPage, "http://127.0.0.1/" & strPage, ""), New HttpResponse(New IO.StringWriter))
+        Output = New IO.StringWriter
+        Dim objContext As New HttpContext(New HttpRequest(strPage, "http://127.0.0.1/" & strPage, strQuery), New HttpResponse(Output))
         Dim objSession As New SessionState.HttpSessionStateContainer("test", _
          New SessionState.SessionStateItemCollection, New HttpStaticObjectsCollection, 20, True, HttpCookieMode.UseCookies, SessionState.SessionStateMode.InProc, False)
         SessionState.SessionStateUtility.AddHttpSessionStateToContext(objContext, objSession)
