@@ -43,19 +43,18 @@ Public Class frmApiView
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Put user code to initialize the page here
 
-        Dim objProfile As clsProfile = CurrentProfile
+        Dim objProfile As clsProfile = Me.Profile
         Dim objDatabaseBase As clsDatabaseBase = GetDatabaseObject()
-        Dim objSecurity As CDatabase = objDatabaseBase
         Dim objTable As clsTable
-        Dim objTableView As CTableView
-        Dim objFieldView As CFieldView
         Dim strDatabaseName As String = String.Empty
         Dim intRecordID As Integer
         Dim strExternalID As String = String.Empty
 
         If ValidateQueryString(strDatabaseName, intRecordID, strExternalID) AndAlso (Not intRecordID = 0 OrElse Not strExternalID = String.Empty) Then
-            If objSecurity.IsValidLicense() Then
-                objTable = objDatabaseBase.GetTable(strDatabaseName)
+            ' The interface is licensed for this database when the application holds the licence
+            ' read for it.
+            If Application(clsSystemLicenceInfo.cK1) IsNot Nothing Then
+                objTable = GetTable(objDatabaseBase, strDatabaseName)
                 If objTable Is Nothing Then
                     WriteMessage(ErrorMessageType.cINVALID_TABLE)
                     Exit Sub
@@ -65,63 +64,19 @@ Public Class frmApiView
                 Exit Sub
             End If
 
-            If Not objTable.TableName Like "EDOC*" AndAlso CanViewRecord(objProfile, objTable, intRecordID) Then
-                Dim objLoggingProfile As clsProfile = Nothing
+            ' A record named by its external ID is looked up by it.
+            If intRecordID = 0 Then intRecordID = GetRecordID(objTable, strExternalID, objProfile)
 
-                Dim pParameters As New List(Of QueryParameter)
+            If Not objTable.Name Like "EDOC*" AndAlso CanViewRecord(objProfile, objTable, intRecordID) Then
 
-                pParameters.Add(New QueryParameter(objTable.TableIDFieldName, intRecordID))
-
-                'create the recordcache object (CBC) and populate it with the current record...
-                Dim objRecordCache As CRecordCache = objDatabaseBase.GetRecordCache(objProfile, objTable)
-                If objRecordCache Is Nothing Then Throw New ApplicationException("Couldn't instantiate clsRecordCache object." & vbNewLine & _
-                    "Request.QueryString(""table"")=['" & Request.QueryString("table") & "']" & vbNewLine & _
-                    "CommandText=['" & objProfile.GetSQLSelect(objTable.DatabaseTable) & "']")
-                objRecordCache.SetParameters(pParameters)
-
-                With objTable
-                    objTableView = .TableViews(Request.QueryString(cCurrentView))
-
-                    'quit if access is not valid, otherwise instantiate it
-                    If objTableView Is Nothing Then Throw New ApplicationException("Access Denied")
-
-                    objRecordCache.Filename = "RecordCard.aspx?t=" & .TableID & "&cView=" & objTableView.ViewID.ToString
-                    objRecordCache.LoggingProfile = objLoggingProfile
-
-                End With
-                If ValidateRecordID(objRecordCache, intRecordID) Then
-                    objRecordCache.Update()
-                    If objRecordCache.RecordCount > 0 Then
-                        Dim lngSecurityID As Int64 = CInt(objRecordCache.Item(0, objTable.SecurityFieldName))
-                        'Bug Fix #9158: Added objUserProfile.UserGroupIDs to find View by Group
-                        objFieldView = objTable.FieldViews(objRecordCache.Item(0, cCreatedBy), lngSecurityID, Request.QueryString(cCurrentView), objProfile.UserGroupIDs)
-
-                        'objFieldView can be nothing if either (i) the recordview has no fields; or
-                        '                                      (ii) the access to the table view for this record has been denied.
-
-                        'quit if access is not valid, otherwise populate the field view...
-                        If objFieldView Is Nothing Then Throw New ApplicationException("Access Denied")
-
-                        'check we have permission to View this particular record
-
-                        If Not IsNothing(lngSecurityID) And (objProfile.UserID = lngSecurityID Or objProfile.IsGroupMember(lngSecurityID) Or objProfile.HasPowerUserSwitch(objTable.TableID)) Then
-                            'populate the fieldview object with the recordset...
-                            objFieldView.Populate(objRecordCache, intRecordID)
-                        Else
-                            'quit if access is not valid, otherwise instantiate it
-                            WriteMessage(ErrorMessageType.cNO_SECURITY)
-                            Exit Sub
-                        End If
-                    Else
-                        WriteMessage(" Please ensure the record has not been deleted or check whether you have permission to view it.")
-                        Exit Sub
-                    End If
+                'get the current record...
+                Dim dtRecord As DataTable = objDatabaseBase.GetItem(objTable.Name, intRecordID)
+                If dtRecord.Rows.Count > 0 Then
+                    ltlDownloadObj.Text = FormatRecord(dtRecord.Rows(0))
                 Else
-                    'error already logged in the sub
+                    WriteMessage(" Please ensure the record has not been deleted or check whether you have permission to view it.")
                     Exit Sub
                 End If
-
-                ltlDownloadObj.Text = objFieldView.FormatForCrypt(Me)
 
             Else
 
@@ -141,9 +96,9 @@ Public Class frmApiView
 
             Case ErrorMessageType.cNO_SECURITY
                 WriteMessage("Your access rights to this table and record are not sufficient." & _
-                          "<br>(ID:" & CurrentProfile.UserID & ", " & _
-                          HttpUtility.HtmlEncode(Request.QueryString(cTable)) & ", " & _
-                          HttpUtility.HtmlEncode(Request.QueryString(cExternalID)) & ")")
+                          "<br>(ID:" & Me.Profile.ID & ", " & _
+                          HttpUtility.HtmlEncode(Request.QueryString(cstr_ARG_TABLE)) & ", " & _
+                          HttpUtility.HtmlEncode(Request.QueryString(cstr_ARG_EXTERNALID)) & ")")
 
             Case ErrorMessageType.cINVALID_LICENCE
                 WriteMessage("The Application programming interface is not valid for this database.")
@@ -174,71 +129,28 @@ Public Class frmApiView
                                 "</html>"
     End Function
 
+    ''' <summary>
+    ''' Whether the profile may view the record: it is the record's owner (the record's security ID is
+    ''' the profile's ID), a member of the security group it names, or has access to the table.
+    ''' </summary>
     Private Function CanViewRecord(ByVal objUserProfile As clsProfile, ByVal objTable As clsTable, ByVal intRecordID As Integer) As Boolean
-        Dim objTableView As CTableView
-        Dim objFieldView As CFieldView
-        Dim objRecordCache As CRecordCache
-        Dim objDatabaseBase As clsDatabaseBase = GetDatabaseObject()
-        Dim objDatabase As CDatabase = objDatabaseBase
-        Dim intSecurityID As Integer
+        Dim intSecurityID As Integer = GetSecurityID(objTable, intRecordID)
 
-        'Bug 11786: Ticket #1739
-        If GetIntegerFromString(Request.QueryString(cCurrentview)) Is Nothing Then
-            Request.QueryString(cCurrentview) = KP.ApiPublicView.ToString
-            objTableView = objTable.GetFirstTableView(ActionType.cViewRecord, objUserProfile)
-        Else
-            objTableView = objTable.TableViews(Request.QueryString(cCurrentview))
-        End If
-
-        'quit if access is not valid, otherwise instantiate it
-        If objTableView Is Nothing Then
-            WriteMessage(ErrorMessageType.cINVALID_TABLE)
-            Return False
-        End If
-
-        objRecordCache = New CRecordCache(objUserProfile, objTable)
-
-        With objTable
-            objRecordCache.LoggingProfile = Nothing
-            objRecordCache.Filename = "RecordCard.aspx?t=" & .TableID & "&cView=" & objTableView.ViewID.ToString
-        End With
-
-        If ValidateRecordID(objRecordCache, intRecordID) Then
-            intSecurityID = GetSecurityID(objTable, intRecordID)
-
-            objRecordCache.Update()
-
-            If objRecordCache.RecordCount > 0 Then
-                'Bug Fix #9158: Added objUserProfile.UserGroupIDs to find View by Group
-                objFieldView = objTable.FieldViews(objRecordCache.Item(0, cCreatedBy), intSecurityID, Request.QueryString(cCurrentView), objUserProfile.UserGroupIDs)
-            End If
-
-            If objFieldView Is Nothing OrElse Not (objUserProfile.UserID = intSecurityID OrElse objUserProfile.IsGroupMember(intSecurityID) OrElse objUserProfile.HasPowerUserSwitch(objTable.TableID)) Then
-                Return False
-            Else
-                Return True
-            End If
-
-        Else
-            'record is not in the recordcache, check if this table can be referenced through having used this table previously.
-            '       For example, an event where the client table has
-            '       added "lookup x from y where z is like the current tables contact" etc.
-
-            If objRecordCache.HasAdditionalPermission Then
-                'Bug Fix #9158: Added objUserProfile.UserGroupIDs to find View by Group
-                objFieldView = objTable.FieldViews(Nothing, Nothing, Request.QueryString("cCurrentView"), objUserProfile.UserGroupIDs)
-                If objFieldView Is Nothing Then
-                    Return False
-                Else
-                    'expand the view to include the additional fields, so as to not need the expansion pane
-                    objFieldView.ApplyUserAdditions()
-                    objFieldView.Populate(objRecordCache, intRecordID)
-                    Return True
-                End If
-            End If
-        End If
+        Return objUserProfile.ID = intSecurityID _
+         OrElse (objUserProfile.SecurityGroup IsNot Nothing AndAlso objUserProfile.SecurityGroup.ID = intSecurityID) _
+         OrElse objUserProfile.HasAccess(objTable.SecurityID)
 
     End Function
+
+    ''' <summary>The record's fields as a table of names and values.</summary>
+    Private Function FormatRecord(ByVal objDR As DataRow) As String
+        Dim objHTML As New StringBuilder("<table>")
+        For Each objColumn As DataColumn In objDR.Table.Columns
+            objHTML.Append("<tr><th>" & HttpUtility.HtmlEncode(objColumn.ColumnName) & "</th><td>" & HttpUtility.HtmlEncode(Convert.ToString(objDR(objColumn))) & "</td></tr>")
+        Next
+        Return objHTML.Append("</table>").ToString
+    End Function
+
 
     Private Function FormatEDOC(ByVal objEDOC As clsEDOC, ByVal objUserProfile As clsProfile) As Object
         'This is currently not used. Just calling the FomatForCrypt function in CWebBase which is simple.
@@ -246,21 +158,20 @@ Public Class frmApiView
     End Function
 
     Private Function ValidateQueryString(ByRef strDatabaseName As String, ByRef intRecordID As Integer, ByRef strExternalID As String) As Boolean
-        If Request.QueryString(cTable) IsNot Nothing AndAlso Not Request.QueryString(cTable).ToLower Like "edoc*" Then
-            strDatabaseName = Request.QueryString(cTable)
+        If Request.QueryString(cstr_ARG_TABLE) IsNot Nothing AndAlso Not Request.QueryString(cstr_ARG_TABLE).ToLower Like "edoc*" Then
+            strDatabaseName = Request.QueryString(cstr_ARG_TABLE)
         Else
             Return False
         End If
 
-        'record ID must be numeric
-        Dim lngRecord As Int64? = GetIntegerFromString(Request.QueryString(cRecord))
-        If lngRecord Is Nothing Then
-            strExternalID = Request.QueryString(cExternalID)
+        Dim intRecord As Integer
+        If Not Integer.TryParse(Request.QueryString(cstr_ARG_RECORDID), intRecord) Then
+            strExternalID = Request.QueryString(cstr_ARG_EXTERNALID)
             If strExternalID Is Nothing Then
                 Return False
             End If
         Else
-            intRecordID = CInt(lngRecord)
+            intRecordID = intRecord
         End If
 
         Return True
@@ -272,13 +183,13 @@ Public Class frmApiView
         Dim objSQL As New StringBuilder
         Dim objCommand As Object
         Dim objDataReader As Object
-        Dim objDBBase As clsDatabaseBase = HttpContext.Current.Cache(objProfile.Database.DatabaseCallAlias)
+        Dim objDBBase As clsDatabaseBase = GetDatabaseObject()
 
         With objSQL
             .Append("SELECT COUNT(")
             .Append(strField)
             .Append(") FROM ")
-            .Append(objTable.DatabaseTable)
+            .Append(objTable.Name)
 
             If strFilter Is Nothing = False AndAlso strFilter <> "" Then
                 .Append(" WHERE ")
@@ -287,25 +198,7 @@ Public Class frmApiView
         End With
 
         Try
-            objCommand = objDBBase.GetCommand(objSQL.ToString)
-            objDataReader = objDBBase.Execute(objCommand, False)
-            If objDBBase.IsWebDriver Then
-                Dim objReader As System.Data.IDataReader = CType(objDataReader, System.Data.IDataReader)
-                If Not objReader.IsClosed Then
-                    objReader.Read()
-                    intCount = CInt(objReader.GetValue(0))
-                End If
-                objReader.Close()
-                objReader.Dispose()
-            Else
-                Dim objReader As Odbc.OdbcDataReader = CType(objDataReader, Odbc.OdbcDataReader)
-                If Not objReader.IsClosed Then
-                    objReader.Read()
-                    intCount = CInt(objReader.GetValue(0))
-                End If
-                objReader.Close()
-                objReader.Dispose()
-            End If
+            intCount = objDBBase.ExecuteScalar(objSQL.ToString)
         Catch
         End Try
 
@@ -313,44 +206,26 @@ Public Class frmApiView
 
     End Function
 
-    Private Function GetRecordID(ByVal objTable As clsTable, ByVal strExternalID As String, ByVal objProfile As clsProfile)
-        Dim objDBBase As clsDatabaseBase = HttpContext.Current.Cache(objProfile.Database.DatabaseCallAlias)
-        Dim recordid As Object
+    Private Function GetRecordID(ByVal objTable As clsTable, ByVal strExternalID As String, ByVal objProfile As clsProfile) As Integer
+        Dim objDBBase As clsDatabaseBase = GetDatabaseObject()
 
-        If objDBBase.IsWebDriver Then
-            recordid = objDBBase.ExecuteScalar("SELECT " & cFieldPrefix & objTable.TableID & "1 FROM " & objTable.DatabaseTable & _
-                                                " WHERE " & cFieldPrefix & objTable.TableID & "370 = '" & Replace(strExternalID, "'", "''") & "'")
-        Else
-            recordid = objDBBase.ExecuteScalar("SELECT " & cFieldPrefix & objTable.TableID & "1 FROM " & objTable.DatabaseTable & _
-                                                " WHERE " & cFieldPrefix & objTable.TableID & "370 = '" & Replace(strExternalID, "'", "''") & "'")
-
-        End If
-        Return recordid
+        Return objDBBase.ExecuteScalar("SELECT ID FROM [" & objTable.Name & "]" & _
+                                            " WHERE ExternalID = '" & Replace(strExternalID, "'", "''") & "'")
     End Function
 
     Private Function GetSecurityID(ByVal objTable As clsTable, ByVal intRecordID As Integer) As Integer
-        Return objTable.GetRecordSecurityID(intRecordID)
+        Dim dtRecord As DataTable = GetDatabaseObject().GetItem(objTable.Name, intRecordID)
+        If dtRecord.Rows.Count = 0 Then Return 0
+        Return CInt(clsDatabaseBase.DataRowValue(dtRecord.Rows(0), "SecurityID", 0))
     End Function
 
+    ''' <summary>The table with the given ID (given as text) or name.</summary>
     Private Shared Function GetTable(ByVal objDatabaseBase As clsDatabaseBase, ByRef strTableName As String) As clsTable
-        Dim objTable As clsTable = Nothing
-        Dim lngTableID As Int64
-        If strTableName.Length = 6 Then
-            If GetTableNameFromID(strTableName) IsNot Nothing Then
-                lngTableID = CLng(strTableName)
-            Else
-                lngTableID = Nothing
-            End If
-            strTableName = GetTableNameFromID(lngTableID)
-        Else
-            lngTableID = GetTableIDFromName(strTableName)
-        End If
-        objTable = objDatabaseBase.GetTable(lngTableID)
-        Return objTable
+        Return CType(HttpContext.Current.Application("Tables"), clsTableDictionary).Item(strTableName)
     End Function
 
     Private Function GetDatabaseObject() As clsDatabaseBase
-        Return DirectCast(System.Web.HttpContext.Current.Cache(DatabaseSessionKey), clsDatabaseBase)
+        Return gobjDatabase
     End Function
 
 End Class
