@@ -114,7 +114,7 @@ Public Class clsFormMain
 			For Each objTable In colTables.Values
 				If objTable.SecurityID <= 0 OrElse Me.Profile.HasAccess(objTable.SecurityID) Then
 					dtTables.Rows.Add(objTable.ID, objTable.Name, _
-					 If(objTable.CaptionClass Is Nothing, objTable.Name, objTable.CaptionClass.Name), _
+					 TableCaption(objTable), _
 					 objTable.SecurityID > 0, "frmExport.aspx?tableid=" & objTable.ID)
 				End If
 			Next
@@ -128,11 +128,14 @@ Public Class clsFormMain
 	''' <summary>The link that opens a table: its caption, titled with its name, to the given address.</summary>
 	Private Function FormatHrefLink(ByVal objTable As clsTable, ByVal strPhysicalName As String, ByVal strURL As String) As String
 
-		Dim strCaption As String = If(objTable.CaptionClass Is Nothing, strPhysicalName, objTable.CaptionClass.Name)
-
 		Return "<a href=""" & HtmlAttributeEncode(strURL) & """ title=""" & HtmlAttributeEncode(strPhysicalName) _
-		 & """ target=""_new"">" & HtmlEncode(strCaption) & "</a>"
+		 & """ target=""_new"">" & HtmlEncode(TableCaption(objTable)) & "</a>"
 
+	End Function
+
+	''' <summary>A table's caption, or its name when it has none.</summary>
+	Private Shared Function TableCaption(ByVal objTable As clsTable) As String
+		Return If(objTable.CaptionClass Is Nothing, objTable.Name, objTable.CaptionClass.Name)
 	End Function
 
 	Private Sub AddClientScripts()
