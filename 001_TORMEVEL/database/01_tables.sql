@@ -104,3 +104,14 @@ CREATE TABLE HelpScreen (
   ProjectName NVARCHAR(100) NULL,
   ModuleName NVARCHAR(255) NULL
 );
+
+-- The counters of a multiple-sequence auto-number format (clsAutoNumberFormatMultipleSequence).
+CREATE TABLE AutoNumberFormatMultipleSequence (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  AutoNumberFormatID INT NOT NULL,
+  MultipleSequenceLastValue INT NOT NULL DEFAULT 0,
+  AutoCreated BIT NOT NULL DEFAULT 0
+);

@@ -75,4 +75,46 @@ BEGIN
   SELECT * FROM `Table` t WHERE t.Name LIKE 'Link%' ORDER BY t.ID;
 END //
 
+-- A link row joining the prime record to the foreign record.
+CREATE PROCEDURE SPSys_Link_Insert(IN TableName VARCHAR(128), IN PrimeLink VARCHAR(128), IN PrimeLinkID INT, IN ForeignLink VARCHAR(128), IN ForeignLinkID INT)
+BEGIN
+  SET @sql = CONCAT('INSERT INTO `', REPLACE(TableName, '`', ''), '` (`', REPLACE(PrimeLink, '`', ''), '`, `', REPLACE(ForeignLink, '`', ''), '`) VALUES (?, ?)');
+  SET @prime = PrimeLinkID, @foreign = ForeignLinkID;
+  PREPARE stmt FROM @sql;
+  EXECUTE stmt USING @prime, @foreign;
+  DEALLOCATE PREPARE stmt;
+END //
+
+-- The link between the two records; every link of the prime record when no foreign link is named.
+CREATE PROCEDURE SPSys_Link_Delete(IN TableName VARCHAR(128), IN PrimeLink VARCHAR(128), IN PrimeLinkID INT, IN ForeignLink VARCHAR(128), IN ForeignLinkID INT)
+BEGIN
+  SET @sql = CONCAT('DELETE FROM `', REPLACE(TableName, '`', ''), '` WHERE `', REPLACE(PrimeLink, '`', ''), '` = ?');
+  SET @prime = PrimeLinkID, @foreign = ForeignLinkID;
+  IF ForeignLink IS NULL THEN
+    PREPARE stmt FROM @sql;
+    EXECUTE stmt USING @prime;
+  ELSE
+    SET @sql = CONCAT(@sql, ' AND `', REPLACE(ForeignLink, '`', ''), '` = ?');
+    PREPARE stmt FROM @sql;
+    EXECUTE stmt USING @prime, @foreign;
+  END IF;
+  DEALLOCATE PREPARE stmt;
+END //
+
+-- The latest movement of a physical record in the movement table named.
+CREATE PROCEDURE SPSys_Log_Get_LastMovement(IN TableName VARCHAR(128), IN PhysicalID INT)
+BEGIN
+  SET @sql = CONCAT('SELECT * FROM `', REPLACE(TableName, '`', ''), '` WHERE PhysicalID = ? ORDER BY MovedDate DESC, ID DESC LIMIT 1');
+  SET @id = PhysicalID;
+  PREPARE stmt FROM @sql;
+  EXECUTE stmt USING @id;
+  DEALLOCATE PREPARE stmt;
+END //
+
+-- The sequences of an auto-number format.
+CREATE PROCEDURE SPSys_Get_MultipleSequence(IN AutoNumberID INT)
+BEGIN
+  SELECT * FROM AutoNumberFormatMultipleSequence s WHERE s.AutoNumberFormatID = AutoNumberID ORDER BY s.ID;
+END //
+
 DELIMITER ;

@@ -394,7 +394,7 @@ Public MustInherit Class clsDatabaseBase
 	' Returns a datatable filtered based on the metadata information
 	' *************************************************************************************************
 	Public Function GetDataTableList(ByVal objTable As clsTable, ByVal colMetadata As clsMaskObjDictionary) As datatable
-
+		Return GetDataTableBySQL(BuildSQL(objTable, Nothing, colMetadata, Nothing))
 	End Function
 
 	'****************************************************************************
@@ -418,8 +418,20 @@ Public MustInherit Class clsDatabaseBase
 	' Purpose: Returns the Previous Movement item
 	'****************************************************************************
 	Public Function GetPreviousMovement(ByVal objTable As clsTable, ByVal intID As Integer, Optional ByVal objTransaction As clsTransaction = Nothing) As clsDBObjBase
-
+		' The latest movement row of the physical record intID in the movement table objTable, or Nothing.
+		Dim objDR As DataRow = ObjectDBCommands.FirstRow(GetDataTable(SystemStoredProcedure.cGETLASTMOVEMENT, GetParamCollection(SystemStoredProcedure.cGETLASTMOVEMENT, objTable, SystemField.cPHYSICALID, intID), objTransaction))
+		If objDR Is Nothing Then Return Nothing
+		Return New clsMovement(objDR, Me)
 	End Function
+
+	''' <summary>A movement row: the columns every data object has.</summary>
+	Private Class clsMovement
+		Inherits clsDBObjBase
+
+		Public Sub New(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase)
+			MyBase.New(objDR, objDatabase)
+		End Sub
+	End Class
 
 	' **************************************************************************
 	'	Name:	GetPartNumber
@@ -463,21 +475,58 @@ Public MustInherit Class clsDatabaseBase
 	''' made anywhere in that chain is therefore seen in the caller's own variable.
 	''' </summary>
 	Public Function GetBooleanFilter(ByRef blnExceededIsysLimit As Boolean, ByVal strField As String, ByVal eOpType As clsQuery.enumValueOpType, ByVal objField As clsField, ByVal strValue As String, ByVal objIsys As ISYS.ISYSAsp) As String
-
+		' A document field is searched in full text; an equal value with * matches as a wildcard.
+		If objIsys IsNot Nothing AndAlso objField.DataType = SqlDbType.Image Then
+			Return CreateIsysFilter(blnExceededIsysLimit, AppendToFilterFieldName(objField.SourceTable.Name, "ID"), strValue, objIsys)
+		End If
+		Select Case eOpType
+			Case clsQuery.enumValueOpType.GREATER_THAN : Return strField & " > " & SQLString(strValue)
+			Case clsQuery.enumValueOpType.LESS_THAN : Return strField & " < " & SQLString(strValue)
+			Case clsQuery.enumValueOpType.GREATER_THAN_EQUAL : Return strField & " >= " & SQLString(strValue)
+			Case clsQuery.enumValueOpType.LESS_THAN_EQUAL : Return strField & " <= " & SQLString(strValue)
+		End Select
+		If strValue.Contains("*") Then Return LikeOperatorSQL(strField, SQLString(EscapeWildcardChars(strValue).Replace("*", "%")))
+		Return strField & " = " & SQLString(strValue)
 	End Function
 
 	' ******************************************************************************
 	'Purpose:	Create a filter for the sql.
 	' ******************************************************************************
 	Protected Function AppendToFilter(ByRef blnExceededIsysLimit As Boolean, ByVal strTable As String, ByVal objMask As clsMaskObj, ByVal objSearch As clsAdvancedSearch, ByVal objIsys As ISYS.ISYSAsp, ByVal blnEqual As Boolean, ByVal blnIsPaging As Boolean) As String
-
+		' No value, no filter. A range runs from the first value to the second; a paging value is
+		' the bound the next rows start after (or at, when equal); otherwise the value is matched
+		' exactly when equal, else as the start of the field.
+		If objMask.ControlValue1 Is Nothing OrElse objMask.ControlValue1.Text = "" Then Return ""
+		If objSearch IsNot Nothing AndAlso objSearch.TableAlias <> "" Then strTable = objSearch.TableAlias
+		If objIsys IsNot Nothing AndAlso objMask.Field.DataType = SqlDbType.Image Then Return CreateIsysFilter(blnExceededIsysLimit, objMask, strTable, objIsys)
+		Dim strField As String = AppendToFilterFieldName(strTable, objMask.Field.Name)
+		Dim strValue As String = objMask.ControlValue1.Text
+		If objMask.IsRangeControl AndAlso objMask.ControlValue2 IsNot Nothing AndAlso objMask.ControlValue2.Text <> "" Then
+			Return GetBooleanFilter(blnExceededIsysLimit, strField, clsQuery.enumValueOpType.GREATER_THAN_EQUAL, objMask.Field, strValue, objIsys) & " AND " & _
+			 GetBooleanFilter(blnExceededIsysLimit, strField, clsQuery.enumValueOpType.LESS_THAN_EQUAL, objMask.Field, objMask.ControlValue2.Text, objIsys)
+		End If
+		If blnIsPaging Then
+			Return GetBooleanFilter(blnExceededIsysLimit, strField, If(blnEqual, clsQuery.enumValueOpType.GREATER_THAN_EQUAL, clsQuery.enumValueOpType.GREATER_THAN), objMask.Field, strValue, objIsys)
+		End If
+		If Not blnEqual AndAlso Not strValue.EndsWith("*") Then strValue &= "*"
+		Return GetBooleanFilter(blnExceededIsysLimit, strField, clsQuery.enumValueOpType.EQUAL, objMask.Field, strValue, objIsys)
 	End Function
+
+	''' <summary>The filters of the mask values in colMetadata, added to colFilters.</summary>
+	Protected Sub AddMaskFilters(ByRef blnExceededIsysLimit As Boolean, ByVal colFilters As Collection, ByVal strTable As String, ByVal colMetadata As clsMaskObjDictionary, ByVal objSearch As clsAdvancedSearch, ByVal objIsys As ISYS.ISYSAsp, ByVal blnEqual As Boolean)
+		If colMetadata Is Nothing Then Return
+		For Each objMask As clsMaskObj In colMetadata.Values
+			Dim strFilter As String = AppendToFilter(blnExceededIsysLimit, strTable, objMask, objSearch, objIsys, blnEqual, False)
+			If strFilter <> "" Then colFilters.Add(strFilter)
+		Next
+	End Sub
 
 	''' <summary>
 	''' The result is a Visual Basic Collection, whose items are indexed from 1, not 0.
 	''' </summary>
 	Public Function GetDataTableFilters(ByRef blnExceededIsysLimit As Boolean, ByVal objSearch As clsAdvancedSearch, ByVal objIsys As ISYS.ISYSAsp) As Collection
-
+		GetDataTableFilters = New Collection
+		RecurseAddFilters(blnExceededIsysLimit, GetDataTableFilters, objSearch, objIsys)
 	End Function
 
 	''' <summary>
@@ -485,11 +534,23 @@ Public MustInherit Class clsDatabaseBase
 	''' replace the caller's Collection with another instance.
 	''' </summary>
 	Private Sub RecurseAddFilters(ByRef blnExceededIsysLimit As Boolean, ByRef colFilters As Collection, ByVal objSearch As clsAdvancedSearch, ByVal objIsys As ISYS.ISYSAsp)
-
+		' A joined search is on the table of its foreign key: the key field of this table must be
+		' among the values of that key in the joined rows that pass the joined search's filters.
+		Dim objTable As clsTable = If(objSearch.ForeignKeyField Is Nothing, objSearch.Table, objSearch.ForeignKeyField.SourceTable)
+		AddMaskFilters(blnExceededIsysLimit, colFilters, objTable.Name, objSearch.MetaData, objSearch, objIsys, False)
+		If objSearch.SearchJoins Is Nothing Then Return
+		For Each objEntry As DictionaryEntry In objSearch.SearchJoins
+			Dim objJoin As clsAdvancedSearch = CType(objEntry.Value, clsAdvancedSearch)
+			Dim colJoinFilters As New Collection
+			RecurseAddFilters(blnExceededIsysLimit, colJoinFilters, objJoin, objIsys)
+			Dim strJoinTable As String = objJoin.ForeignKeyField.SourceTable.Name
+			colFilters.Add(AppendToFilterFieldName(objTable.Name, objJoin.PrimaryField.Name) & " IN (SELECT " & AppendToFilterFieldName(strJoinTable, objJoin.ForeignKeyField.Name) & _
+			 " FROM " & SQLWord(strJoinTable) & AppendFiltersToSql(colJoinFilters) & ")")
+		Next
 	End Sub
 
 	Public Function CreateIsysFilter(ByRef blnExceededIsysLimit As Boolean, ByVal objMask As clsMaskObj, ByVal strTable As String, ByVal objIsys As ISYS.ISYSAsp) As String
-
+		Return CreateIsysFilter(blnExceededIsysLimit, AppendToFilterFieldName(strTable, "ID"), objMask.ControlValue1.Text, objIsys)
 	End Function
 
 	''' <summary>
@@ -497,7 +558,13 @@ Public MustInherit Class clsDatabaseBase
 	''' clsMaskObj and a table name.
 	''' </summary>
 	Public Function CreateIsysFilter(ByRef blnExceededIsysLimit As Boolean, ByVal strFieldName As String, ByVal strValue As String, ByVal objIsys As ISYS.ISYSAsp) As String
-
+		' The records whose documents hold the text; the engine says when it had more than it hands back.
+		Dim colIDs As New ArrayList
+		For Each strID As String In objIsys.Search(strValue, blnExceededIsysLimit)
+			colIDs.Add(CInt(strID).ToString)
+		Next
+		If colIDs.Count = 0 Then Return "1 = 0"
+		Return strFieldName & " IN (" & String.Join(",", CType(colIDs.ToArray(GetType(String)), String())) & ")"
 	End Function
 
 	' **************************************************************************
@@ -505,7 +572,7 @@ Public MustInherit Class clsDatabaseBase
 	' Purpose: Replace wildcard characters in the column for data view quieres
 	' **************************************************************************
 	Public Function DataViewWildcardChars(ByVal strValue As String) As String
-
+		Return System.Text.RegularExpressions.Regex.Replace(strValue, "[\[\]*%]", "[$0]")
 	End Function
 
 	' **********************************************************************************
@@ -518,14 +585,17 @@ Public MustInherit Class clsDatabaseBase
 	'			for the filters
 	' **********************************************************************************
 	Protected Function AppendFiltersToSql(ByVal colFilters As Collection, ByVal strWhere As String) As String
-
+		AppendFiltersToSql = " WHERE " & If(strWhere = "", "1 = 1", "(" & strWhere & ")")
+		For Each strFilter As String In colFilters
+			AppendFiltersToSql &= " AND (" & strFilter & ")"
+		Next
 	End Function
 
 	''' <summary>
 	''' This overload takes no strWhere argument.
 	''' </summary>
 	Protected Function AppendFiltersToSql(ByVal colFilters As Collection) As String
-
+		Return AppendFiltersToSql(colFilters, "")
 	End Function
 	' **************************************************************************
 	' Name : InsertLink
@@ -533,11 +603,11 @@ Public MustInherit Class clsDatabaseBase
 	' an ISYS or None.
 	' **************************************************************************
 	Public Sub InsertLink(ByVal objLinkTable As clsTable, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer)
-
+		InsertLink(objLinkTable, strPrimeLink, intPrimeLinkID, strForeignLink, intForeignLinkID, Nothing)
 	End Sub
 
 	Public Sub InsertLink(ByVal objLinkTable As clsTable, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer, ByVal objTransaction As clsTransaction)
-
+		ExecuteLinkSP(objLinkTable, SystemStoredProcedure.cLINK_INSERT, strPrimeLink, intPrimeLinkID, strForeignLink, intForeignLinkID, objTransaction)
 	End Sub
 	' **************************************************************************
 	' Name : DeleteLink
@@ -545,22 +615,28 @@ Public MustInherit Class clsDatabaseBase
 	' an ISYS or None table
 	' **************************************************************************
 	Public Sub DeleteLink(ByVal objLinkTable As clsTable, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer)
-
+		DeleteLink(objLinkTable, strPrimeLink, intPrimeLinkID, strForeignLink, intForeignLinkID, Nothing)
 	End Sub
 
+	''' <summary>Deletes one link, or every link of the prime record when no foreign record is given.</summary>
 	Public Sub DeleteLink(ByVal objLinkTable As clsTable, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer, ByVal objTransaction As clsTransaction)
-
+		If intForeignLinkID <= 0 Then
+			DeleteLinkSP(objLinkTable, SystemStoredProcedure.cLINK_DELETE, strPrimeLink, intPrimeLinkID, objTransaction)
+		Else
+			ExecuteLinkSP(objLinkTable, SystemStoredProcedure.cLINK_DELETE, strPrimeLink, intPrimeLinkID, strForeignLink, intForeignLinkID, objTransaction)
+		End If
 	End Sub
 	' **************************************************************************
 	' Name : ExecuteLinkSP
 	' Purpose : This sub loads up a param collection and executes the Link SP's
 	' **************************************************************************
 	Private Sub ExecuteLinkSP(ByVal objLinkTable As clsTable, ByVal strStoredProcedure As String, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer)
-
+		ExecuteLinkSP(objLinkTable, strStoredProcedure, strPrimeLink, intPrimeLinkID, strForeignLink, intForeignLinkID, Nothing)
 	End Sub
 
 	Private Sub ExecuteLinkSP(ByVal objLinkTable As clsTable, ByVal strStoredProcedure As String, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal strForeignLink As String, ByVal intForeignLinkID As Integer, ByVal objTransaction As clsTransaction)
-
+		ExecuteProcedure(strStoredProcedure, ParameterCollection("TableName", objLinkTable.Name, "PrimeLink", strPrimeLink, "PrimeLinkID", intPrimeLinkID, _
+		 "ForeignLink", strForeignLink, "ForeignLinkID", intForeignLinkID), objTransaction)
 	End Sub
 	' **************************************************************************
 	' Name : Delete Link SP
@@ -568,11 +644,13 @@ Public MustInherit Class clsDatabaseBase
 	'           the archival link Sp's
 	' **************************************************************************
 	Private Sub DeleteLinkSP(ByVal objLinkTable As clsTable, ByVal strStoredProcedure As String, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer)
-
+		DeleteLinkSP(objLinkTable, strStoredProcedure, strPrimeLink, intPrimeLinkID, Nothing)
 	End Sub
 
 	Private Sub DeleteLinkSP(ByVal objLinkTable As clsTable, ByVal strStoredProcedure As String, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal objTransaction As clsTransaction)
-
+		' No foreign link: the procedure deletes every link of the prime record.
+		ExecuteProcedure(strStoredProcedure, ParameterCollection("TableName", objLinkTable.Name, "PrimeLink", strPrimeLink, "PrimeLinkID", intPrimeLinkID, _
+		 "ForeignLink", Nothing, "ForeignLinkID", Nothing), objTransaction)
 	End Sub
 
 	' *************************************************************************************************

@@ -287,29 +287,18 @@ Public Class clsDatabaseSQL
 		Return " ORDER BY " & String.Join(", ", CType(colParts.ToArray(GetType(String)), String()))
 	End Function
 
-	''' <summary>The table's records whose fields equal the values entered in the mask.</summary>
+	''' <summary>The table's records whose fields equal the values entered in the mask and that pass the advanced search.</summary>
 	Public Overrides Function BuildSQL(ByVal objTable As clsTable, ByVal objProfile As clsProfile, ByVal colMetadata As clsMaskObjDictionary, ByVal objAS As clsAdvancedSearch) As String
-		Dim strSQL As String = "SELECT * FROM " & SQLWord(objTable.Name)
-		Dim strWhere As String = MetadataWhere(objTable, colMetadata)
-		If strWhere <> "" Then strSQL &= " WHERE " & strWhere
-		Return strSQL
-	End Function
-
-	Private Function MetadataWhere(ByVal objTable As clsTable, ByVal colMetadata As clsMaskObjDictionary) As String
-		If colMetadata Is Nothing Then Return ""
-		Dim colParts As New ArrayList
-		For Each objMask As clsMaskObj In colMetadata.Values
-			If objMask.ControlValue1 IsNot Nothing AndAlso objMask.ControlValue1.Text <> "" Then
-				colParts.Add(AppendToFilterFieldName(objTable.Name, objMask.Field.Name) & " = " & SQLString(objMask.ControlValue1.Text))
-			End If
-		Next
-		Return String.Join(" AND ", CType(colParts.ToArray(GetType(String)), String()))
+		Dim blnExceededIsysLimit As Boolean
+		Dim colFilters As Collection = If(objAS Is Nothing, New Collection, GetDataTableFilters(blnExceededIsysLimit, objAS, Nothing))
+		AddMaskFilters(blnExceededIsysLimit, colFilters, objTable.Name, colMetadata, Nothing, Nothing, True)
+		Return "SELECT * FROM " & SQLWord(objTable.Name) & AppendFiltersToSql(colFilters)
 	End Function
 
 	''' <summary>
 	''' The SELECT of a list page, or the count of its records: the requested fields (all when none) of the table, the first
-	''' NumRecords rows when a count is set, filtered by the mask values and the where text, in
-	''' the sort order.
+	''' NumRecords rows when a count is set, filtered by the where text, the advanced search and the mask values
+	''' (equal to them, or starting with them), in the sort order.
 	''' </summary>
 	Public Overrides Function BuildSQL(ByVal objSelectInfo As clsSelectInfo) As String
 		With objSelectInfo
@@ -324,11 +313,11 @@ Public Class clsDatabaseSQL
 			Dim blnCount As Boolean = (.SelectType = clsSelectInfo.enumSelectType.COUNT)
 			If blnCount Then strFields = "COUNT(*)"
 			Dim strSQL As String = "SELECT " & If(.NumRecords > 0 AndAlso Not blnCount, "TOP " & .NumRecords.ToString & " ", "") & strFields & " FROM " & SQLWord(.Table.Name)
-			Dim colWhere As New ArrayList
-			Dim strMetadata As String = MetadataWhere(.Table, .Metadata)
-			If strMetadata <> "" Then colWhere.Add(strMetadata)
-			If .WhereString <> "" Then colWhere.Add("(" & .WhereString & ")")
-			If colWhere.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", CType(colWhere.ToArray(GetType(String)), String()))
+			Dim blnExceededIsysLimit As Boolean
+			Dim colFilters As Collection = If(.AdvancedSearch Is Nothing, New Collection, GetDataTableFilters(blnExceededIsysLimit, .AdvancedSearch, .IsysEngine))
+			AddMaskFilters(blnExceededIsysLimit, colFilters, .Table.Name, .Metadata, Nothing, .IsysEngine, .EqualTo)
+			.ExceededIsysLimit = blnExceededIsysLimit
+			strSQL &= AppendFiltersToSql(colFilters, .WhereString)
 			If blnCount Then Return strSQL
 			Return strSQL & OrderBySQL(.SortObjs)
 		End With

@@ -68,6 +68,18 @@ Public Class clsSystemStoredProcedureBase
     End Get
   End Property
 
+  Public Overridable ReadOnly Property cLINK_INSERT() As String
+    Get
+      cLINK_INSERT = "SPSys_Link_Insert"
+    End Get
+  End Property
+
+  Public Overridable ReadOnly Property cLINK_DELETE() As String
+    Get
+      cLINK_DELETE = "SPSys_Link_Delete"
+    End Get
+  End Property
+
   Public Overridable ReadOnly Property cK1CONFIG_GETDEFAULT() As String
     Get
       cK1CONFIG_GETDEFAULT = "SPSys_K1Config_Get_Default"

@@ -104,6 +104,72 @@ Public Class DataLayerTests
         Assert.Equal(2, m_objDatabase.ExecuteScalar(m_objDatabase.BuildSQL(objCount)))
     End Sub
 
+    <Fact>
+    Public Sub SearchesAndMaskValuesFilterTheRows()
+        m_objDatabase.ExecuteSQL("CREATE TABLE Box (ID INT PRIMARY KEY, Name NVARCHAR(20))")
+        m_objDatabase.ExecuteSQL("CREATE TABLE Folder (ID INT PRIMARY KEY, BoxID INT, Title NVARCHAR(20), Document LONGBLOB)")
+        m_objDatabase.ExecuteSQL("INSERT INTO Box VALUES (1, 'Red_1'), (2, 'Red box'), (3, 'Blue')")
+        m_objDatabase.ExecuteSQL("INSERT INTO Folder (ID, BoxID, Title) VALUES (10, 1, 'Tax'), (11, 2, 'Tax'), (12, 3, 'Rent'), (13, 1, 'Rent')")
+        m_objDatabase.ExecuteSQL("INSERT INTO `Table` (ID, Name) VALUES (50, 'Box'), (51, 'Folder')")
+        m_objDatabase.ExecuteSQL("INSERT INTO Field (ID, Name, TableID, DataType) VALUES (50, 'ID', 50, 8), (51, 'Name', 50, 12), (52, 'BoxID', 51, 8), (53, 'Title', 51, 12), (54, 'Document', 51, 7)")
+        Dim objBox As New clsTable(50, m_objDatabase, enumTableAccessType.Normal)
+        Dim objFolder As New clsTable(51, m_objDatabase, enumTableAccessType.Normal)
+
+        ' Boxes whose name starts with Red_ (the _ taken as itself) and that hold a Tax folder.
+        Dim objSearch As New clsAdvancedSearch(Masks(New clsField(50, 51, m_objDatabase), "Red_"), objBox, Nothing, Nothing, False)
+        objSearch.SearchJoins.Add("52", New clsAdvancedSearch(Masks(New clsField(51, 53, m_objDatabase), "Tax"), objBox, New clsField(50, 50, m_objDatabase), New clsField(51, 52, m_objDatabase), False))
+        Dim dtBoxes As DataTable = m_objDatabase.GetDataTableBySQL(m_objDatabase.BuildSQL(objBox, Nothing, Nothing, objSearch))
+        Assert.Equal(New Object() {1}, dtBoxes.Select().Select(Function(objDR) objDR("ID")).ToArray())
+
+        ' Mask values of a list are matched whole; a data view takes * and % in a value as themselves.
+        Dim dtFolders As DataTable = m_objDatabase.GetDataTableList(objFolder, Masks(New clsField(51, 53, m_objDatabase), "Rent"))
+        Assert.Equal(2, dtFolders.Rows.Count)
+        dtFolders.Rows(0)("Title") = "50% * off"
+        Assert.Single(dtFolders.Select("Title LIKE '" & m_objDatabase.DataViewWildcardChars("50% *") & "*'"))
+
+        ' A document field is searched in full text; the engine's limit is reported on the selection.
+        Dim objIsys As New ISYS.ISYSAsp
+        objIsys.IndexDirectory = IO.Path.Combine(m_objStandIn.DataDirectory, "isys")
+        objIsys.MaxHits = 1
+        IO.Directory.CreateDirectory(objIsys.IndexDirectory)
+        IO.File.WriteAllText(IO.Path.Combine(objIsys.IndexDirectory, "10.txt"), "Tax invoice")
+        IO.File.WriteAllText(IO.Path.Combine(objIsys.IndexDirectory, "11.txt"), "INVOICE total")
+        IO.File.WriteAllText(IO.Path.Combine(objIsys.IndexDirectory, "12.txt"), "rent")
+        Dim objSelect As New clsSelectInfo(objFolder, Nothing, Masks(New clsField(51, 54, m_objDatabase), "invoice"), Nothing, 0, objIsys, Nothing, Nothing, True, clsSelectInfo.enumSelectType.PAGE, Nothing)
+        Assert.Equal(10, m_objDatabase.ExecuteScalar(m_objDatabase.BuildSQL(objSelect)))
+        Assert.True(objSelect.ExceededIsysLimit)
+    End Sub
+
+    Private Shared Function Masks(ByVal objField As clsField, ByVal strValue As String) As clsMaskObjDictionary
+        Dim objMask As New clsMaskObj(objField, Nothing, clsMaskPageInfo.enumMaskType.Metadata)
+        objMask.ControlValue1 = New clsMaskControlValue(strValue)
+        Masks = New clsMaskObjDictionary
+        Masks.Add(objField.Name, objMask)
+    End Function
+
+    <Fact>
+    Public Sub LinksAreInsertedAndDeletedAndTheLastMovementFound()
+        m_objDatabase.ExecuteSQL("CREATE TABLE LinkBoxFolder (BoxID INT, FolderID INT)")
+        m_objDatabase.ExecuteSQL("CREATE TABLE Movement (ID INT PRIMARY KEY, ExternalID NVARCHAR(50), SecurityID INT, TypeID INT, PhysicalID INT, MovedDate DATETIME)")
+        m_objDatabase.ExecuteSQL("INSERT INTO Movement VALUES (1, 'M1', 0, 0, 7, '2026-01-02'), (2, 'M2', 0, 0, 7, '2026-03-04'), (3, 'M3', 0, 0, 8, '2026-05-06')")
+        Dim objLinks As clsTable = TableNamed("LinkBoxFolder")
+
+        m_objDatabase.InsertLink(objLinks, "BoxID", 1, "FolderID", 10)
+        m_objDatabase.InsertLink(objLinks, "BoxID", 1, "FolderID", 11)
+        m_objDatabase.InsertLink(objLinks, "BoxID", 2, "FolderID", 12)
+        m_objDatabase.DeleteLink(objLinks, "BoxID", 1, "FolderID", 10)
+        Assert.Equal("1-11 2-12", LinkText())
+        m_objDatabase.DeleteLink(objLinks, "BoxID", 2, "FolderID", 0)
+        Assert.Equal("1-11", LinkText())
+
+        Assert.Equal("M2", m_objDatabase.GetPreviousMovement(TableNamed("Movement"), 7).ExternalID)
+        Assert.Null(m_objDatabase.GetPreviousMovement(TableNamed("Movement"), 9))
+    End Sub
+
+    Private Function LinkText() As String
+        Return String.Join(" ", m_objDatabase.GetDataTableBySQL("SELECT BoxID, FolderID FROM LinkBoxFolder ORDER BY BoxID, FolderID").Select().Select(Function(objDR) objDR(0) & "-" & objDR(1)))
+    End Function
+
     Private Shared Function TableNamed(ByVal strName As String) As clsTable
         Dim dtRows As New DataTable
         dtRows.Columns.Add("ID", GetType(Integer))
