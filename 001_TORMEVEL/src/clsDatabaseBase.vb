@@ -649,8 +649,7 @@ Public MustInherit Class clsDatabaseBase
 
 	Private Sub DeleteLinkSP(ByVal objLinkTable As clsTable, ByVal strStoredProcedure As String, ByVal strPrimeLink As String, ByVal intPrimeLinkID As Integer, ByVal objTransaction As clsTransaction)
 		' No foreign link: the procedure deletes every link of the prime record.
-		ExecuteProcedure(strStoredProcedure, ParameterCollection("TableName", objLinkTable.Name, "PrimeLink", strPrimeLink, "PrimeLinkID", intPrimeLinkID, _
-		 "ForeignLink", Nothing, "ForeignLinkID", Nothing), objTransaction)
+		ExecuteLinkSP(objLinkTable, strStoredProcedure, strPrimeLink, intPrimeLinkID, Nothing, 0, objTransaction)
 	End Sub
 
 	' *************************************************************************************************
