@@ -19,7 +19,8 @@ CREATE TABLE UserProfile (
   DisplayTableList BIT NOT NULL DEFAULT 0,
   IsGEMAdmin BIT NOT NULL DEFAULT 0,
   IsCaptureAdmin BIT NOT NULL DEFAULT 0,
-  IsDefault BIT NOT NULL DEFAULT 0
+  IsDefault BIT NOT NULL DEFAULT 0,
+  SecurityGroupID INT NULL
 );
 
 -- Values the application shows or reads by ID (clsSystemVariables).
@@ -74,7 +75,8 @@ CREATE TABLE `Table` (
   SecurityID INT NULL,
   TypeID INT NULL,
   UniqueIdentifier NVARCHAR(50) NULL,
-  CaptionID INT NULL
+  CaptionID INT NULL,
+  IconID INT NULL
 );
 
 CREATE TABLE Field (
@@ -114,4 +116,85 @@ CREATE TABLE AutoNumberFormatMultipleSequence (
   AutoNumberFormatID INT NOT NULL,
   MultipleSequenceLastValue INT NOT NULL DEFAULT 0,
   AutoCreated BIT NOT NULL DEFAULT 0
+);
+
+-- The security groups profiles belong to, and the table methods each group may use
+-- (clsProfile.HasMethodAccess): a method of a table (Method, TableMethod) and the link of a group to it.
+CREATE TABLE SecurityGroup (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL
+);
+
+CREATE TABLE Method (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  ButtonID INT NULL,
+  UIID INT NULL
+);
+
+CREATE TABLE TableMethod (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  TableID INT NOT NULL,
+  MethodID INT NOT NULL
+);
+
+CREATE TABLE LinkSecurityGroupTableMethod (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  SecurityGroupID INT NOT NULL,
+  TableMethodID INT NOT NULL
+);
+
+-- The buttons of the pages (clsButton, by clsDBConstants.Buttons) with their icons (clsIcon):
+-- up, hover and down images kept as stored documents (clsEDOC), which
+-- frmLoadApplication.CreateK1BaseImages writes to images/K1 for the pages.
+CREATE TABLE Button (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  IconID INT NULL
+);
+
+CREATE TABLE Icon (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  UpEDOCID INT NULL,
+  HoverEDOCID INT NULL,
+  DownEDOCID INT NULL
+);
+
+CREATE TABLE tblEDOC (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(255) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  FileName NVARCHAR(255) NULL,
+  ContentType NVARCHAR(100) NULL,
+  Size INT NULL,
+  FileExtension NVARCHAR(20) NULL,
+  Width INT NULL,
+  Height INT NULL,
+  Image LONGBLOB NULL
 );

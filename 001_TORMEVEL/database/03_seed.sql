@@ -14,3 +14,31 @@ INSERT INTO SystemVariable (ID, Name, Value) VALUES (1, 'Default', 'Welcome to T
 
 -- The tables the start page lists (their captions are their names until a caption is given).
 INSERT INTO `Table` (Name) VALUES ('AuditTrail'), ('SystemVariable');
+
+-- The fields of those tables, for their search page (DataType is a SqlDbType: 8 Int, 12 NVarChar,
+-- 31 Date).
+INSERT INTO Field (ID, Name, TableID, DataType, Length, SortOrder) VALUES
+  (101, 'ID', 1, 8, 4, 1), (102, 'Date', 1, 31, 3, 2), (103, 'Time', 1, 12, 5, 3), (104, 'UserName', 1, 12, 50, 4),
+  (105, 'UserFullName', 1, 12, 110, 5), (106, 'Operation', 1, 12, 20, 6), (107, 'TableID', 1, 8, 4, 7), (108, 'ExternalID', 1, 12, 50, 8),
+  (111, 'ID', 2, 8, 4, 1), (112, 'Name', 2, 12, 100, 2), (113, 'Value', 2, 12, 4000, 3);
+
+-- The buttons the pages load by index (clsDBConstants.Buttons), each with an image of its caption.
+SET @svg1 = '<svg xmlns="http://www.w3.org/2000/svg" width="96" height="24"><rect width="96" height="24" rx="4" fill="#3a6ea5"/><text x="48" y="16" font-family="sans-serif" font-size="12" fill="#fff" text-anchor="middle">';
+SET @svg2 = '</text></svg>';
+INSERT INTO Button (ID, Name, IconID) VALUES
+  (1, 'Search', 1), (2, 'Add', 2), (3, 'Modify', 3), (4, 'Delete', 4), (10, 'View', 10), (15, 'Export', 15),
+  (22, 'Find', 22), (23, 'OK', 23), (24, 'Back', 24), (25, 'Cancel', 25), (35, 'Next page', 35), (36, 'Previous page', 36);
+INSERT INTO Icon (ID, Name, UpEDOCID) SELECT ID, Name, ID FROM Button;
+INSERT INTO tblEDOC (ID, Name, FileName, ContentType, FileExtension, Width, Height, Image)
+  SELECT ID, Name, CONCAT('btn', ID), 'image/svg+xml', 'svg', 96, 24, CONCAT(@svg1, Name, @svg2) FROM Button;
+UPDATE tblEDOC SET Size = LENGTH(Image);
+
+-- The methods (IDs of clsDBConstants.Methods) with their buttons.
+INSERT INTO Method (ID, Name, ButtonID) VALUES
+  (2, 'Search', 1), (3, 'Add', 2), (4, 'Modify', 3), (5, 'Delete', 4), (12, 'View', 10), (25, 'Export', 15);
+
+-- The administrator's rights: the Administrators group holds every method of every table.
+INSERT INTO SecurityGroup (ID, Name) VALUES (1, 'Administrators');
+UPDATE UserProfile SET SecurityGroupID = 1 WHERE UserName = 'admin';
+INSERT INTO TableMethod (TableID, MethodID) VALUES (1, 12), (1, 25), (2, 3), (2, 4), (2, 5), (2, 12), (2, 25);
+INSERT INTO LinkSecurityGroupTableMethod (SecurityGroupID, TableMethodID) SELECT 1, ID FROM TableMethod;

@@ -13,6 +13,7 @@ Public Class clsGlobal
         frmLoadApplication.LoadTableInfo(gobjDatabase, gobjDatabase.TableInfo)
         frmLoadApplication.LoadAppVariables(Application, True)
         Application("Tables") = gobjDatabase.TableInfo.Tables
+        frmLoadApplication.CreateK1BaseImages(gobjDatabase.TableInfo.Tables, Application)
         frmLoadApplication.CreateViewDictionary(Application)
         frmLoadApplication.CreateUserFunctionDictionary(gobjDatabase, Application)
         frmLoadApplication.CreateHelpDictionary(gobjDatabase, Application)

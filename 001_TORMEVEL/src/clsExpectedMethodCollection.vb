@@ -6,4 +6,8 @@ Option Explicit On
 Public Class clsExpectedMethodCollection
     Inherits CollectionBase
 
+    Public Function Add(ByVal value As clsExpectedMethod) As Integer
+        Return List.Add(value)
+    End Function
+
 End Class

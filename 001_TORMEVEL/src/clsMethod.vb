@@ -22,12 +22,15 @@ Public Class clsMethod
 		m_strTableName = cnstrMethodTableName
 
 		'***************** Add special items here *********************
+		m_intButtonID = GetInt(objDR("ButtonID"))
+		m_intUIID = GetInt(objDR("UIID"))
 
 	End Sub
 
 
 	Public Property Button() As clsButton
 		Get
+			If m_objButton Is Nothing AndAlso m_intButtonID > 0 Then m_objButton = clsButton.GetItem(m_intButtonID, m_objDatabase)
 			Return m_objButton
 		End Get
 		Set(ByVal Value As clsButton)

@@ -45,7 +45,21 @@ Public Class clsPageBase
 
     Public ReadOnly Property PageInfo() As clsPageInfo
         Get
-            Return Nothing
+            ' The current page's info: the last of the session's history.
+            If PageInfos.Count = 0 Then Return Nothing
+            Return PageInfos(PageInfos.Count - 1)
+        End Get
+    End Property
+
+    ''' <summary>The pages the user went through in this session, the current one last.</summary>
+    Protected ReadOnly Property PageInfos() As clsPageInfoCollection
+        Get
+            Dim colPageInfos As clsPageInfoCollection = CType(Session(gcsSESSION_PAGEINFOS), clsPageInfoCollection)
+            If colPageInfos Is Nothing Then
+                colPageInfos = New clsPageInfoCollection
+                Session(gcsSESSION_PAGEINFOS) = colPageInfos
+            End If
+            Return colPageInfos
         End Get
     End Property
 
@@ -96,9 +110,17 @@ Public Class clsPageBase
     ''' </summary>
     Public ReadOnly Property PreviousPageTable() As clsTable
         Get
-            Return Nothing
+            If PageInfos.Count < 2 Then Return Nothing
+            Return GetTable(PageInfos(PageInfos.Count - 2).TableName)
         End Get
     End Property
+
+    ''' <summary>The application's table of that name; Nothing when there is none.</summary>
+    Private Function GetTable(ByVal strTableName As String) As clsTable
+        Dim colTables As clsTableDictionary = CType(Application("Tables"), clsTableDictionary)
+        If colTables Is Nothing OrElse strTableName = "" Then Return Nothing
+        Return colTables.Item(strTableName)
+    End Function
 
     ''' <summary>The user control that shows the page's list.</summary>
     Public Property SubControl() As clsUserControlBase
@@ -130,19 +152,69 @@ Public Class clsPageBase
             HasSessionTimedOut()
         End If
 
+        '* The page's table is the one its page info names
+        If PageInfo IsNot Nothing Then m_objTable = GetTable(PageInfo.TableName)
+
+        '* The top bar goes in the page's placeholder for it
+        If phTopBar IsNot Nothing Then phTopBar.Controls.Add(LoadControl("ucTopBar.ascx"))
+
     End Sub
 
     Private Sub HasSessionTimedOut()
 
+        ' A session that holds no signed-in profile has timed out: the user logs in again.
+        If Me.Profile Is Nothing Then Response.Redirect(clsSystemUIForms.cLOGIN)
+
     End Sub
 
+    ''' <summary>
+    ''' A button in a new row of objTable for each expected method that the profile holds on the
+    ''' page's table, its caption and image from the method's button, its click the method's event.
+    ''' </summary>
     Public Function AddMethodsToTable(ByVal objTable As System.Web.UI.WebControls.Table, ByVal colExpectedMethods As clsExpectedMethodCollection, ByVal objProfile As clsProfile) As System.Web.UI.WebControls.Table
+
+        Dim objRow As New TableRow
+        For Each objExpected As clsExpectedMethod In colExpectedMethods
+            If objProfile.HasMethodAccess(Me.PageTable, CType(objExpected.MethodID, clsDBConstants.Methods)) Then
+                Dim objButton As New K1Controls.ImageButton
+                Dim objEvent As EventHandler = objExpected.MethodEvent
+                Dim objMethod As clsMethod = clsMethod.GetItem(objExpected.MethodID, gobjDatabase)
+                Dim objCell As New TableCell
+
+                objButton.ID = objExpected.ControlName
+                If objMethod IsNot Nothing Then LoadButton(objButton, objMethod.Button)
+                AddHandler objButton.Click, AddressOf objEvent.Invoke
+                objCell.Controls.Add(objButton)
+                objRow.Cells.Add(objCell)
+            End If
+        Next
+        objTable.Rows.Add(objRow)
 
         Return objTable
 
     End Function
 
+    ''' <summary>
+    ''' Loads the message box into the page's placeholder. A message that the page info carries
+    ''' is shown when the page renders.
+    ''' </summary>
     Public Sub CreateMessageBox(ByRef objMessageBox As ucMessageBox, ByRef phMessageBox As System.Web.UI.WebControls.PlaceHolder)
+
+        objMessageBox = CType(LoadControl("ucMessageBox.ascx"), ucMessageBox)
+        objMessageBox.PageBase = Me
+        phMessageBox.Controls.Add(objMessageBox)
+        m_objAlertMessageBox = objMessageBox
+
+    End Sub
+
+    Protected Overrides Sub OnPreRender(ByVal e As System.EventArgs)
+
+        MyBase.OnPreRender(e)
+        ' The page info's message is shown once.
+        If m_objAlertMessageBox IsNot Nothing AndAlso PageInfo IsNot Nothing AndAlso PageInfo.MessageInfo IsNot Nothing Then
+            ClientScript.RegisterStartupScript(Me.GetType, "MessageBox", m_objAlertMessageBox.ShowMessageBox(PageInfo.MessageInfo), True)
+            PageInfo.MessageInfo = Nothing
+        End If
 
     End Sub
 
@@ -201,14 +273,35 @@ Public Class clsPageBase
         Return Nothing
     End Function
 
+    ''' <summary>The button with that index (clsDBConstants.Buttons) among the application's buttons.</summary>
     Public Function LoadButton(ByVal objButton As K1Controls.ImageButton, ByVal intButtonIndex As Int32) As K1Controls.ImageButton
 
+        Dim colButtons As clsButtonCollection = CType(Application("Buttons"), clsButtonCollection)
+        If colButtons IsNot Nothing Then
+            For Each objK1Button As clsButton In colButtons
+                If objK1Button.ID = intButtonIndex Then Return LoadButton(objButton, objK1Button)
+            Next
+        End If
         Return objButton
 
     End Function
 
+    ''' <summary>
+    ''' The button's caption, and the images of its icon that frmLoadApplication.SaveButton wrote:
+    ''' the up image, and the hover image while the pointer is over it.
+    ''' </summary>
     Public Function LoadButton(ByVal objButton As K1Controls.ImageButton, ByVal objK1Button As clsButton) As K1Controls.ImageButton
 
+        If objK1Button Is Nothing Then Return objButton
+        objButton.Text = objK1Button.Name
+        objButton.ToolTip = objK1Button.Name
+        If objK1Button.Icon IsNot Nothing AndAlso objK1Button.Icon.UpEDOC IsNot Nothing Then
+            objButton.ImageUrl = frmLoadApplication.ImageUrl(objK1Button.Icon.UpEDOC)
+            If objK1Button.Icon.HoverEDOC IsNot Nothing Then
+                objButton.Attributes("onmouseover") = "this.src='" & ResolveUrl(frmLoadApplication.ImageUrl(objK1Button.Icon.HoverEDOC)) & "';"
+                objButton.Attributes("onmouseout") = "this.src='" & ResolveUrl(objButton.ImageUrl) & "';"
+            End If
+        End If
         Return objButton
 
     End Function
@@ -246,22 +339,43 @@ Public Class clsPageBase
     End Sub
 
     Public Sub NavigateToPage(ByVal strURL As String, ByVal strTable As String)
-
+        AddPageInfo(New clsPageInfo(strURL, strTable), False)
+        Response.Redirect(strURL)
     End Sub
 
+    ''' <summary>Leaves the current page for the one before it, or for the start page when there is none.</summary>
     Public Sub NavigateBack()
-
+        If PageInfos.Count > 0 Then PageInfos.RemoveAt(PageInfos.Count - 1)
+        If PageInfos.Count = 0 Then
+            Response.Redirect(clsSystemUIForms.cMAIN)
+        Else
+            Response.Redirect(PageInfos(PageInfos.Count - 1).URL)
+        End If
     End Sub
 
+    ''' <summary>A search of the table strSearchType names.</summary>
     Public Sub NavigateToSearchPage(ByVal strURL As String, ByVal strSearchType As String, ByVal eSearchType As clsSearchPageInfo.enumSearchType)
-
+        AddPageInfo(New clsSearchPageInfo(strURL, strSearchType, "", New Hashtable, Nothing, Nothing, Nothing, New clsMaskObjDictionary, eSearchType, Nothing, "", Nothing), False)
+        Response.Redirect(strURL)
     End Sub
 
     ''' <summary>
     ''' Int32.MinValue is the default when no type ID is passed, so it differs from an explicit 0.
     ''' </summary>
     Public Sub NavigateToMaskPage(ByVal strURL As String, ByVal eType As clsMaskPageInfo.enumMaskType, ByVal objTable As clsTable, ByVal colSelectedIDs As System.Collections.Hashtable, ByVal objSearchPageInfo As clsSearchPageInfo, ByVal blnRepeatPageInfo As Boolean, Optional ByVal intTypeID As Int32 = Int32.MinValue)
+        ' A mask opened from a mask keeps that one as its parent; a repeated mask page info (the
+        ' same mask again) takes the place of the current one, so Back still leads to where the
+        ' mask was opened from.
+        Dim objParent As clsMaskPageInfo = TryCast(PageInfo, clsMaskPageInfo)
+        If blnRepeatPageInfo AndAlso objParent IsNot Nothing Then objParent = objParent.MaskPageInfo
+        AddPageInfo(New clsMaskPageInfo(strURL, objTable.Name, eType, colSelectedIDs, objParent, Nothing, objSearchPageInfo, intTypeID), blnRepeatPageInfo)
+        Response.Redirect(strURL)
+    End Sub
 
+    ''' <summary>Adds a page info to the history, in place of the current one when asked.</summary>
+    Protected Sub AddPageInfo(ByVal objPageInfo As clsPageInfo, ByVal blnReplaceCurrent As Boolean)
+        If blnReplaceCurrent AndAlso PageInfos.Count > 0 Then PageInfos.RemoveAt(PageInfos.Count - 1)
+        PageInfos.Add(objPageInfo)
     End Sub
 
 #Region " Top bar "

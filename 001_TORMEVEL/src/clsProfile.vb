@@ -61,6 +61,7 @@ Public Class clsProfile
 		m_blnDisplayTableList = blnConvToBoo(objDR("DisplayTableList"))
 		m_blnIsGEMAdmin = blnConvToBoo(objDR("IsGEMAdmin"))
 		m_blnIsCaptureAdmin = blnConvToBoo(objDR("IsCaptureAdmin"))
+		m_intSecurityGroupID = intConvToInt(objDR("SecurityGroupID"))
 		m_colUserInfo("FirstName") = strConvToStr(objDR("FirstName"))
 		m_colUserInfo("LastName") = strConvToStr(objDR("LastName"))
 
@@ -270,6 +271,28 @@ Public Class clsProfile
 	Public Function HasAccess(ByVal intSecurityID As Integer) As Boolean
 
 		Return m_blnIsAdministrator
+
+	End Function
+
+	''' <summary>
+	''' Whether the profile may use a method on a table: its security group is linked to that
+	''' method of the table.
+	''' </summary>
+	Public Function HasMethodAccess(ByVal objTable As clsTable, ByVal eMethod As clsDBConstants.Methods) As Boolean
+
+		If objTable Is Nothing OrElse m_intSecurityGroupID <= 0 Then Return False
+
+		Dim objSQL As New clsSQL
+		Dim strLink As String = m_objDatabase.SystemTable.cLINKSECURITYGROUPTABLEMETHOD
+		Dim strTableMethod As String = m_objDatabase.SystemTable.cTABLEMETHOD
+
+		objSQL.AppendTables(strLink & ", " & strTableMethod)
+		objSQL.AppendFieldList(strLink & ", ID")
+		objSQL.AppendFilter(strLink & ", TableMethodID", "=", strTableMethod & ", ID")
+		objSQL.AppendFilter(strLink & ", SecurityGroupID", "=", m_intSecurityGroupID)
+		objSQL.AppendFilter(strTableMethod & ", TableID", "=", objTable.ID)
+		objSQL.AppendFilter(strTableMethod & ", MethodID", "=", CInt(eMethod))
+		Return m_objDatabase.GetDataRows(objSQL).Count > 0
 
 	End Function
 

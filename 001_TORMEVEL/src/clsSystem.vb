@@ -89,12 +89,11 @@ Public Class clsSystemUIForms
     Public Const cMENU As String = "frmMenu.aspx"
     Public Const cSTANDARD As String = "ucTopBar.aspx"
     ''' <summary>
-    ''' The .ascx entries are user controls; ASP.NET serves them only inside a hosting page, never
-    ''' by browsing to the file name.
+    ''' The search from a menu and the search of a table are one page.
     ''' </summary>
-    Public Const cSEARCH_MENU As String = "frmSearchMenu.ascx"
-    Public Const cSEARCH As String = "frmSearch.ascx"
-    Public Const cMASK As String = "frmMask.ascx"
+    Public Const cSEARCH_MENU As String = "frmSearch.aspx"
+    Public Const cSEARCH As String = "frmSearch.aspx"
+    Public Const cMASK As String = "frmMask.aspx"
     Public Const cERROR As String = "frmError.aspx"
     Public Const cLOGOFF As String = "frmLogoff.aspx"
 End Class

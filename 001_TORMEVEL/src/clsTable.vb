@@ -18,6 +18,7 @@ Public Class clsTable
 #Region "Local Variables"
 	Private m_intCaptionID As Integer
 	Private m_objCaption As clsCaption
+	Private m_intIconID As Integer
 	Private m_colFields As clsFieldDictionary
 	Private m_eAccessType As enumTableAccessType = enumTableAccessType.Normal
 #End Region
@@ -30,6 +31,7 @@ Public Class clsTable
 	Private Sub New(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase)
 		MyBase.New(objDR, objDatabase)
 		If objDR IsNot Nothing AndAlso objDR.Table.Columns.Contains("CaptionID") Then m_intCaptionID = GetInt(objDR("CaptionID"))
+		If objDR IsNot Nothing AndAlso objDR.Table.Columns.Contains("IconID") Then m_intIconID = GetInt(objDR("IconID"))
 	End Sub
 
 	Public Sub New(ByVal intTableID As Integer, ByVal objDatabase As clsDatabaseBase, ByVal eAccessType As enumTableAccessType)
@@ -61,6 +63,14 @@ Public Class clsTable
 		Get
 			If m_objCaption Is Nothing Then m_objCaption = clsCaption.GetCaption(m_intCaptionID, m_intID, m_objDatabase)
 			Return m_objCaption
+		End Get
+	End Property
+
+	''' <summary>The images the table is shown with; Nothing when it has none.</summary>
+	Public ReadOnly Property Icon() As clsIcon
+		Get
+			If m_intIconID <= 0 Then Return Nothing
+			Return clsIcon.GetItem(m_intIconID, m_objDatabase)
 		End Get
 	End Property
 

@@ -25,8 +25,18 @@ Public Class frmLoadApplication
 
 #End Region
 
+    Private m_objThread As System.Threading.Thread
+
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        'Put user code to initialize the page here
+        '// Reload the application state: the variables from the database, then the rest
+        OutputResult("Loading the application variables, tables, views, user functions and help.")
+        Application.Remove("AppVariables")
+        Application.Remove("AppVariablesXML")
+        LoadAppVariables(Application, True)
+        BeginLoad()
+        m_objThread.Join()
+        OutputResult("The application is loaded: " & CType(Application("Tables"), clsTableDictionary).Count & " tables, " _
+         & CType(Application("AppVariables"), clsAppVariableDictionary).Count & " variables.")
     End Sub
 
     ''' <summary>
@@ -54,6 +64,7 @@ Public Class frmLoadApplication
         ' As a background thread, it does not keep the process alive at shutdown.
         objThread.IsBackground = True
         objThread.Start()
+        m_objThread = objThread
 
     End Sub
 
@@ -100,6 +111,9 @@ Public Class frmLoadApplication
         colTables.LoadAll()
 
         RegisterApplicationObject("Tables", colTables)
+
+        '// The images of the buttons and tables
+        CreateK1BaseImages(colTables, Application)
 
         '// Store the views dictionary
         CreateViewDictionary(Application)
@@ -187,18 +201,53 @@ Public Class frmLoadApplication
 
     End Sub
 
+    ''' <summary>
+    ''' Keeps the application's buttons in application state and writes the images of the
+    ''' buttons and tables where the pages load them.
+    ''' </summary>
     Public Shared Sub CreateK1BaseImages(ByVal colTables As TORMEVEL.clsTableDictionary, ByRef Application As System.Web.HttpApplicationState)
+
+        Dim colButtons As clsButtonCollection = clsButton.GetList(gobjDatabase)
+
+        Application("Buttons") = colButtons
+        For Each objButton As clsButton In colButtons
+            SaveButton(objButton)
+        Next
+        For Each objTable As clsTable In colTables.Values
+            SaveIcon(objTable)
+        Next
 
     End Sub
 
     Public Shared Sub SaveIcon(ByVal objTable As TORMEVEL.clsTable)
-
+        SaveIconImages(objTable.Icon)
     End Sub
     Public Shared Sub SaveButton(ByVal objButton As TORMEVEL.clsButton)
-
+        SaveIconImages(objButton.Icon)
     End Sub
 
+    ''' <summary>Writes the up, hover and down images of an icon to their files.</summary>
+    Private Shared Sub SaveIconImages(ByVal objIcon As clsIcon)
+        If objIcon Is Nothing Then Exit Sub
+        For Each objEDOC As clsEDOC In New clsEDOC() {objIcon.UpEDOC, objIcon.HoverEDOC, objIcon.DownEDOC}
+            If objEDOC IsNot Nothing Then
+                Dim strFile As String = IO.Path.Combine(HttpRuntime.AppDomainAppPath, ImageUrl(objEDOC).Substring(2))
+                IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(strFile))
+                IO.File.Delete(strFile)
+                objEDOC.SaveImageToFile(strFile)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>The address of the image file of a stored document (an image of a button or table).</summary>
+    Public Shared Function ImageUrl(ByVal objEDOC As clsEDOC) As String
+        Return "~/images/K1/" & objEDOC.ID & "." & objEDOC.FileExtension
+    End Function
+
+    ''' <summary>The largest request (in KB) that web.config's httpRuntime lets through.</summary>
     Private Shared Function GetMaxRequestLength() As Integer
+
+        Return CType(System.Web.Configuration.WebConfigurationManager.GetSection("system.web/httpRuntime"), System.Web.Configuration.HttpRuntimeSection).MaxRequestLength
 
     End Function
 

@@ -96,7 +96,7 @@ Public Class clsFormMain
 
 	''' <summary>
 	''' The tables the signed-in profile may open, ordered by caption: ID, name, caption, whether the
-	''' table is secured and the link that opens it (its export). Empty when the profile does not
+	''' table is secured and the link that opens it (its search page). Empty when the profile does not
 	''' display the table list.
 	''' </summary>
 	Private Function TableControls(ByVal colTables As clsTableDictionary) As DataView
@@ -115,7 +115,7 @@ Public Class clsFormMain
 				If objTable.SecurityID <= 0 OrElse Me.Profile.HasAccess(objTable.SecurityID) Then
 					dtTables.Rows.Add(objTable.ID, objTable.Name, _
 					 TableCaption(objTable), _
-					 objTable.SecurityID > 0, "frmExport.aspx?tableid=" & objTable.ID)
+					 objTable.SecurityID > 0, clsSystemUIForms.cSEARCH & "?tableid=" & objTable.ID)
 				End If
 			Next
 		End If

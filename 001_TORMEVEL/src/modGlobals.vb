@@ -131,6 +131,8 @@ Public Module modGlobals
 	Public Const gcsSTANDARDTHEME As String = "Standard"
 	' Session key of the signed-in user's clsProfile.
 	Public Const gcsSESSION_PROFILE As String = "Profile"
+	' Session key of the pages the user went through (clsPageInfoCollection), the current one last.
+	Public Const gcsSESSION_PAGEINFOS As String = "PageInfos"
 	' Session key of the number of the errors the error page shows.
 	Public Const gcK1SESSION_ERROR_NUMBER As String = "ERROR_NUMBER"
 	Public Const gcsSESSION_ERROR_COLLECTION As String = "ERROR_COLLECTION"

@@ -107,7 +107,7 @@ Public Class ucMessageBox
 
             ' An alert passes empty strings for all three callback slots. For example, the text
             ' Saved gives showMessageBox('Saved', '', '', '');
-            strScript = "showMessageBox('" & strText & "', '', '', '');"
+            strScript = "showMessageBox('" & System.Web.HttpUtility.JavaScriptStringEncode(strText) & "', '', '', '');"
 
             Return strScript
 
@@ -125,7 +125,7 @@ Public Class ucMessageBox
 
             ' The yes function goes in the second slot and the no function in the fourth. The
             ' third slot is always empty.
-            strScript = "showMessageBox('" & strText & "', '" & strYesFunc & "', '', '" & strNoFunc & "');"
+            strScript = "showMessageBox('" & System.Web.HttpUtility.JavaScriptStringEncode(strText) & "', '" & strYesFunc & "', '', '" & strNoFunc & "');"
 
             Return strScript
 

@@ -97,6 +97,9 @@ Public Class ucRadioControl
 
     Private Sub btnRadioOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRadioOK.Click
 
+        ' The method the page handed in runs with the chosen option.
+        If m_objEvent IsNot Nothing Then m_objEvent.Invoke(sender, e)
+
     End Sub
 
     ''' <summary>

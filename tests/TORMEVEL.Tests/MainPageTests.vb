@@ -31,7 +31,7 @@ Public Class MainPageTests
     End Function
 
     <Fact>
-    Public Sub ListsEachTableAsALinkToItsExport()
+    Public Sub ListsEachTableAsALinkToItsSearch()
         Dim objSession As SessionState.IHttpSessionState = Nothing
         Dim objPage As clsFormMain = OpenPage("admin", "tormevel", objSession)
         Try
@@ -40,7 +40,7 @@ Public Class MainPageTests
             HttpContext.Current = Nothing
         End Try
         Dim dgTables As WebControls.DataGrid = CType(GetControl(objPage, "dgTables"), WebControls.DataGrid)
-        Assert.Equal("<a href=""frmExport.aspx?tableid=1"" title=""AuditTrail"" target=""_new"">AuditTrail</a>", dgTables.Items(0).Cells(0).Text)
+        Assert.Equal("<a href=""frmSearch.aspx?tableid=1"" title=""AuditTrail"" target=""_new"">AuditTrail</a>", dgTables.Items(0).Cells(0).Text)
         Dim objLast As WebControls.DataGridItem = dgTables.Items(dgTables.Items.Count - 1)
         Assert.Equal("SystemVariable", objLast.Cells(1).Text)
         Assert.False(objLast.Cells(2).Enabled)

@@ -11,11 +11,11 @@ Public Module PageRequest
     Private Const m_cFLAGS As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
     ''' <summary>
-    ''' Gives the page a request for strPage (with its query) and an empty session, and returns the session. The
+    ''' Gives the page a request for strPage (with its query) and a session (an empty one unless one is given), and returns the session. The
     ''' process is first made the web application at 001_TORMEVEL/src, as its host would, so that
     ''' the page reads the application's web configuration.
     ''' </summary>
-    Public Function Open(ByVal objPage As Page, ByVal strPage As String, Optional ByVal strQuery As String = "") As SessionState.IHttpSessionState
+    Public Function Open(ByVal objPage As Page, ByVal strPage As String, Optional ByVal strQuery As String = "", Optional ByVal objSession As SessionState.IHttpSessionState = Nothing) As SessionState.IHttpSessionState
         If AppDomain.CurrentDomain.GetData(".appVPath") Is Nothing Then
             Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
             Do Until IO.File.Exists(IO.Path.Combine(strRoot, "001_TORMEVEL", "src", "web.config"))
@@ -26,7 +26,7 @@ Public Module PageRequest
         End If
         Output = New IO.StringWriter
         Dim objContext As New HttpContext(New HttpRequest(strPage, "http://127.0.0.1/" & strPage, strQuery), New HttpResponse(Output))
-        Dim objSession As New SessionState.HttpSessionStateContainer("test", _
+        If objSession Is Nothing Then objSession = New SessionState.HttpSessionStateContainer("test", _
          New SessionState.SessionStateItemCollection, New HttpStaticObjectsCollection, 20, True, HttpCookieMode.UseCookies, SessionState.SessionStateMode.InProc, False)
         SessionState.SessionStateUtility.AddHttpSessionStateToContext(objContext, objSession)
         HttpContext.Current = objContext

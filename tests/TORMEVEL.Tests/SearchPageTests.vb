@@ -1,0 +1,116 @@
+
+' **************************************************************************
+'	SearchPageTests : the page history of clsPageBase, its session check
+'	and the search page (frmSearch) over a table of the stand-in database.
+' **************************************************************************
+<Collection("Database")>
+Public Class SearchPageTests
+
+    Private ReadOnly m_objDatabase As clsDatabaseBase
+
+    Public Sub New(ByVal objStandIn As StandInFixture)
+        m_objDatabase = clsDatabaseBase.GetInstance(clsDatabaseBase.enumDatabaseType.SQLServer, objStandIn.ConnectionString)
+        gobjDatabase = m_objDatabase
+    End Sub
+
+    ''' <summary>A search page on a request of its own in objSession, with the application's tables.</summary>
+    Private Function OpenPage(ByRef objSession As SessionState.IHttpSessionState) As frmSearch
+        Dim objPage As New frmSearch
+        Dim colTables As New clsTableDictionary
+        objSession = PageRequest.Open(objPage, "frmSearch.aspx", "", objSession)
+        colTables.LoadAll()
+        objPage.Application("Tables") = colTables
+        Return objPage
+    End Function
+
+    <Fact>
+    Public Sub HistoryGoesToASearchAndAMaskAndBackToTheStartPage()
+        Dim objSession As SessionState.IHttpSessionState = Nothing
+        Try
+            Dim objPage As frmSearch = OpenPage(objSession)
+            objPage.NavigateToSearchPage(clsSystemUIForms.cSEARCH, "SystemVariable", clsSearchPageInfo.enumSearchType.Normal)
+            Assert.Equal("/frmSearch.aspx", objPage.Response.RedirectLocation)
+            Dim objSearch As clsSearchPageInfo = objPage.SearchPageInfo
+            Assert.Equal("SystemVariable", objSearch.TableName)
+
+            objPage = OpenPage(objSession)
+            Dim colIDs As New Hashtable From {{1, 1}}
+            objPage.NavigateToMaskPage(clsSystemUIForms.cMASK, clsMaskPageInfo.enumMaskType.View, CType(objPage.Application("Tables"), clsTableDictionary).Item("SystemVariable"), colIDs, objSearch, False)
+            Dim objMask As clsMaskPageInfo = CType(objPage.PageInfo, clsMaskPageInfo)
+            Assert.Same(objSearch, objMask.SearchPageInfo)
+            Assert.Same(colIDs, objMask.SelectedIDs)
+
+            objPage = OpenPage(objSession)
+            objPage.NavigateBack()
+            Assert.Equal("/frmSearch.aspx", objPage.Response.RedirectLocation)
+            Assert.Same(objSearch, objPage.PageInfo)
+
+            objPage = OpenPage(objSession)
+            objPage.NavigateBack()
+            Assert.Equal("/frmMain.aspx", objPage.Response.RedirectLocation)
+            Assert.Null(objPage.PageInfo)
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SessionWithoutAProfileGoesToTheLoginPage()
+        Dim objSession As SessionState.IHttpSessionState = Nothing
+        Try
+            Assert.Equal("/frmLogin.aspx", PageRequest.Run(OpenPage(objSession), "Page_Init", Nothing, EventArgs.Empty))
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SearchFiltersAndPagesTheRowsTheProfileMaySee()
+        m_objDatabase.ExecuteSQL("CREATE TABLE SearchSample (ID INT PRIMARY KEY, Name NVARCHAR(50), SecurityID INT)")
+        For intID As Integer = 1 To 25
+            ' Every third record is secured: only an administrator may see it.
+            m_objDatabase.ExecuteSQL("INSERT INTO SearchSample VALUES (" & intID & ", '" & If(intID Mod 2 = 0, "Even ", "Odd ") & intID & "', " & If(intID Mod 3 = 0, 7, 0) & ")")
+        Next
+        m_objDatabase.ExecuteSQL("INSERT INTO `Table` (ID, Name) VALUES (60, 'SearchSample')")
+        m_objDatabase.ExecuteSQL("INSERT INTO Field (ID, Name, TableID, DataType, SortOrder) VALUES (60, 'ID', 60, 8, 1), (61, 'Name', 60, 12, 2)")
+        m_objDatabase.ExecuteSQL("INSERT INTO UserProfile (Name, UserName, Password, FirstName, LastName, Language) VALUES ('Searcher', 'searcher', 'pw', 'Sam', 'Searcher', 1)")
+
+        Dim objSession As SessionState.IHttpSessionState = Nothing
+        Dim objPage As frmSearch = OpenPage(objSession)
+        Try
+            objSession(gcsSESSION_PROFILE) = clsProfile.Login("searcher", "pw", m_objDatabase)
+            objSession(gcsSESSION_PAGEINFOS) = New clsPageInfoCollection From {New clsSearchPageInfo(clsSystemUIForms.cSEARCH, "SearchSample", "", New Hashtable, _
+             Nothing, Nothing, Nothing, New clsMaskObjDictionary, clsSearchPageInfo.enumSearchType.Normal, Nothing, "", Nothing)}
+            For Each strControl As String In New String() {"tblFilter", "tblMethods"}
+                SetControl(objPage, strControl, New WebControls.Table)
+                objPage.Controls.Add(CType(GetControl(objPage, strControl), WebControls.Table))
+            Next
+            For Each strControl As String In New String() {"btnFind", "btnPrevPage", "btnNextPage"}
+                SetControl(objPage, strControl, New K1Controls.ImageButton)
+            Next
+            SetControl(objPage, "dgResults", New WebControls.DataGrid With {.AutoGenerateColumns = False})
+            SetControl(objPage, "lblPage", New WebControls.Label)
+            PageRequest.Run(objPage, "PageBase_Load", New Object() {Nothing})
+            PageRequest.Run(objPage, "CreateFilterFields")
+            PageRequest.Run(objPage, "CreateColumns")
+
+            ' The 17 records it may see: a page of ten, then the other seven.
+            PageRequest.Run(objPage, "btnFind_Click", Nothing, EventArgs.Empty)
+            Dim dgResults As WebControls.DataGrid = CType(GetControl(objPage, "dgResults"), WebControls.DataGrid)
+            Assert.Equal(17, objPage.SearchPageInfo.RecordCount)
+            Assert.Equal(10, dgResults.Items.Count)
+            Assert.Equal("14", dgResults.Items(9).Cells(1).Text)
+            PageRequest.Run(objPage, "btnNextPage_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({"16", "17", "19", "20", "22", "23", "25"}, (From objItem As WebControls.DataGridItem In dgResults.Items Select objItem.Cells(1).Text).ToArray)
+            Assert.Equal("Records 11 to 17 of 17.", CType(GetControl(objPage, "lblPage"), WebControls.Label).Text)
+
+            ' The Name filter matches the start of the field.
+            CType(CType(GetControl(objPage, "tblFilter"), WebControls.Table).FindControl("txtFilter_Name"), WebControls.TextBox).Text = "Even 1"
+            PageRequest.Run(objPage, "btnFind_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({"10", "14", "16"}, (From objItem As WebControls.DataGridItem In dgResults.Items Select objItem.Cells(1).Text).ToArray)
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+End Class
