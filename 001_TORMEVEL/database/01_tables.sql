@@ -20,7 +20,8 @@ CREATE TABLE UserProfile (
   IsGEMAdmin BIT NOT NULL DEFAULT 0,
   IsCaptureAdmin BIT NOT NULL DEFAULT 0,
   IsDefault BIT NOT NULL DEFAULT 0,
-  SecurityGroupID INT NULL
+  SecurityGroupID INT NULL,
+  PersonID INT NULL
 );
 
 -- Values the application shows or reads by ID (clsSystemVariables).
@@ -91,7 +92,10 @@ CREATE TABLE Field (
   Length INT NOT NULL DEFAULT 0,
   Scale INT NOT NULL DEFAULT 0,
   SortOrder INT NOT NULL DEFAULT 0,
-  CaptionID INT NULL
+  CaptionID INT NULL,
+  IsMandatory BIT NOT NULL DEFAULT 0,
+  IsEncrypted BIT NOT NULL DEFAULT 0,
+  AutoFillID INT NULL
 );
 
 -- The help file of each page, per language (clsHelpScreen; loaded at start).
@@ -197,4 +201,90 @@ CREATE TABLE tblEDOC (
   Width INT NULL,
   Height INT NULL,
   Image LONGBLOB NULL
+);
+
+-- The record types of a table (clsType): a typed table's Add asks for one first (ucTypeSelect).
+CREATE TABLE `Type` (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  TableID INT NOT NULL
+);
+
+-- The values a field is given on Add (clsAutoFill, Field.AutoFillID), among them the auto-number
+-- formats (clsAutoNumberFormat) that number a field.
+CREATE TABLE AutoFill (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  FillType INT NOT NULL,
+  AutoNumberFormatID INT NULL,
+  AutoFillValue NVARCHAR(100) NULL
+);
+
+CREATE TABLE AutoNumberFormat (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  Format NVARCHAR(100) NOT NULL,
+  SequentialNumberLength INT NOT NULL DEFAULT 0,
+  SequentialNumberPad BIT NOT NULL DEFAULT 1,
+  SequentialNumberLastValue INT NOT NULL DEFAULT 0,
+  MultipleSequenceMask NVARCHAR(100) NULL
+);
+
+-- The program's own record tables, shown in the record mask (frmMask).
+CREATE TABLE Person (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  EmployeeNumber NVARCHAR(20) NULL,
+  BirthDate DATE NULL,
+  Extension INT NULL,
+  IsActive BIT NULL,
+  TaxNumber NVARCHAR(200) NULL,
+  LocationID INT NULL,
+  Barcode NVARCHAR(50) NULL
+);
+
+CREATE TABLE Location (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  Code NVARCHAR(20) NULL,
+  Capacity INT NULL,
+  IsDefault BIT NULL,
+  Barcode NVARCHAR(50) NULL
+);
+
+-- The file folders, documents and boxes (their type tells which).
+CREATE TABLE MetadataProfile (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(200) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  OpenedDate DATE NULL,
+  Pages INT NULL,
+  IsVital BIT NULL,
+  Notes NVARCHAR(1000) NULL,
+  LocationID INT NULL,
+  PersonID INT NULL,
+  Barcode NVARCHAR(50) NULL
 );

@@ -117,4 +117,21 @@ BEGIN
   SELECT * FROM AutoNumberFormatMultipleSequence s WHERE s.AutoNumberFormatID = AutoNumberID ORDER BY s.ID;
 END //
 
+-- The auto-fill rules and auto-number formats (clsDatabaseBase.ExecSP*_fncls*_Get); Origin says who
+-- asks and changes nothing here.
+CREATE PROCEDURE fnclsAutoFills_Get(IN Origin INT)
+BEGIN
+  SELECT * FROM AutoFill ORDER BY ID;
+END //
+
+CREATE PROCEDURE fnclsAutoNumberFormat_Get(IN ID INT, IN Origin INT)
+BEGIN
+  SELECT * FROM AutoNumberFormat f WHERE f.ID = ID;
+END //
+
+CREATE PROCEDURE fnclsAutoNumberFormats_Get(IN Origin INT)
+BEGIN
+  SELECT * FROM AutoNumberFormat ORDER BY ID;
+END //
+
 DELIMITER ;

@@ -42,3 +42,32 @@ INSERT INTO SecurityGroup (ID, Name) VALUES (1, 'Administrators');
 UPDATE UserProfile SET SecurityGroupID = 1 WHERE UserName = 'admin';
 INSERT INTO TableMethod (TableID, MethodID) VALUES (1, 12), (1, 25), (2, 3), (2, 4), (2, 5), (2, 12), (2, 25);
 INSERT INTO LinkSecurityGroupTableMethod (SecurityGroupID, TableMethodID) SELECT 1, ID FROM TableMethod;
+
+-- The record tables of the mask, their record types, fields (every kind of field control: text,
+-- number, date, yes/no, encrypted text and auto-number) and the admin's rights on them.
+INSERT INTO `Table` (ID, Name) VALUES (3, 'Person'), (4, 'Location'), (5, 'MetadataProfile');
+UPDATE `Table` SET UniqueIdentifier = CONCAT('TBL', ID);
+UPDATE Method SET UniqueIdentifier = CONCAT('MTH', ID);
+INSERT INTO `Type` (ID, Name, TableID) VALUES (1, 'File Folder', 5), (2, 'Document', 5), (3, 'Box', 5);
+INSERT INTO AutoNumberFormat (ID, Name, Format, SequentialNumberLength) VALUES
+  (1, 'Employee number', 'P-[SEQUENCE]', 4), (2, 'File number', 'F-[SEQUENCE]', 5);
+INSERT INTO AutoFill (ID, Name, FillType, AutoNumberFormatID, AutoFillValue) VALUES
+  (1, 'Employee number', 10, 1, NULL), (2, 'File number', 10, 2, NULL), (3, 'Today', 1, NULL, NULL), (4, 'Active', 11, NULL, 'True');
+INSERT INTO Field (ID, Name, TableID, DataType, Length, SortOrder, IsMandatory, IsEncrypted, AutoFillID) VALUES
+  (121, 'ID', 3, 8, 4, 1, 0, 0, NULL), (122, 'Name', 3, 12, 100, 2, 1, 0, NULL), (123, 'EmployeeNumber', 3, 12, 20, 3, 0, 0, 1),
+  (124, 'BirthDate', 3, 31, 3, 4, 0, 0, NULL), (125, 'Extension', 3, 8, 4, 5, 0, 0, NULL), (126, 'IsActive', 3, 2, 1, 6, 0, 0, 4),
+  (127, 'TaxNumber', 3, 12, 200, 7, 0, 1, NULL),
+  (131, 'ID', 4, 8, 4, 1, 0, 0, NULL), (132, 'Name', 4, 12, 100, 2, 1, 0, NULL), (133, 'Code', 4, 12, 20, 3, 0, 0, NULL),
+  (134, 'Capacity', 4, 8, 4, 4, 0, 0, NULL), (135, 'IsDefault', 4, 2, 1, 5, 0, 0, NULL),
+  (141, 'ID', 5, 8, 4, 1, 0, 0, NULL), (142, 'Name', 5, 12, 200, 2, 1, 0, NULL), (143, 'ExternalID', 5, 12, 50, 3, 0, 0, 2),
+  (144, 'OpenedDate', 5, 31, 3, 4, 0, 0, 3), (145, 'Pages', 5, 8, 4, 5, 0, 0, NULL), (146, 'IsVital', 5, 2, 1, 6, 0, 0, NULL),
+  (147, 'Notes', 5, 12, 1000, 7, 0, 0, NULL);
+INSERT INTO TableMethod (TableID, MethodID) VALUES
+  (3, 3), (3, 4), (3, 5), (3, 12), (3, 25), (4, 3), (4, 4), (4, 5), (4, 12), (4, 25), (5, 3), (5, 4), (5, 5), (5, 12), (5, 25);
+INSERT INTO LinkSecurityGroupTableMethod (SecurityGroupID, TableMethodID)
+  SELECT 1, m.ID FROM TableMethod m WHERE m.TableID IN (3, 4, 5);
+
+-- The administrator is a person too (record locks name their holder by person).
+INSERT INTO Person (ID, Name, EmployeeNumber, IsActive) VALUES (1, 'System Administrator', 'P-0000', 1);
+UPDATE UserProfile SET PersonID = 1 WHERE UserName = 'admin';
+INSERT INTO Location (ID, Name, Code, Capacity, IsDefault) VALUES (1, 'Records office', 'RO', 500, 1), (2, 'Archive', 'AR', 2000, 0);

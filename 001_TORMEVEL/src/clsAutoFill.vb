@@ -34,8 +34,15 @@ Public Class clsAutoFill
 
   Private Sub New(objDR As System.Data.DataRow, objDatabase As clsDatabaseBase)
     MyBase.New(objDR, objDatabase)
-
+    With objDatabase.SystemField
+      m_eFillType = CType(GetInt(objDR(.cFILLTYPE)), clsDBConstants.clsAutoFillTypes)
+      m_intAutoNumberFormatID = GetInt(objDR(.cAUTONUMBERFORMATID))
+      Me.Value = GetString(objDR(.cAUTOFILLVALUE))
+    End With
   End Sub
+
+  ''' <summary>The value a USER_VALUE rule fills in, or the count of a FROM_DATE rule.</summary>
+  Public Property Value() As String
 
   ''' <summary>
   ''' Loads every fill rule in one stored-procedure call, passing the database origin.

@@ -91,7 +91,20 @@ Public Class clsAutoNumberFormat
 
   Private Sub New(objDR As System.Data.DataRow, objDatabase As clsDatabaseBase)
     MyBase.New(objDR, objDatabase)
+    With objDatabase.SystemField
+      m_strFormat = GetString(objDR(.cFORMAT))
+      m_intSequentialNumberLength = GetInt(objDR(.cSEQUENTIALNUMBERLENGTH))
+      m_blnSequentialNumberPad = CBool(objDR(.cSEQUENTIALNUMBERPAD))
+      m_intSequentialNumberLastValue = GetInt(objDR(.cSEQUENTIALNUMBERLASTVALUE))
+      m_strMultipleSequenceMask = GetString(objDR(.cMULTIPLESEQUENCEMASK))
+    End With
+  End Sub
 
+  ''' <summary>The common columns, then the counter: what Generate and Validate keep of a format.</summary>
+  Public Overrides Sub Save(ByVal objTransaction As clsTransaction)
+    MyBase.Save(objTransaction)
+    Me.Database.ExecuteByValues("UPDATE " & Me.Database.SQLWord(Me.TableName) & " SET SequentialNumberLastValue = " & Me.Database.ParameterName("p0") _
+     & " WHERE ID = " & Me.Database.ParameterName("p1"), New Object() {m_intSequentialNumberLastValue, Me.ID}, objTransaction)
   End Sub
 
   Public Shared Function GetItem(intID As Integer, objDatabase As clsDatabaseBase) As clsAutoNumberFormat
@@ -250,7 +263,7 @@ Public Class clsAutoNumberFormat
     '  Need to validate that the length of the number is the same as that of the mask.
     '  For some reason a mask of "A990" allows a value of "A9990", and, a mask of "A9990" 
     '  allows a value of "A990" and the clsMasks.validate does not pick up the problem.
-    If Me.SequentialNumberLength <> Len(objMask.SequenceMask) Then
+    If Len(Me.CreateMask()) <> Len(objMask.SequenceMask) Then
       objMask.ValueAutoNumberError = 1
 
       valueAutoNumberError = New clsValueAutoNumberError
@@ -265,6 +278,7 @@ Public Class clsAutoNumberFormat
     objMask.FormatCaption = Me.Format
     objMask.SequentialNumberLastValue = Me.SequentialNumberLastValue
 
+    Dim intPosition As Integer = 1
     For intLoop = 1 To m_Tokens.Count
       blnOK = True
       strToken = CStr(m_Tokens(intLoop))
@@ -278,8 +292,8 @@ Public Class clsAutoNumberFormat
             objMask.ValidUsing = clsMaskConstants.ValidUsingTypes.Any
           End If
 
-          ' intLoop is both the token number and the character position in SequenceMask.
-          If Not IsLetter(objMask.SequenceMask.Substring(intLoop - 1, 1)) Then
+          ' The character at the token's position in SequenceMask.
+          If Not IsLetter(objMask.SequenceMask.Substring(intPosition - 1, 1)) Then
             blnOK = False
           End If
 
@@ -289,7 +303,7 @@ Public Class clsAutoNumberFormat
             objMask.ValidUsing = clsMaskConstants.ValidUsingTypes.Any
           End If
 
-          If Not IsNumber(objMask.SequenceMask.Substring(intLoop - 1, 1)) Then
+          If Not IsNumber(objMask.SequenceMask.Substring(intPosition - 1, 1)) Then
             blnOK = False
           End If
 
@@ -310,6 +324,7 @@ Public Class clsAutoNumberFormat
           blnOK = objMask.PartMatchesMask(strToken, objMask.SequenceMask)
 
       End Select
+      intPosition += TokenMaskLength(strToken)
 
       If Not blnOK Then
         objMask.ValueAutoNumberError = 1
@@ -395,18 +410,17 @@ Public Class clsAutoNumberFormat
     strSequenceMask = objMask.SequenceMask
     strValue = ""
 
+    Dim intPosition As Integer = 1
     For intLoop = 1 To m_Tokens.Count
       strToken = CStr(m_Tokens(intLoop))
 
       Select Case strToken
         Case clsAutoNumberFormat.clsFormatSpecifier.cLETTER, clsAutoNumberFormat.clsFormatSpecifier.cNUMBER, clsAutoNumberFormat.clsFormatSpecifier.cANY
-          strValue = strValue & Mid$(strSequenceMask, intLoop, 1)
+          strValue = strValue & Mid$(strSequenceMask, intPosition, 1)
 
         Case clsAutoNumberFormat.clsFormatSpecifier.cSEQUENCE
-          ' Example: a run of four "0" characters moves intLoop on by three. This keeps the token
-          ' index in step with the mask position, and it also skips the next three tokens.
-          strNumericCharacters = objMask.GetConsecutiveMaskCharacters("0"c, intLoop - 1, strSequenceMask)
-          intLoop = intLoop + Len(strNumericCharacters) - 1
+          ' The run of "0" characters at the token's position in the mask.
+          strNumericCharacters = objMask.GetConsecutiveMaskCharacters("0"c, intPosition - 1, strSequenceMask)
 
           ' A counter is drawn and saved only for date-free formats with a positive length.
           ' Otherwise the sequence adds nothing to the value.
@@ -453,6 +467,7 @@ Public Class clsAutoNumberFormat
         Case Else
           strValue = strValue & strToken
       End Select
+      intPosition += TokenMaskLength(strToken)
     Next intLoop
 
     ' Date-free formats store the counter, the same as in Validate. Formats with dates call
@@ -468,8 +483,10 @@ Public Class clsAutoNumberFormat
           Else
             'Should not happen.
           End If
-        Else
+        ElseIf objTransaction Is Nothing Then
           Save()
+        Else
+          objTransaction.SaveObject(Me)
         End If
       Else
         'Loop around an re-generate
@@ -557,6 +574,22 @@ Public Class clsAutoNumberFormat
     End If
 
     Return 0
+  End Function
+
+  ''' <summary>How many characters of the mask (CreateMask) a token takes.</summary>
+  Private Function TokenMaskLength(strToken As String) As Integer
+    Select Case strToken
+      Case clsFormatSpecifier.cLETTER, clsFormatSpecifier.cNUMBER, clsFormatSpecifier.cANY
+        Return 1
+      Case clsFormatSpecifier.cSEQUENCE
+        Return Math.Max(m_intSequentialNumberLength, 0)
+      Case clsFormatSpecifier.cD, clsFormatSpecifier.cDD, clsFormatSpecifier.cM, clsFormatSpecifier.cMM, clsFormatSpecifier.cYY
+        Return 2
+      Case clsFormatSpecifier.cYYYY
+        Return 4
+      Case Else
+        Return Len(strToken) + If(IsControlChar(CChar(strToken)), 1, 0)
+    End Select
   End Function
 
   ''' <summary>

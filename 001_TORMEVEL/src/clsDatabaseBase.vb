@@ -731,6 +731,26 @@ Public MustInherit Class clsDatabaseBase
 		End Using
 	End Function
 
+	''' <summary>
+	''' Runs a statement whose parameters are named p0, p1, ... with the values in that order, in
+	''' the transaction when one is given; the rows it changed.
+	''' </summary>
+	Public Function ExecuteByValues(ByVal strSQL As String, ByVal colValues As IList, ByVal objTransaction As clsTransaction) As Integer
+		Dim objConnection As IDbConnection = If(objTransaction Is Nothing, CreateConnection(), objTransaction.Connection)
+		Try
+			Dim objCommand As IDbCommand = objConnection.CreateCommand()
+			objCommand.CommandText = strSQL
+			If objTransaction IsNot Nothing Then objCommand.Transaction = objTransaction.Transaction
+			For intLoop As Integer = 0 To colValues.Count - 1
+				objCommand.Parameters.Add(CreateCommandParameter("p" & intLoop.ToString, colValues(intLoop)))
+			Next
+			If objTransaction Is Nothing Then objConnection.Open()
+			Return objCommand.ExecuteNonQuery()
+		Finally
+			If objTransaction Is Nothing Then objConnection.Dispose()
+		End Try
+	End Function
+
 	''' <summary>The name a table has in the database, or the name given when it is not known.</summary>
 	Public Function GetTableName(ByVal strTable As String) As String
 		Dim objTable As clsTable = Me.TableInfo.Tables(strTable)

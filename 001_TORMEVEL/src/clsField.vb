@@ -22,6 +22,9 @@ Public Class clsField
 	Private m_blnIsFixedField As Boolean
 	Private m_blnIsInDB As Boolean = True
 	Private m_strDefaultSortOrder As String = "1"
+	Private m_blnIsMandatory As Boolean
+	Private m_blnIsEncrypted As Boolean
+	Private m_intAutoFillID As Integer
 #End Region
 
 #Region "Constructors"
@@ -43,6 +46,9 @@ Public Class clsField
 		m_blnIsFixedBackupSort = CBool(OptionalValue(objDR, "IsFixedBackupSort", False))
 		m_blnIsInDB = CBool(OptionalValue(objDR, "IsInDB", True))
 		m_strDefaultSortOrder = CStr(OptionalValue(objDR, "DefaultSortOrder", "1"))
+		m_blnIsMandatory = CBool(OptionalValue(objDR, "IsMandatory", False))
+		m_blnIsEncrypted = CBool(OptionalValue(objDR, "IsEncrypted", False))
+		m_intAutoFillID = CInt(OptionalValue(objDR, "AutoFillID", 0))
 	End Sub
 
 	''' <summary>A column only some field tables have, or objDefault.</summary>
@@ -152,6 +158,44 @@ Public Class clsField
 	Public ReadOnly Property DefaultSortOrder() As String
 		Get
 			Return m_strDefaultSortOrder
+		End Get
+	End Property
+
+	''' <summary>The text the field is shown with: its caption, or its name when it has none.</summary>
+	Public ReadOnly Property CaptionText() As String
+		Get
+			Return If(Me.Caption Is Nothing, m_strName, Me.Caption.Name)
+		End Get
+	End Property
+
+	''' <summary>Whether a record must have a value in the field.</summary>
+	Public ReadOnly Property IsMandatory() As Boolean
+		Get
+			Return m_blnIsMandatory
+		End Get
+	End Property
+
+	''' <summary>Whether the field's value is kept encrypted.</summary>
+	Public ReadOnly Property IsEncrypted() As Boolean
+		Get
+			Return m_blnIsEncrypted
+		End Get
+	End Property
+
+	''' <summary>The rule that gives the field its value on Add; Nothing when it has none.</summary>
+	Public ReadOnly Property AutoFill() As clsAutoFill
+		Get
+			If m_intAutoFillID <= 0 Then Return Nothing
+			Return CType(clsAutoFill.GetList(m_objDatabase).Item(m_intAutoFillID.ToString), clsAutoFill)
+		End Get
+	End Property
+
+	''' <summary>The auto-number format that numbers the field; Nothing for other fields.</summary>
+	Public ReadOnly Property AutoNumberFormat() As clsAutoNumberFormat
+		Get
+			Dim objAutoFill As clsAutoFill = Me.AutoFill
+			If objAutoFill Is Nothing OrElse objAutoFill.FillType <> clsDBConstants.clsAutoFillTypes.AUTO_NUMBER_FORMAT Then Return Nothing
+			Return clsAutoNumberFormat.GetItem(objAutoFill.AutoNumberFormatID, m_objDatabase)
 		End Get
 	End Property
 

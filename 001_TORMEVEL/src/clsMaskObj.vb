@@ -384,6 +384,7 @@ Public Class clsMaskObj
             ' The control and the dictionary hold the same mask object, so changes made through
             ' either are seen by the other.
             objMaskUC.MaskObj = objMask
+            objMask.UserControl1 = objMaskUC
 
             objMaskObjs.Add(strFieldKey, objMask)
 
@@ -449,9 +450,9 @@ Public Class clsMaskObj
             objMask = New clsMaskObj(objTable.Fields(strFieldKey), objTable.Fields(strFieldKey).Name, eMaskType)
 
             ' The mask must be attached before GetMaskValue below, which is given objMask.Field.
-            ' The value is stored on the user control, and ControlValue1 and ControlValue2 of the
-            ' mask stay unset.
+            ' The value is stored on the user control; CreateControl1 shares it with the mask.
             objMaskUC.MaskObj = objMask
+            objMask.UserControl1 = objMaskUC
 
             objMaskObjs.Add(strFieldKey, objMask)
 
@@ -505,14 +506,37 @@ Public Class clsMaskObj
 #End Region
 
 #Region "Create Control"
+    ''' <summary>The controls that show the mask's values: the first, and the second of a range.</summary>
+    Public Property UserControl1() As clsMaskUserControlBase
+    Public Property UserControl2() As clsMaskUserControlBase
+
+    ''' <summary>
+    ''' The control of the first value, loaded through the page unless the mask has one; it and
+    ''' the mask share the value.
+    ''' </summary>
     Public Sub CreateControl1(ByVal objUC As clsPageBase)
 
+        If Me.UserControl1 Is Nothing Then Me.UserControl1 = CreateControl(objUC)
+        If Me.UserControl1.MaskControlValue Is Nothing Then Me.UserControl1.MaskControlValue = If(m_objControlValue1, New clsMaskControlValue(""))
+        m_objControlValue1 = Me.UserControl1.MaskControlValue
+        Me.UserControl1.ParentPage = objUC
 
     End Sub
 
+    ''' <summary>The control of the second value, the upper end of a range.</summary>
     Public Sub CreateControl2(ByVal objUC As clsPageBase)
 
+        If Me.UserControl2 Is Nothing Then Me.UserControl2 = CreateControl(objUC)
+        If Me.UserControl2.MaskControlValue Is Nothing Then Me.UserControl2.MaskControlValue = If(m_objControlValue2, New clsMaskControlValue(""))
+        m_objControlValue2 = Me.UserControl2.MaskControlValue
+        Me.UserControl2.ParentPage = objUC
+
     End Sub
+
+    Private Function CreateControl(ByVal objUC As clsPageBase) As clsMaskUserControlBase
+        CreateControl = objUC.LoadControl(m_objField, m_eMaskType)
+        CreateControl.MaskObj = Me
+    End Function
 #End Region
 
     Public Sub SetEDOCFields(ByVal objFileInfo As clsFileInfo)

@@ -56,6 +56,13 @@ Public Class clsMaskUserControlBase
 
     End Sub
 
+    ''' <summary>Whether the mask only shows the value (View, Delete): the control takes no entry.</summary>
+    Protected ReadOnly Property IsReadOnly() As Boolean
+        Get
+            Return m_objMask.MaskType = clsMaskPageInfo.enumMaskType.View OrElse m_objMask.MaskType = clsMaskPageInfo.enumMaskType.Delete
+        End Get
+    End Property
+
     Public Overridable Sub Initialize()
 
 

@@ -238,7 +238,7 @@ Public Class clsPageBase
 
     ''' <summary>
     ''' The mask user control for a field, chosen by its data type: yes/no, date, number,
-    ''' document or text.
+    ''' document or text; an encrypted or auto-numbered field has its own control.
     ''' </summary>
     Public Overloads Function LoadControl(ByVal objField As clsField, ByVal eMaskType As clsMaskPageInfo.enumMaskType) As clsMaskUserControlBase
         Dim strControl As String
@@ -254,6 +254,8 @@ Public Class clsPageBase
             Case Else
                 strControl = "ucText.ascx"
         End Select
+        If objField.IsEncrypted Then strControl = "ucEncryptedText.ascx"
+        If objField.AutoNumberFormat IsNot Nothing Then strControl = "ucAutoNumberFormatText.ascx"
         Return CType(MyBase.LoadControl(strControl), clsMaskUserControlBase)
     End Function
 

@@ -62,6 +62,8 @@ Public Class clsProfile
 		m_blnIsGEMAdmin = blnConvToBoo(objDR("IsGEMAdmin"))
 		m_blnIsCaptureAdmin = blnConvToBoo(objDR("IsCaptureAdmin"))
 		m_intSecurityGroupID = intConvToInt(objDR("SecurityGroupID"))
+		m_intPersonID = intConvToInt(objDR("PersonID"))
+		If m_intPersonID > 0 Then m_objPerson = clsPerson.GetItem(m_intPersonID, objDatabase)
 		m_colUserInfo("FirstName") = strConvToStr(objDR("FirstName"))
 		m_colUserInfo("LastName") = strConvToStr(objDR("LastName"))
 

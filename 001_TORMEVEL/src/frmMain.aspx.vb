@@ -186,6 +186,9 @@ Public Class clsFormMain
 	''' </summary>
 	Public Shared Sub LogOffUser(ByVal Application As System.Web.HttpApplicationState, ByVal Session As System.Web.SessionState.HttpSessionState, ByVal objProfile As clsProfile, ByVal blnAbandonSession As Boolean)
 
+		' The records the user was modifying are free again.
+		frmMask.UnlockRecords(Application, Session, objProfile)
+
 		If Not (Application Is Nothing) Then
 			If Not (Session Is Nothing) Then
 				If (blnAbandonSession) Then

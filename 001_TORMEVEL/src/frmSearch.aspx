@@ -10,6 +10,7 @@
   <form id="Form1" runat="server">
     <asp:PlaceHolder ID="phTopBar" runat="server" />
     <asp:PlaceHolder ID="phMessageBox" runat="server" />
+    <asp:PlaceHolder ID="phTypeSelect" runat="server" />
     <asp:Panel ID="panPage" runat="server" CssClass="page">
       <h2><asp:Label ID="lblTitle" runat="server" /></h2>
       <asp:Table ID="tblFilter" runat="server" />

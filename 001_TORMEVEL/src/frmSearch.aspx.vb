@@ -21,7 +21,10 @@ Public Class frmSearch
     Protected WithEvents tblMethods As System.Web.UI.WebControls.Table
     Protected WithEvents btnBack As K1Controls.ImageButton
 
+    Protected WithEvents phTypeSelect As System.Web.UI.WebControls.PlaceHolder
+
     Private m_objMessageBox As ucMessageBox
+    Private m_objTypeSelect As ucTypeSelect
 
     ' Rows shown on one page.
     Private Const m_cPAGE_SIZE As Integer = 10
@@ -61,6 +64,16 @@ Public Class frmSearch
         CreateColumns()
         Me.AddMethodsToTable(tblMethods, ExpectedMethods(), Me.Profile)
 
+        '* Add asks for the record type first where the table's records have types
+        Dim btnAdd As K1Controls.ImageButton = CType(tblMethods.FindControl("btnAdd"), K1Controls.ImageButton)
+        If btnAdd IsNot Nothing Then
+            m_objTypeSelect = CType(LoadControl("ucTypeSelect.ascx"), ucTypeSelect)
+            m_objTypeSelect.PageBase = Me
+            m_objTypeSelect.SearchPageInfo = SearchPageInfo
+            phTypeSelect.Controls.Add(m_objTypeSelect)
+            m_objTypeSelect.CreateScripts(btnAdd)
+        End If
+
     End Sub
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -96,7 +109,7 @@ Public Class frmSearch
 
 #Region " Filters and rows "
 
-    ''' <summary>The fields a search filters and shows: all but documents, in their sort order.</summary>
+    ''' <summary>The fields a search filters and shows: all but documents and encrypted fields, in their sort order.</summary>
     Private Function SearchFields() As ArrayList
 
         Dim colFields As New ArrayList
@@ -105,6 +118,7 @@ Public Class frmSearch
             Select Case objField.DataType
                 Case SqlDbType.Image, SqlDbType.VarBinary, SqlDbType.Binary
                 Case Else
+                    If objField.IsEncrypted Then Continue For
                     colFields.Add(objField)
                     colOrder.Add(objField.SortOrder * 100000 + objField.ID)
             End Select
@@ -113,10 +127,6 @@ Public Class frmSearch
         Array.Sort(colOrder.ToArray, arrFields)
         Return New ArrayList(arrFields)
 
-    End Function
-
-    Private Shared Function FieldCaption(ByVal objField As clsField) As String
-        Return If(objField.Caption Is Nothing, objField.Name, objField.Caption.Name)
     End Function
 
     ''' <summary>A filter text box for each field, holding the search's filter of that field.</summary>
@@ -128,7 +138,7 @@ Public Class frmSearch
             Dim objCell As New TableCell
             Dim txtFilter As New TextBox
 
-            objLabel.Text = System.Web.HttpUtility.HtmlEncode(FieldCaption(objField))
+            objLabel.Text = System.Web.HttpUtility.HtmlEncode(objField.CaptionText)
             txtFilter.ID = m_cFILTER_PREFIX & objField.Name
             If SearchPageInfo.FilterData.Contains(objField.Name) Then txtFilter.Text = SearchPageInfo.FilterData(objField.Name).ControlValue1.Text
             objCell.Controls.Add(txtFilter)
@@ -145,7 +155,7 @@ Public Class frmSearch
         dgResults.Columns.Add(New BoundColumn)
         For Each objField As clsField In SearchFields()
             Dim objColumn As New BoundColumn
-            objColumn.HeaderText = System.Web.HttpUtility.HtmlEncode(FieldCaption(objField))
+            objColumn.HeaderText = System.Web.HttpUtility.HtmlEncode(objField.CaptionText)
             objColumn.DataField = objField.Name
             objColumn.SortExpression = objField.Name
             dgResults.Columns.Add(objColumn)

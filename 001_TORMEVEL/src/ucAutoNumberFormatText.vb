@@ -58,11 +58,20 @@ Public Class ucAutoNumberFormatText
 
     End Sub
 
+    ''' <summary>The value entered; an empty one on Add is numbered by the format when the record is saved.</summary>
     Public Overrides Sub SetValue()
+        MaskControlValue.Text = txtField.Text.Trim
+        m_objMask.Value = MaskControlValue.Text
+    End Sub
 
+    Public Overrides Sub Initialize()
+        txtField.Text = MaskControlValue.Text
+        txtField.ReadOnly = IsReadOnly
+        If m_intMaxLength > 0 Then txtField.MaxLength = m_intMaxLength
+        If m_objMask.AutoNumberFormat IsNot Nothing Then txtField.ToolTip = m_objMask.AutoNumberFormat.Format & " (left empty on Add, the next number is given)"
     End Sub
 
     Private Sub txtField_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtField.TextChanged
-
+        SetValue()
     End Sub
 End Class

@@ -76,6 +76,14 @@ Public Class ucBoolean
         End If
     End Sub
 
+    ''' <summary>Yes or No as the stored value says; neither for no value.</summary>
+    Public Overrides Sub Initialize()
+        radYes.Checked = (Me.MaskControlValue.Text = "True" OrElse Me.MaskControlValue.Text = "1")
+        radNo.Checked = (Me.MaskControlValue.Text = "False" OrElse Me.MaskControlValue.Text = "0")
+        radYes.Enabled = Not IsReadOnly
+        radNo.Enabled = Not IsReadOnly
+    End Sub
+
     Private Sub radYes_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles radYes.CheckedChanged
         ' Checked changes are pushed to the form data only on postback.
         If Me.Page.IsPostBack = True Then

@@ -68,22 +68,36 @@ Public Class ucCalendar
         If Len(Trim(Me.MaskControlValue.Text)) > 0 Then
             ' The cast parses with the current culture and throws if the text is not a date;
             ' output is two-digit day, two-digit month, four-digit year.
-            Dim strDate As String = Format(CType(Me.MaskControlValue.Text, Date), "dd/MM/yyyy")
+            Dim strDate As String = CType(Me.MaskControlValue.Text, Date).ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
             Me.MaskControlValue.Text = strDate
         Else
             Me.MaskControlValue.Text = String.Empty
         End If
     End Sub
 
-    Public Overrides Sub CreateScripts()
+    ''' <summary>The stored date as day/month/year in the text box, entered by hand or through the page's calendar.</summary>
+    Public Overrides Sub Initialize()
+        Me.SetDateText()
+        txtDate.Text = Me.MaskControlValue.Text
+        txtDate.ReadOnly = IsReadOnly
+        btnCalendar.Visible = Not IsReadOnly
+        btnClear.Visible = Not IsReadOnly
+    End Sub
 
+    ''' <summary>The calendar button opens the page's calendar for the text box; the clear button empties it.</summary>
+    Public Overrides Sub CreateScripts()
+        btnCalendar.OnClientClick = "showCalendar('" & txtDate.ClientID & "'); return false;"
+        btnClear.OnClientClick = "document.getElementById('" & txtDate.ClientID & "').value = ''; return false;"
     End Sub
 
     Private Sub txtDate_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDate.TextChanged
-        ' IsDate guards the cast; text that is not a date is ignored, so the form field keeps its
-        ' previous value.
-        If IsDate(txtDate.Text) = True Then
-            Me.MaskControlValue.Text = Format(CType(txtDate.Text, Date), "dd/MM/yyyy")
+        ' Text that is not a day/month/year date is ignored, so the form field keeps its previous
+        ' value; an emptied box empties it.
+        Dim dtDate As Date
+        If Date.TryParseExact(txtDate.Text.Trim, "d/M/yyyy", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtDate) Then
+            Me.MaskControlValue.Text = dtDate.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+        ElseIf txtDate.Text.Trim = "" Then
+            Me.MaskControlValue.Text = String.Empty
         End If
     End Sub
 End Class

@@ -54,6 +54,23 @@ Public Class ucNumber
         MaskControlValue.Text = txtNumber.Text
     End Sub
 
+    ''' <summary>The field's value; the validator takes whole numbers for an integer field, any number otherwise.</summary>
+    Public Overrides Sub Initialize()
+        txtNumber.Text = MaskControlValue.Text
+        txtNumber.ReadOnly = IsReadOnly
+        Select Case m_objMask.Field.DataType
+            Case SqlDbType.Int, SqlDbType.SmallInt, SqlDbType.TinyInt
+                RangeValidator1.Type = ValidationDataType.Integer
+                RangeValidator1.MinimumValue = Integer.MinValue.ToString
+                RangeValidator1.MaximumValue = Integer.MaxValue.ToString
+            Case Else
+                RangeValidator1.Type = ValidationDataType.Double
+                RangeValidator1.MinimumValue = "-1E15"
+                RangeValidator1.MaximumValue = "1E15"
+        End Select
+        RangeValidator1.ErrorMessage = m_objMask.Field.CaptionText & " must be a number."
+    End Sub
+
 
 #End Region
 

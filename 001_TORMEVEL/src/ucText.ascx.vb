@@ -89,6 +89,14 @@ Public Class ucText
         MaskControlValue.Text = txtField.Text
     End Sub
 
+    ''' <summary>The field's value in the text box, as long as the field allows; several lines for a long field.</summary>
+    Public Overrides Sub Initialize()
+        txtField.Text = MaskControlValue.Text
+        If m_objMask.Field.Length > 0 Then txtField.MaxLength = m_objMask.Field.Length
+        If m_objMask.Field.Length > 255 Then txtField.TextMode = TextBoxMode.MultiLine
+        txtField.ReadOnly = IsReadOnly
+    End Sub
+
     Public Overrides Sub CreateScripts()
 
         If Left(m_objMask.MaskType.ToString, 1) = "R" Then
