@@ -95,7 +95,8 @@ CREATE TABLE Field (
   CaptionID INT NULL,
   IsMandatory BIT NOT NULL DEFAULT 0,
   IsEncrypted BIT NOT NULL DEFAULT 0,
-  AutoFillID INT NULL
+  AutoFillID INT NULL,
+  ForeignTableID INT NULL
 );
 
 -- The help file of each page, per language (clsHelpScreen; loaded at start).
@@ -288,3 +289,88 @@ CREATE TABLE MetadataProfile (
   PersonID INT NULL,
   Barcode NVARCHAR(50) NULL
 );
+
+-- Captions of tables, fields and links (clsCaption).
+CREATE TABLE Caption (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(255) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL
+);
+
+-- Many-to-many: a person's file folders (a link table: its two fields refer to the linked tables).
+CREATE TABLE LinkPersonMetadataProfile (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  PersonID INT NOT NULL,
+  MetadataProfileID INT NOT NULL
+);
+
+-- The movements of records between locations, people and boxes, and the requests for them.
+CREATE TABLE Movement (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  PhysicalID INT NULL,
+  MovedDate DATE NULL,
+  NewLocationID INT NULL,
+  RecipientPersonID INT NULL,
+  NewMetadataProfileID INT NULL,
+  FromBarcodeReader BIT NULL
+);
+
+CREATE TABLE Request (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  PhysicalID INT NULL,
+  RequestDate DATE NULL,
+  RequiredDate DATE NULL,
+  SatisfiedDate DATE NULL,
+  RequestorPersonID INT NULL,
+  RequestReason NVARCHAR(255) NULL
+);
+
+-- The searches a profile saved (frmMask SaveSearch): the search's filters as XML.
+CREATE TABLE SavedSearch (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  TableID INT NOT NULL,
+  ProfileID INT NOT NULL,
+  SearchType INT NOT NULL,
+  SearchXML NVARCHAR(8000) NULL
+);
+
+-- The link metadata as clsFieldLink and clsTableLink read it: a field that refers to another
+-- table is a field link (flink_fields); two such fields of a link table are a table link, each
+-- way (tsubTableLink, named by its link table in fmtableLinkExtID).
+CREATE VIEW flink_fields AS
+  SELECT f.ID flink_pkey, CONCAT('FL', f.ID) flink_unique, f.ForeignTableID flink_tblprime, f.TableID flink_tblforeign,
+    f.ID flink_fldforeign_pkey, p.Name tbl_name, p.SecurityID tbl_security, t.Name table_name, 1 flink_visible,
+    f.IsMandatory flink_mandatory, f.CaptionID flink_cptforeign, f.SortOrder flink_order
+  FROM Field f JOIN `Table` p ON p.ID = f.ForeignTableID JOIN `Table` t ON t.ID = f.TableID
+  WHERE t.Name NOT LIKE 'Link%';
+
+CREATE VIEW tsubTable AS SELECT ID fiTableID, Name fmDBTable FROM `Table`;
+
+CREATE VIEW tsubFieldCaption AS SELECT ID fiCaptionID, Name fmCaption FROM Caption;
+
+CREATE VIEW tsubTableLink AS
+  SELECT a.ID fitableLinkID, t.Name fmtableLinkExtID, a.ForeignTableID fiPrimeTableID, b.ForeignTableID fiForeignTableID,
+    b.ID fitableLinkFieldID, 1 fiVisibleInd, b.SortOrder fiSortOrder, t.CaptionID fiCaptionID
+  FROM Field a JOIN Field b ON b.TableID = a.TableID AND b.ID <> a.ID JOIN `Table` t ON t.ID = a.TableID
+  WHERE t.Name LIKE 'Link%' AND a.ForeignTableID IS NOT NULL AND b.ForeignTableID IS NOT NULL;

@@ -71,3 +71,38 @@ INSERT INTO LinkSecurityGroupTableMethod (SecurityGroupID, TableMethodID)
 INSERT INTO Person (ID, Name, EmployeeNumber, IsActive) VALUES (1, 'System Administrator', 'P-0000', 1);
 UPDATE UserProfile SET PersonID = 1 WHERE UserName = 'admin';
 INSERT INTO Location (ID, Name, Code, Capacity, IsDefault) VALUES (1, 'Records office', 'RO', 500, 1), (2, 'Archive', 'AR', 2000, 0);
+
+-- Links: a person's and a file folder's location and a folder's action officer (fields that
+-- refer to another table), the people's file folders (a link table) and the documents (tblEDOC
+-- as a record table whose Image field holds the file).
+INSERT INTO Caption (ID, Name) VALUES (1, 'File folders'), (2, 'People');
+INSERT INTO `Table` (ID, Name, CaptionID, UniqueIdentifier) VALUES
+  (6, 'tblEDOC', NULL, 'TBL6'), (7, 'LinkPersonMetadataProfile', 1, 'TBL7'), (8, 'Movement', NULL, 'TBL8'), (9, 'Request', NULL, 'TBL9');
+INSERT INTO Field (ID, Name, TableID, DataType, Length, SortOrder, ForeignTableID) VALUES
+  (128, 'LocationID', 3, 8, 4, 8, 4), (148, 'LocationID', 5, 8, 4, 8, 4), (149, 'PersonID', 5, 8, 4, 9, 3),
+  (161, 'ID', 6, 8, 4, 1, NULL), (162, 'Name', 6, 12, 255, 2, NULL), (163, 'FileName', 6, 12, 255, 3, NULL),
+  (164, 'ContentType', 6, 12, 100, 4, NULL), (165, 'Size', 6, 8, 4, 5, NULL), (166, 'FileExtension', 6, 12, 20, 6, NULL),
+  (167, 'Image', 6, 7, 0, 7, NULL),
+  (171, 'ID', 7, 8, 4, 1, NULL), (172, 'PersonID', 7, 8, 4, 2, 3), (173, 'MetadataProfileID', 7, 8, 4, 3, 5),
+  (181, 'ID', 8, 8, 4, 1, NULL), (182, 'PhysicalID', 8, 8, 4, 2, 5), (183, 'MovedDate', 8, 31, 3, 3, NULL),
+  (184, 'NewLocationID', 8, 8, 4, 4, 4), (185, 'RecipientPersonID', 8, 8, 4, 5, 3),
+  (191, 'ID', 9, 8, 4, 1, NULL), (192, 'PhysicalID', 9, 8, 4, 2, 5), (193, 'RequestDate', 9, 31, 3, 3, NULL),
+  (194, 'RequiredDate', 9, 31, 3, 4, NULL), (195, 'SatisfiedDate', 9, 31, 3, 5, NULL), (196, 'RequestorPersonID', 9, 8, 4, 6, 3),
+  (197, 'RequestReason', 9, 12, 255, 7, NULL);
+UPDATE Field SET AutoFillID = 3 WHERE ID IN (183, 193);
+UPDATE Field SET IsMandatory = 1 WHERE ID IN (184, 196);
+UPDATE Field SET CaptionID = 2 WHERE ID = 172;
+
+-- The other methods of the mask (IDs of clsDBConstants.Methods): Clone, Move, Request, Metadata,
+-- Range, Save search; the admin holds them on the file folders (Clone also on people).
+INSERT INTO Button (ID, Name, IconID) VALUES (6, 'Move', 6), (8, 'Request', 8), (11, 'Clone', 11), (18, 'Metadata', 18), (19, 'Range', 19), (13, 'Save search', 13);
+INSERT INTO Icon (ID, Name, UpEDOCID) SELECT ID, Name, ID FROM Button WHERE ID IN (6, 8, 11, 18, 19, 13);
+INSERT INTO tblEDOC (ID, Name, FileName, ContentType, FileExtension, Width, Height, Image)
+  SELECT ID, Name, CONCAT('btn', ID), 'image/svg+xml', 'svg', 96, 24, CONCAT(@svg1, Name, @svg2) FROM Button WHERE ID IN (6, 8, 11, 18, 19, 13);
+UPDATE tblEDOC SET Size = LENGTH(Image);
+INSERT INTO Method (ID, Name, ButtonID, UniqueIdentifier) VALUES
+  (8, 'Move', 6, 'MTH8'), (10, 'Request', 8, 'MTH10'), (13, 'Clone', 11, 'MTH13'), (21, 'Metadata', 18, 'MTH21'), (22, 'Range', 19, 'MTH22'), (23, 'Save search', 13, 'MTH23');
+INSERT INTO TableMethod (TableID, MethodID) VALUES
+  (5, 8), (5, 10), (5, 13), (5, 21), (5, 22), (5, 23), (3, 13), (3, 23), (6, 3), (6, 4), (6, 5), (6, 12), (8, 12), (9, 12), (9, 4);
+INSERT INTO LinkSecurityGroupTableMethod (SecurityGroupID, TableMethodID)
+  SELECT 1, m.ID FROM TableMethod m WHERE m.ID NOT IN (SELECT TableMethodID FROM LinkSecurityGroupTableMethod);

@@ -40,10 +40,12 @@ Public Class clsDataConnection
 		End Get
 	End Property
 
+	''' <summary>
+	''' A parameter of the application database's own kind with the name and value; the one
+	''' passed in only says a parameter is wanted (Mono's OleDb parameters keep no value).
+	''' </summary>
 	Public Function MakeParameter(ByVal objParameter As IDataParameter, ByVal strName As String, ByVal objValue As Object) As IDataParameter
-		objParameter.ParameterName = strName
-		objParameter.Value = If(objValue, DBNull.Value)
-		Return objParameter
+		Return m_objDatabase.CreateCommandParameter(strName, If(objValue, DBNull.Value))
 	End Function
 
 	''' <summary>Runs the statement, each "?" outside quotes bound to the next parameter's value.</summary>

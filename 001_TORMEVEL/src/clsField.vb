@@ -224,6 +224,8 @@ Public Class clsField
 	Public Function GetMaskValue(ByVal objTransaction As clsTransaction, ByVal objRecord As clsRecord, ByVal objProfile As clsProfile, ByVal objMaskPageInfo As clsMaskPageInfo, _
 	 ByVal Session As System.Web.SessionState.HttpSessionState, ByVal Application As System.Web.HttpApplicationState, ByVal blnCheckModified As Boolean) As clsMaskControlValue
 		Dim objValue As Object = objRecord(m_strName)
+		' A document's text is its size in bytes.
+		If TypeOf objValue Is Byte() Then Return New clsMaskControlValue(CType(objValue, Byte()).Length.ToString)
 		Return New clsMaskControlValue(If(objValue Is Nothing, "", CStr(objValue)))
 	End Function
 #End Region

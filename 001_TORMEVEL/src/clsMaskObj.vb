@@ -497,9 +497,12 @@ Public Class clsMaskObj
 
 #Region "Create CheckBox"
 
+    ''' <summary>The box that chooses the field (on a Metadata mask, the fields to change).</summary>
     Private Function CreateCheckBox() As System.Web.UI.WebControls.CheckBox
 
-        Return Nothing
+        Dim objCheckBox As New System.Web.UI.WebControls.CheckBox
+        objCheckBox.ID = "chk" & m_objField.Name
+        Return objCheckBox
 
     End Function
 
@@ -517,6 +520,7 @@ Public Class clsMaskObj
     Public Sub CreateControl1(ByVal objUC As clsPageBase)
 
         If Me.UserControl1 Is Nothing Then Me.UserControl1 = CreateControl(objUC)
+        If m_eMaskType = clsMaskPageInfo.enumMaskType.Metadata AndAlso m_objCheckbox Is Nothing Then m_objCheckbox = CreateCheckBox()
         If Me.UserControl1.MaskControlValue Is Nothing Then Me.UserControl1.MaskControlValue = If(m_objControlValue1, New clsMaskControlValue(""))
         m_objControlValue1 = Me.UserControl1.MaskControlValue
         Me.UserControl1.ParentPage = objUC
@@ -539,11 +543,25 @@ Public Class clsMaskObj
     End Function
 #End Region
 
+    ''' <summary>The record's file fields (FileName, ContentType, Size, FileExtension) take the uploaded file's.</summary>
     Public Sub SetEDOCFields(ByVal objFileInfo As clsFileInfo)
 
         If m_objField Is Nothing Then
             Exit Sub
         End If
+
+        Dim colValues As New Hashtable
+        colValues("FileName") = objFileInfo.OriginalFileName
+        colValues("ContentType") = objFileInfo.ContentType
+        colValues("Size") = objFileInfo.Size.ToString
+        colValues("FileExtension") = System.IO.Path.GetExtension(objFileInfo.OriginalFileName).TrimStart("."c)
+        For Each strField As String In colValues.Keys
+            If m_objMaskPageInfo.MaskObjCollection.Contains(strField) Then
+                Dim objMask As clsMaskObj = m_objMaskPageInfo.MaskObjCollection(strField)
+                objMask.ControlValue1.Text = CStr(colValues(strField))
+                If objMask.UserControl1 IsNot Nothing Then objMask.UserControl1.Initialize()
+            End If
+        Next
 
     End Sub
 

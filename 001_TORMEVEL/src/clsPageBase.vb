@@ -238,7 +238,8 @@ Public Class clsPageBase
 
     ''' <summary>
     ''' The mask user control for a field, chosen by its data type: yes/no, date, number,
-    ''' document or text; an encrypted or auto-numbered field has its own control.
+    ''' document or text; a field that refers to another table's record, an encrypted or an
+    ''' auto-numbered field has its own control.
     ''' </summary>
     Public Overloads Function LoadControl(ByVal objField As clsField, ByVal eMaskType As clsMaskPageInfo.enumMaskType) As clsMaskUserControlBase
         Dim strControl As String
@@ -254,6 +255,7 @@ Public Class clsPageBase
             Case Else
                 strControl = "ucText.ascx"
         End Select
+        If objField.ForeignTableID > 0 Then strControl = "ucLink.ascx"
         If objField.IsEncrypted Then strControl = "ucEncryptedText.ascx"
         If objField.AutoNumberFormat IsNot Nothing Then strControl = "ucAutoNumberFormatText.ascx"
         Return CType(MyBase.LoadControl(strControl), clsMaskUserControlBase)
@@ -357,8 +359,13 @@ Public Class clsPageBase
 
     ''' <summary>A search of the table strSearchType names.</summary>
     Public Sub NavigateToSearchPage(ByVal strURL As String, ByVal strSearchType As String, ByVal eSearchType As clsSearchPageInfo.enumSearchType)
-        AddPageInfo(New clsSearchPageInfo(strURL, strSearchType, "", New Hashtable, Nothing, Nothing, Nothing, New clsMaskObjDictionary, eSearchType, Nothing, "", Nothing), False)
-        Response.Redirect(strURL)
+        NavigateToSearchPage(New clsSearchPageInfo(strURL, strSearchType, "", New Hashtable, Nothing, Nothing, Nothing, New clsMaskObjDictionary, eSearchType, Nothing, "", Nothing))
+    End Sub
+
+    ''' <summary>The search a page info describes, such as one that picks a record for a link.</summary>
+    Public Sub NavigateToSearchPage(ByVal objSearchPageInfo As clsSearchPageInfo)
+        AddPageInfo(objSearchPageInfo, False)
+        Response.Redirect(objSearchPageInfo.URL)
     End Sub
 
     ''' <summary>

@@ -86,6 +86,14 @@ Public Class frmMask
     Private m_colForeignTableInfos As clsTableLinkInfoDictionary
     Private m_dtMaskOrder As DataTable
     Private m_objMaskPageInfo As clsMaskPageInfo
+    Private ReadOnly m_colFieldLinks As New Hashtable
+    Private ReadOnly m_colTableLinks As New Hashtable
+    ' The name a saved search is saved under (Save search mask).
+    Private m_txtSearchName As TextBox
+    ' The record being saved, the record it was cloned from, and the save's transaction.
+    Private m_intSaveID As Integer
+    Private m_intSourceID As Integer
+    Private m_objSaveTransaction As clsTransaction
 
     ''' <summary>
     ''' This is held as ucMessageBox, the user control type, rather than as a generic Control.
@@ -234,7 +242,20 @@ Public Class frmMask
                 End If
             Next
         End If
-        dtMaskOrder.DefaultView.Sort = m_cCOL_SORTORDER & ", " & m_cCOL_ID
+
+        '* A parent record after the field that refers to it; the linked records after the fields
+        If objMaskPageInfo.ForeignTableInfoCollection IsNot Nothing Then
+            For Each strKey As String In objMaskPageInfo.ForeignTableInfoCollection.Keys
+                Dim objField As clsField = objMaskPageInfo.ForeignTableInfoCollection(strKey).PrimeLinkField
+                CreateDataRow(dtMaskOrder, objField.SortOrder, enumObjectType.ONETOMANY, strKey, objField.ID, True)
+            Next
+        End If
+        If objMaskPageInfo.LinkTableInfoCollection IsNot Nothing Then
+            For Each strKey As String In objMaskPageInfo.LinkTableInfoCollection.Keys
+                CreateDataRow(dtMaskOrder, Integer.MaxValue, enumObjectType.MANYTOMANY, strKey, CInt(strKey), True)
+            Next
+        End If
+        dtMaskOrder.DefaultView.Sort = m_cCOL_SORTORDER & ", " & m_cCOL_ID & ", " & m_cCOL_OBJTYPE
         Return dtMaskOrder
 
     End Function
@@ -271,7 +292,40 @@ Public Class frmMask
     ''' </summary>
     Private Sub GetObjectCollections()
         GetMaskCollection()
+        If m_colMaskObjs IsNot Nothing AndAlso IsRecordMask() Then
+            GetForeignTableCollection()
+            GetLinkTableCollection()
+        End If
     End Sub
+
+    ''' <summary>Whether the mask shows one record (rather than a search form or records of another table).</summary>
+    Private Function IsRecordMask() As Boolean
+        Select Case MaskPageInfo.MaskType
+            Case clsMaskPageInfo.enumMaskType.Metadata, clsMaskPageInfo.enumMaskType.Range, clsMaskPageInfo.enumMaskType.SaveSearch, _
+             clsMaskPageInfo.enumMaskType.Move, clsMaskPageInfo.enumMaskType.Request
+                Return False
+        End Select
+        Return True
+    End Function
+
+    ''' <summary>Whether the mask is a search form over the search it came from (Range, Save search).</summary>
+    Private Function IsSearchForm() As Boolean
+        Return MaskPageInfo.MaskType = clsMaskPageInfo.enumMaskType.Range OrElse MaskPageInfo.MaskType = clsMaskPageInfo.enumMaskType.SaveSearch
+    End Function
+
+    ''' <summary>Whether the masks start with a stored record's values: the one shown, or the one cloned.</summary>
+    Private Function ShowsRecord() As Boolean
+        Select Case MaskPageInfo.MaskType
+            Case clsMaskPageInfo.enumMaskType.View, clsMaskPageInfo.enumMaskType.Modify, clsMaskPageInfo.enumMaskType.Delete, _
+             clsMaskPageInfo.enumMaskType.Clone, clsMaskPageInfo.enumMaskType.CloneAutofill
+                Return CurrentID() > 0
+        End Select
+        Return False
+    End Function
+
+    Private Shared Function IsDocumentField(ByVal objField As clsField) As Boolean
+        Return objField.DataType = SqlDbType.Image OrElse objField.DataType = SqlDbType.VarBinary OrElse objField.DataType = SqlDbType.Binary
+    End Function
 
     ''' <summary>
     ''' Get the maskobjects (fields) that are unique to the selected and current table.
@@ -280,20 +334,38 @@ Public Class frmMask
 
         Dim eType As clsMaskPageInfo.enumMaskType = MaskPageInfo.MaskType
 
-        '* A new record's fields start empty, an existing record's with its values
-        If clsMaskPageInfo.IsAddMaskType(eType) Then
-            m_colMaskObjs = clsMaskObj.CreateMaskObjCollection(PageTable, Me, PageTable.Fields, Me.Profile, eType, GetTypeID(0), MaskPageInfo, Session, Application)
-        Else
+        '* An existing (or cloned) record's fields start with its values, the others empty
+        If ShowsRecord() Then
             m_colMaskObjs = clsMaskObj.CreateMaskObjCollection(PageTable, Me, PageTable.Fields, CurrentID(), Me.Profile, eType, GetTypeID(CurrentID()), MaskPageInfo, Session, Application)
+        Else
+            m_colMaskObjs = clsMaskObj.CreateMaskObjCollection(PageTable, Me, PageTable.Fields, Me.Profile, eType, GetTypeID(0), MaskPageInfo, Session, Application)
         End If
         If m_colMaskObjs Is Nothing Then Exit Sub
 
-        For Each objMask As clsMaskObj In m_colMaskObjs.Values
+        Dim colKept As clsMaskObjDictionary = MaskPageInfo.MaskObjCollection
+        Dim colFilters As clsMaskObjDictionary = If(IsSearchForm() AndAlso MaskPageInfo.SearchPageInfo IsNot Nothing, MaskPageInfo.SearchPageInfo.FilterData, Nothing)
+        For Each strKey As String In m_colMaskObjs.Keys
+            Dim objMask As clsMaskObj = m_colMaskObjs(strKey)
             objMask.MaskPageInfo = MaskPageInfo
             objMask.AutoNumberFormat = objMask.Field.AutoNumberFormat
             objMask.IsVisible = IsFieldVisible(objMask, MaskPageInfo)
             objMask.CreateControl1(Me)
-            If clsMaskPageInfo.IsAddMaskType(eType) Then ApplyAutoFill(objMask)
+            If objMask.IsRangeControl Then objMask.CreateControl2(Me)
+            If colKept IsNot Nothing AndAlso colKept.Contains(strKey) Then
+                ' Back on the mask (after a post, a linked record or a search it opened): the values entered stay.
+                objMask.ControlValue1.Text = colKept(strKey).ControlValue1.Text
+                If objMask.ControlValue2 IsNot Nothing AndAlso colKept(strKey).ControlValue2 IsNot Nothing Then objMask.ControlValue2.Text = colKept(strKey).ControlValue2.Text
+            ElseIf colFilters IsNot Nothing AndAlso colFilters.Contains(strKey) Then
+                objMask.ControlValue1.Text = colFilters(strKey).ControlValue1.Text
+                If objMask.ControlValue2 IsNot Nothing AndAlso colFilters(strKey).ControlValue2 IsNot Nothing Then objMask.ControlValue2.Text = colFilters(strKey).ControlValue2.Text
+            ElseIf eType = clsMaskPageInfo.enumMaskType.Clone AndAlso objMask.AutoNumberFormat IsNot Nothing Then
+                ' A clone takes the next number of the format.
+                objMask.ControlValue1.Text = ""
+            ElseIf clsMaskPageInfo.IsAddMaskType(eType) AndAlso eType <> clsMaskPageInfo.enumMaskType.Clone _
+             OrElse eType = clsMaskPageInfo.enumMaskType.Move OrElse eType = clsMaskPageInfo.enumMaskType.Request Then
+                ApplyAutoFill(objMask)
+                If eType = clsMaskPageInfo.enumMaskType.CloneAutofill AndAlso objMask.AutoNumberFormat IsNot Nothing Then objMask.ControlValue1.Text = ""
+            End If
         Next
         MaskPageInfo.MaskObjCollection = m_colMaskObjs
 
@@ -345,6 +417,20 @@ Public Class frmMask
     ''' </summary>
     ''' <remarks>This is a list of one to many links to the parent object.</remarks>
     Private Sub GetForeignTableCollection()
+
+        ' Each field of this table that refers to another table's record: its parent record.
+        m_colForeignTableInfos = New clsTableLinkInfoDictionary
+        For Each objLink As clsFieldLink In clsFieldLink.GetForeignLinks(PageTable, gobjDatabase).Values
+            Dim objInfo As New clsTableLinkInfo
+            objInfo.PrimeTable = PageTable
+            objInfo.PrimeLinkField = objLink.RightField
+            objInfo.ForeignTable = objLink.LeftTable
+            objInfo.ForeignLinkField = objLink.LeftField
+            m_colForeignTableInfos.Add(objLink.RightField.Name, objInfo)
+            m_colFieldLinks(objLink.RightField.Name) = objLink
+        Next
+        MaskPageInfo.ForeignTableInfoCollection = m_colForeignTableInfos
+
     End Sub
 
     ''' <summary>
@@ -353,7 +439,60 @@ Public Class frmMask
     ''' </summary>
     ''' <remarks>This is a list of one to many links according to the child object</remarks>
     Private Sub GetLinkTableCollection()
+
+        Dim colTables As clsTableDictionary = CType(Application("Tables"), clsTableDictionary)
+
+        ' Each link table between this table and another: the records linked to this one, kept
+        ' (with the links added and removed) until the record is saved.
+        m_colTableLinkInfos = If(MaskPageInfo.LinkTableInfoCollection, New clsTableLinkInfoDictionary)
+        For Each objLink As clsTableLink In clsTableLink.GetLinkTables(PageTable, gobjDatabase).Values
+            Dim strKey As String = objLink.ID.ToString
+            Dim objInfo As clsTableLinkInfo = m_colTableLinkInfos(strKey)
+            If objInfo Is Nothing Then
+                objInfo = New clsTableLinkInfo
+                objInfo.PrimeTable = PageTable
+                objInfo.LinkTable = colTables.Item(objLink.ExternalID)
+                objInfo.ForeignTable = colTables.Item(objLink.ForeignTableID)
+                objInfo.PrimeLinkField = New clsField(objInfo.LinkTable.ID, objLink.ID, gobjDatabase)
+                objInfo.ForeignLinkField = New clsField(objInfo.LinkTable.ID, objLink.ForeignFieldID, gobjDatabase)
+                objInfo.IsExpanded = True
+                objInfo.LinkValues = LinkedRecords(objInfo, If(ShowsRecord(), CurrentID(), 0), clsTableLinkInfo.enumLinkStatus.Unchanged)
+                m_colTableLinkInfos.Add(strKey, objInfo)
+            End If
+            m_colTableLinks(strKey) = objLink
+
+            ' The records picked through the search become new links.
+            If objInfo.TempInsertedLinkIDs IsNot Nothing Then
+                For Each strID As String In objInfo.TempInsertedLinkIDs.Keys
+                    If objInfo.LinkValues.Select("ID = " & CInt(strID)).Length = 0 Then
+                        objInfo.LinkValues.Merge(LinkedRecords(objInfo, -CInt(strID), clsTableLinkInfo.enumLinkStatus.NewLink))
+                    End If
+                Next
+                objInfo.TempInsertedLinkIDs = Nothing
+            End If
+        Next
+        If clsMaskPageInfo.IsAddMaskType(MaskPageInfo.MaskType) AndAlso MaskPageInfo.LinkTableInfoCollection Is Nothing AndAlso ShowsRecord() Then LoadCloneLinkTables(CurrentID())
+        MaskPageInfo.LinkTableInfoCollection = m_colTableLinkInfos
+
     End Sub
+
+    ''' <summary>
+    ''' The records of the link's other table linked to record intID (or, for a negative number,
+    ''' that one record), each with its link status.
+    ''' </summary>
+    Private Function LinkedRecords(ByVal objInfo As clsTableLinkInfo, ByVal intID As Integer, ByVal eStatus As clsTableLinkInfo.enumLinkStatus) As DataTable
+        Dim strSQL As String = "SELECT f.*, '" & eStatus.ToString & "' AS " & clsTableLinkInfo.enumTLStatus.TLStatus.ToString & " FROM " & gobjDatabase.SQLWord(objInfo.ForeignTable.Name) & " f WHERE "
+        If intID < 0 Then
+            strSQL &= "f.ID = " & gobjDatabase.ParameterName("p0")
+        Else
+            strSQL &= "f.ID IN (SELECT " & gobjDatabase.SQLWord(objInfo.ForeignLinkField.Name) & " FROM " & gobjDatabase.SQLWord(objInfo.LinkTable.Name) _
+             & " WHERE " & gobjDatabase.SQLWord(objInfo.PrimeLinkField.Name) & " = " & gobjDatabase.ParameterName("p0") & ")"
+        End If
+        Dim dtRecords As DataTable = gobjDatabase.GetDataTableByValues(strSQL & " ORDER BY f.ID", New Object() {Math.Abs(intID)})
+        dtRecords.PrimaryKey = New DataColumn() {dtRecords.Columns("ID")}
+        dtRecords.Columns(clsTableLinkInfo.enumTLStatus.TLStatus.ToString).ReadOnly = False
+        Return dtRecords
+    End Function
 
 #End Region
 
@@ -366,6 +505,10 @@ Public Class frmMask
     ''' </summary>
     ''' <param name="intSelectedID">Using the SelectedID instead of SelectedTable is important, because a mask could have more than one tablelink Child to itself.</param>
     Private Sub LoadCloneLinkTables(ByVal intSelectedID As Integer)
+        ' The clone is linked to the records the record it copies is linked to.
+        For Each objInfo As clsTableLinkInfo In m_colTableLinkInfos.Values
+            objInfo.LinkValues = LinkedRecords(objInfo, intSelectedID, clsTableLinkInfo.enumLinkStatus.NewLink)
+        Next
     End Sub
 
     ''' <summary>
@@ -459,11 +602,26 @@ Public Class frmMask
         tbMask.Rows.Add(New TableRow)
         tbMask.Rows(0).Cells.Add(objTitle)
 
+        '* The name a search is saved under
+        If MaskPageInfo.MaskType = clsMaskPageInfo.enumMaskType.SaveSearch Then
+            Dim objRow As New TableRow
+            m_txtSearchName = New TextBox
+            m_txtSearchName.ID = "txtSearchName"
+            objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, New LiteralControl("Search name")))
+            objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, New LiteralControl("")))
+            objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, m_txtSearchName))
+            tbMask.Rows.Add(objRow)
+        End If
+
         m_dtMaskOrder = GetMaskOrderDataTable(MaskPageInfo, PageTable, enumMaskSortType.ONLYVISIBLE)
         For Each objDRV As DataRowView In m_dtMaskOrder.DefaultView
             Select Case CType(objDRV(m_cCOL_OBJTYPE), enumObjectType)
                 Case enumObjectType.MASKOBJ
                     CreateMaskObjectControl(m_colMaskObjs(CStr(objDRV(m_cCOL_KEY))))
+                Case enumObjectType.ONETOMANY
+                    CreateOneToManyLinkControl(CType(m_colFieldLinks(CStr(objDRV(m_cCOL_KEY))), clsFieldLink))
+                Case enumObjectType.MANYTOMANY
+                    CreateManyToManyLinkControl(CType(m_colTableLinks(CStr(objDRV(m_cCOL_KEY))), clsTableLink))
             End Select
         Next
 
@@ -476,8 +634,12 @@ Public Class frmMask
     ''' and other attributes.
     ''' </summary>
     Private Function IsFieldVisible(ByVal objMaskObj As clsMaskObj, ByVal objMaskPageInfo As clsMaskPageInfo) As Boolean
-        ' The record's own ID and fields that are not columns are not entered.
-        Return Not objMaskObj.Field.IsIdentityField AndAlso objMaskObj.Field.IsInDB
+        ' The record's own ID and fields that are not columns are not entered; nor are the
+        ' records a movement or request is of (the selected ones), or documents in a search form.
+        If objMaskObj.Field.IsIdentityField OrElse Not objMaskObj.Field.IsInDB Then Return False
+        If (objMaskPageInfo.MaskType = clsMaskPageInfo.enumMaskType.Move OrElse objMaskPageInfo.MaskType = clsMaskPageInfo.enumMaskType.Request) _
+         AndAlso String.Equals(objMaskObj.Field.Name, gobjDatabase.SystemField.cPHYSICALID, StringComparison.OrdinalIgnoreCase) Then Return False
+        Return Not (IsDocumentField(objMaskObj.Field) AndAlso Not IsRecordMask())
     End Function
     ''' <summary>
     ''' Checks to make certain that a blob's values are in the proper form for binary data saving.
@@ -504,7 +666,7 @@ Public Class frmMask
             objHeight.Controls.Add(objMaskObj.UserControl2)
         End If
         objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, CreateHeaderLabel(objMaskObj, MaskPageInfo.MaskType)))
-        objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, CreateMandatoryElement(objMaskObj)))
+        objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, If(CType(objMaskObj.CheckBox, Control), CreateMandatoryElement(objMaskObj))))
         objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, objHeight))
         tbMask.Rows.Add(objRow)
 
@@ -527,6 +689,22 @@ Public Class frmMask
     ''' Create a single object to show a one to many link with some kind of data grid.
     ''' </summary>
     Private Sub CreateOneToManyLinkControl(ByVal objLink As clsFieldLink)
+
+        Dim objRow As New TableRow
+        Dim objInfo As clsTableLinkInfo = m_colForeignTableInfos(objLink.RightField.Name)
+        Dim ucForeign As ucForeignTable = CType(LoadControl("ucForeignTable.ascx"), ucForeignTable)
+
+        ucForeign.ID = "ft" & objLink.ID
+        ucForeign.PageBase = Me
+        ucForeign.UIFormInfo = Me.UIFormInfo
+        ucForeign.FieldLink = objLink
+        ucForeign.TableLinkInfo = objInfo
+        ucForeign.TableCollection = CType(Application("Tables"), clsTableDictionary)
+        objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, CreateForeignTableLabel(objLink, objInfo)))
+        objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, New LiteralControl("")))
+        objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, ucForeign))
+        tbMask.Rows.Add(objRow)
+
     End Sub
 
 #End Region
@@ -539,6 +717,23 @@ Public Class frmMask
     ''' Adds the table link objects onto the page.
     ''' </summary>
     Private Sub CreateManyToManyLinkControl(ByVal objLink As clsTableLink)
+
+        Dim objRow As New TableRow
+        Dim objInfo As clsTableLinkInfo = m_colTableLinkInfos(objLink.ID.ToString)
+        Dim ucLinks As ucLinkTable = CType(LoadControl("ucLinkTable.ascx"), ucLinkTable)
+
+        ucLinks.ID = "lt" & objLink.ID
+        ucLinks.PageBase = Me
+        ucLinks.UIFormInfo = Me.UIFormInfo
+        ucLinks.TableLinkInfo = objInfo
+        objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, CreateLinkTableLabel(objLink, objInfo)))
+        objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, New LiteralControl("")))
+        objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, ucLinks))
+        tbMask.Rows.Add(objRow)
+        ucLinks.BindDataGrid()
+        ucLinks.CreateScripts()
+        ucLinks.ButtonSelect.Visible = clsMaskPageInfo.IsAddModifyMaskType(MaskPageInfo.MaskType)
+
     End Sub
 
 #End Region
@@ -589,6 +784,10 @@ Public Class frmMask
     ''' <param name="objLink">The link</param>
     ''' <param name="objTableLinkInfo">The related link info object</param>
     Public Function CreateLinkTableLabel(ByVal objLink As clsTableLink, ByVal objTableLinkInfo As clsTableLinkInfo) As Label
+        Dim lblLink As New Label
+        lblLink.ID = "lblLink" & objLink.ID
+        lblLink.Text = System.Web.HttpUtility.HtmlEncode(If(objLink.Caption Is Nothing OrElse objLink.Caption.Name = "", objTableLinkInfo.ForeignTable.Name, objLink.Caption.Name))
+        Return lblLink
     End Function
 
     ''' <summary>
@@ -597,6 +796,10 @@ Public Class frmMask
     ''' <param name="objFieldLink">Original fieldlink</param>
     ''' <param name="objTLI">Linked TLI from the fieldlink</param>
     Public Function CreateForeignTableLabel(ByVal objFieldLink As clsFieldLink, ByVal objTLI As clsTableLinkInfo) As Label
+        Dim lblLink As New Label
+        lblLink.ID = "lblForeign" & objFieldLink.ID
+        lblLink.Text = System.Web.HttpUtility.HtmlEncode(If(objTLI.ForeignTable.CaptionClass Is Nothing, objTLI.ForeignTable.Name, objTLI.ForeignTable.CaptionClass.Name))
+        Return lblLink
     End Function
 
 #End Region
@@ -626,6 +829,13 @@ Public Class frmMask
     ''' </summary>
     Private Sub UpdateRequestSatisfiedDate(ByVal objMaskPageInfo As clsMaskPageInfo, ByVal objTransaction As clsTransaction)
 
+        Dim strField As String = gobjDatabase.SystemField.cSATISFIEDDATE
+        For Each objMask As clsMaskObj In objMaskPageInfo.MaskObjCollection.Values
+            If String.Equals(objMask.Field.Name, strField, StringComparison.OrdinalIgnoreCase) AndAlso objMask.ControlValue1.Text.Trim <> "" Then
+                objMask.ControlValue1.Text = Today.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+            End If
+        Next
+
     End Sub
 
 #Region " Standard BackEnd Processes "
@@ -641,12 +851,37 @@ Public Class frmMask
 
         If MaskPageInfo.MaskType = clsMaskPageInfo.enumMaskType.View Then
             Me.NavigateBack()
-        ElseIf Page.IsValid AndAlso SaveData() Then
+        ElseIf Not Page.IsValid Then
+            Exit Sub
+        ElseIf IsSearchForm() Then
+            '* The search before takes the mask's values as its filters (ranges), or saves them
+            MaskPageInfo.SearchPageInfo.FilterData = FilterMasks()
+            MaskPageInfo.SearchPageInfo.FirstRow = 0
+            If MaskPageInfo.MaskType = clsMaskPageInfo.enumMaskType.SaveSearch Then CreateUpdateLinkedSearch(MaskPageInfo)
+            Me.NavigateBack()
+        ElseIf SaveData() Then
             UnlockRecord()
             Me.NavigateBack()
         End If
 
     End Sub
+
+    ''' <summary>The masks with a value, as search filters: dates written year-month-day as the database compares them.</summary>
+    Private Function FilterMasks() As clsMaskObjDictionary
+        FilterMasks = New clsMaskObjDictionary
+        For Each strKey As String In m_colMaskObjs.Keys
+            Dim objMask As clsMaskObj = m_colMaskObjs(strKey)
+            If objMask.IsVisible AndAlso objMask.ControlValue1.Text.Trim <> "" Then
+                For Each objValue As clsMaskControlValue In New clsMaskControlValue() {objMask.ControlValue1, objMask.ControlValue2}
+                    If objValue IsNot Nothing AndAlso objValue.Text <> "" AndAlso TypeOf GetMaskValue(objMask.Field.DataType, objValue.Text) Is Date Then
+                        objValue.Text = CDate(GetMaskValue(objMask.Field.DataType, objValue.Text)).ToString("yyyy-MM-dd")
+                    End If
+                Next
+                FilterMasks.Add(strKey, objMask)
+            End If
+        Next
+
+    End Function
 
     ''' <summary>
     ''' Adds, changes or deletes the record in one transaction, with its auto-numbers and its audit
@@ -655,12 +890,12 @@ Public Class frmMask
     Private Function SaveData() As Boolean
 
         Dim eType As clsMaskPageInfo.enumMaskType = MaskPageInfo.MaskType
-        Dim blnAdd As Boolean = clsMaskPageInfo.IsAddMaskType(eType)
+        Dim blnAdd As Boolean = clsMaskPageInfo.IsAddMaskType(eType) OrElse eType = clsMaskPageInfo.enumMaskType.Move OrElse eType = clsMaskPageInfo.enumMaskType.Request
         Dim intID As Integer = CurrentID()
         Dim objTransaction As clsTransaction
 
         '* Mandatory fields (an auto-number is given on Add when it is left empty)
-        If eType <> clsMaskPageInfo.enumMaskType.Delete Then
+        If eType <> clsMaskPageInfo.enumMaskType.Delete AndAlso eType <> clsMaskPageInfo.enumMaskType.Metadata Then
             For Each objMask As clsMaskObj In m_colMaskObjs.Values
                 If objMask.IsVisible AndAlso objMask.Field.IsMandatory AndAlso objMask.ControlValue1.Text.Trim = "" _
                  AndAlso Not (blnAdd AndAlso objMask.AutoNumberFormat IsNot Nothing) Then
@@ -672,18 +907,47 @@ Public Class frmMask
 
         objTransaction = gobjDatabase.BeginTransaction()
         Try
-            If eType = clsMaskPageInfo.enumMaskType.Delete Then
-                gobjDatabase.ExecuteByValues("DELETE FROM " & gobjDatabase.SQLWord(PageTable.Name) & " WHERE ID = " & gobjDatabase.ParameterName("p0"), New Object() {intID}, objTransaction)
-            Else
-                If Not SetAutoNumbers(blnAdd, intID, objTransaction) Then
-                    gobjDatabase.EndTransaction(objTransaction, False)
-                    Return False
-                End If
-                If blnAdd Then intID = InsertRecord(objTransaction)
-                UpdateRecord(intID, objTransaction)
-            End If
-            CreateAuditTrailRecord(eType, intID, If(m_colMaskObjs.Contains("ExternalID"), m_colMaskObjs("ExternalID").ControlValue1.Text, ""), objTransaction)
+            Select Case eType
+                Case clsMaskPageInfo.enumMaskType.Delete
+                    gobjDatabase.ExecuteByValues("DELETE FROM " & gobjDatabase.SQLWord(PageTable.Name) & " WHERE ID = " & gobjDatabase.ParameterName("p0"), New Object() {intID}, objTransaction)
+                    CreateAuditTrailRecord(eType, intID, "", objTransaction)
+                Case clsMaskPageInfo.enumMaskType.Metadata
+                    '* The fields ticked are written into each selected record
+                    For Each intSelectedID As Integer In MaskPageInfo.SelectedIDs.Values
+                        UpdateFields(PageTable, intSelectedID, UpdateMultipleSelection(MaskPageInfo), objTransaction)
+                        CreateAuditTrailRecord(clsMaskPageInfo.enumMaskType.Modify, intSelectedID, "", objTransaction)
+                    Next
+                Case clsMaskPageInfo.enumMaskType.Move, clsMaskPageInfo.enumMaskType.Request
+                    '* A movement or request of each selected record; a moved record takes its new place
+                    Dim objRecords As clsTable = CType(Application("Tables"), clsTableDictionary).Item(MaskPageInfo.SearchPageInfo.TableName)
+                    Dim colPhysical As New NameValueCollection
+                    For Each intSelectedID As Integer In MaskPageInfo.SelectedIDs.Values
+                        intID = InsertRecord(0, objTransaction)
+                        UpdateRecord(intID, objTransaction)
+                        colPhysical(gobjDatabase.SystemField.cPHYSICALID) = intSelectedID.ToString
+                        UpdateFields(PageTable, intID, colPhysical, objTransaction)
+                        If eType = clsMaskPageInfo.enumMaskType.Move Then UpdateFields(objRecords, intSelectedID, UpdateMoveRequestSelection(MaskPageInfo), objTransaction)
+                        CreateAuditTrailRecord(eType, intID, "", objTransaction)
+                    Next
+                Case Else
+                    If Not SetAutoNumbers(blnAdd, intID, objTransaction) Then
+                        gobjDatabase.EndTransaction(objTransaction, False)
+                        Return False
+                    End If
+                    UpdateRequestSatisfiedDate(MaskPageInfo, objTransaction)
+                    m_intSourceID = If(blnAdd, intID, 0)
+                    If blnAdd Then intID = InsertRecord(GetTypeID(intID), objTransaction)
+                    UpdateRecord(intID, objTransaction)
+                    m_intSaveID = intID
+                    m_objSaveTransaction = objTransaction
+                    PopulateBinaryFields()
+                    SaveLinks(intID, MaskPageInfo, objTransaction)
+                    CheckInEDOC(objTransaction)
+                    CreateAuditTrailRecord(eType, intID, If(m_colMaskObjs.Contains("ExternalID"), m_colMaskObjs("ExternalID").ControlValue1.Text, ""), objTransaction)
+            End Select
             gobjDatabase.EndTransaction(objTransaction, True)
+            clsFileInfo.CleanTempFolder(Application, Session.SessionID)
+            Application.Remove(Session.SessionID)
         Catch ex As Exception
             gobjDatabase.EndTransaction(objTransaction, False)
             ShowMessage("The record was not saved: " & ex.Message)
@@ -723,27 +987,42 @@ Public Class frmMask
 
     End Function
 
-    ''' <summary>A new record of the mask's type; its ID.</summary>
-    Private Function InsertRecord(ByVal objTransaction As clsTransaction) As Integer
-        Dim intTypeID As Integer = GetTypeID(0)
+    ''' <summary>A new record of the type given; its ID.</summary>
+    Private Function InsertRecord(ByVal intTypeID As Integer, ByVal objTransaction As clsTransaction) As Integer
         Dim dtRecord As DataTable = gobjDatabase.GetDataTable(gobjDatabase.SystemStoredProcedure.cINSERT, gobjDatabase.ParameterCollection("TableName", PageTable.Name, _
          "ID", 0, "ExternalID", Nothing, "SecurityID", Nothing, "TypeID", If(intTypeID > 0, CType(intTypeID, Object), Nothing)), objTransaction)
         Return CInt(dtRecord.Rows(0)("ID"))
     End Function
 
-    ''' <summary>Writes the values of the mask's fields into the record.</summary>
+    ''' <summary>Writes the values of the mask's fields (but documents) into the record.</summary>
     Private Sub UpdateRecord(ByVal intID As Integer, ByVal objTransaction As clsTransaction)
+        Dim colValues As New NameValueCollection
+        For Each objMask As clsMaskObj In m_colMaskObjs.Values
+            If objMask.IsVisible AndAlso Not IsDocumentField(objMask.Field) Then colValues(objMask.Field.Name) = objMask.ControlValue1.Text
+        Next
+        UpdateFields(PageTable, intID, colValues, objTransaction)
+    End Sub
+
+    ''' <summary>The field of a table with a name (in any case), as the name providers write it; Nothing when there is none.</summary>
+    Private Shared Function GetField(ByVal objTable As clsTable, ByVal strName As String) As clsField
+        For Each objField As clsField In objTable.Fields
+            If String.Equals(objField.Name, strName, StringComparison.OrdinalIgnoreCase) Then Return objField
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Writes field values, given as the mask's texts, into a record of a table.</summary>
+    Private Sub UpdateFields(ByVal objTable As clsTable, ByVal intID As Integer, ByVal colTexts As NameValueCollection, ByVal objTransaction As clsTransaction)
         Dim colSets As New ArrayList
         Dim colValues As New ArrayList
-        For Each objMask As clsMaskObj In m_colMaskObjs.Values
-            If objMask.IsVisible Then
-                colSets.Add(gobjDatabase.SQLWord(objMask.Field.Name) & " = " & gobjDatabase.ParameterName("p" & colValues.Count))
-                colValues.Add(GetMaskValue(objMask.Field.DataType, objMask.ControlValue1.Text))
-            End If
+        For Each strField As String In colTexts.Keys
+            Dim objField As clsField = GetField(objTable, strField)
+            colSets.Add(gobjDatabase.SQLWord(objField.Name) & " = " & gobjDatabase.ParameterName("p" & colValues.Count))
+            colValues.Add(GetMaskValue(objField.DataType, colTexts(strField)))
         Next
         If colSets.Count = 0 Then Exit Sub
         colValues.Add(intID)
-        gobjDatabase.ExecuteByValues("UPDATE " & gobjDatabase.SQLWord(PageTable.Name) & " SET " & String.Join(", ", CType(colSets.ToArray(GetType(String)), String())) _
+        gobjDatabase.ExecuteByValues("UPDATE " & gobjDatabase.SQLWord(objTable.Name) & " SET " & String.Join(", ", CType(colSets.ToArray(GetType(String)), String())) _
          & " WHERE ID = " & gobjDatabase.ParameterName("p" & (colValues.Count - 1)), colValues, objTransaction)
     End Sub
 
@@ -760,12 +1039,32 @@ Public Class frmMask
     ''' then updates if there was, otherwise insert a new record.
     ''' </summary>
     Protected Sub CreateUpdateLinkedSearch(ByVal objMaskPageInfo As clsMaskPageInfo)
+        Dim strTable As String = gobjDatabase.SQLWord(gobjDatabase.SystemTable.cSAVEDSEARCH)
+        Dim dtSearch As DataTable = gobjDatabase.GetDataTableByValues("SELECT ID FROM " & strTable & " WHERE Name = " & gobjDatabase.ParameterName("p0") _
+         & " AND TableID = " & gobjDatabase.ParameterName("p1") & " AND ProfileID = " & gobjDatabase.ParameterName("p2"), New Object() {SavedSearchName(), PageTable.ID, Me.Profile.ID})
+        If dtSearch.Rows.Count = 0 Then
+            CreateLinkedSearch(objMaskPageInfo)
+        Else
+            gobjDatabase.ExecuteByValues("UPDATE " & strTable & " SET SearchXML = " & gobjDatabase.ParameterName("p0") & " WHERE ID = " & gobjDatabase.ParameterName("p1"), _
+             New Object() {CreateSavedSearchXML(objMaskPageInfo.SearchPageInfo), dtSearch.Rows(0)("ID")}, Nothing)
+        End If
     End Sub
+
+    ''' <summary>The name the search is saved under; the table's name when none is given.</summary>
+    Private Function SavedSearchName() As String
+        Return If(m_txtSearchName Is Nothing OrElse m_txtSearchName.Text.Trim = "", PageTable.Name, m_txtSearchName.Text.Trim)
+    End Function
 
     ''' <summary>
     ''' Creates a linked search if one doesn't exist when the save was triggered
     ''' </summary>
     Private Sub CreateLinkedSearch(ByVal objMaskPageInfo As clsMaskPageInfo)
+        With objMaskPageInfo.SearchPageInfo
+            Dim eType As enumSavedSearchType = If(.BoolSearch IsNot Nothing, enumSavedSearchType.BOOLEAN, If(.AdvancedSearch IsNot Nothing, enumSavedSearchType.ADVANCED, enumSavedSearchType.FILTER))
+            gobjDatabase.ExecuteByValues("INSERT INTO " & gobjDatabase.SQLWord(gobjDatabase.SystemTable.cSAVEDSEARCH) & " (Name, TableID, ProfileID, SearchType, SearchXML) VALUES (" _
+             & gobjDatabase.ParameterName("p0") & ", " & gobjDatabase.ParameterName("p1") & ", " & gobjDatabase.ParameterName("p2") & ", " & gobjDatabase.ParameterName("p3") & ", " _
+             & gobjDatabase.ParameterName("p4") & ")", New Object() {SavedSearchName(), PageTable.ID, Me.Profile.ID, CInt(eType), CreateSavedSearchXML(objMaskPageInfo.SearchPageInfo)}, Nothing)
+        End With
     End Sub
 
     ''' <summary>
@@ -773,12 +1072,32 @@ Public Class frmMask
     ''' This version will be used if an existing transaction does not exist.
     ''' </summary>
     Private Sub SaveLinks(ByVal intID As Integer, ByVal objMaskPageInfo As clsMaskPageInfo)
+        Dim objTransaction As clsTransaction = gobjDatabase.BeginTransaction()
+        Try
+            SaveLinks(intID, objMaskPageInfo, objTransaction)
+            gobjDatabase.EndTransaction(objTransaction, True)
+        Catch
+            gobjDatabase.EndTransaction(objTransaction, False)
+            Throw
+        End Try
     End Sub
     ''' <summary>
     ''' This saves links between tables, both one to many and many-to-many.
     ''' This version will be used if an existing transaction exists.
     ''' </summary>
     Private Sub SaveLinks(ByVal intID As Integer, ByVal objMaskPageInfo As clsMaskPageInfo, ByVal objTransaction As clsTransaction)
+        ' A field's one-to-many link is saved with the field; here the many-to-many links added and removed.
+        If objMaskPageInfo.LinkTableInfoCollection Is Nothing Then Exit Sub
+        For Each objInfo As clsTableLinkInfo In objMaskPageInfo.LinkTableInfoCollection.Values
+            For Each objDR As DataRow In objInfo.LinkValues.Rows
+                Select Case CStr(objDR(clsTableLinkInfo.enumTLStatus.TLStatus.ToString))
+                    Case clsTableLinkInfo.enumLinkStatus.NewLink.ToString
+                        gobjDatabase.InsertLink(objInfo.LinkTable, objInfo.PrimeLinkField.Name, intID, objInfo.ForeignLinkField.Name, CInt(objDR("ID")), objTransaction)
+                    Case clsTableLinkInfo.enumLinkStatus.Deleted.ToString
+                        gobjDatabase.DeleteLink(objInfo.LinkTable, objInfo.PrimeLinkField.Name, intID, objInfo.ForeignLinkField.Name, CInt(objDR("ID")), objTransaction)
+                End Select
+            Next
+        Next
     End Sub
 
     ''' <summary>
@@ -786,16 +1105,49 @@ Public Class frmMask
     ''' to the database to be stored in the binary column.
     ''' </summary>
     Private Sub PopulateBinaryFields()
+        ' Each document field takes the file uploaded for it, or the stored document picked, or
+        ' (for a clone) the document of the record cloned.
+        For Each objMask As clsMaskObj In m_colMaskObjs.Values
+            If objMask.IsVisible AndAlso IsDocumentField(objMask.Field) Then
+                Dim objFileInfo As clsFileInfo = clsFileInfo.GetFileInfo(Application, Session.SessionID, objMask.Field.ID.ToString)
+                If InvalidBlob(objMask) Then
+                    Throw New IO.FileNotFoundException("The file uploaded for " & objMask.Field.CaptionText & " is gone; upload it again.")
+                ElseIf objFileInfo IsNot Nothing Then
+                    gobjDatabase.WriteBLOB(m_objSaveTransaction, PageTable, objMask.Field, m_intSaveID, objFileInfo.FileAndPath)
+                ElseIf MaskPageInfo.SelectedEDOCID > 0 Then
+                    gobjDatabase.TransferBlob(m_objSaveTransaction, gobjDatabase.SystemTable.cEDOC, "Image", MaskPageInfo.SelectedEDOCID, PageTable.Name, objMask.Field.Name, m_intSaveID)
+                ElseIf m_intSourceID > 0 Then
+                    gobjDatabase.TransferBlob(m_objSaveTransaction, PageTable.Name, objMask.Field.Name, m_intSourceID, PageTable.Name, objMask.Field.Name, m_intSaveID)
+                End If
+            End If
+        Next
     End Sub
 
     'returns a namevaluecollection of rowdata indexed by objaddress
     'to be updated into a search run from employee.security or employee.regions
     Private Function UpdateMultipleSelection(ByVal objMaskPageInfo As clsMaskPageInfo) As NameValueCollection
+        ' The fields whose boxes are ticked, with their values.
+        Dim colValues As New NameValueCollection
+        For Each objMask As clsMaskObj In objMaskPageInfo.MaskObjCollection.Values
+            If objMask.IsVisible AndAlso objMask.IsChecked Then colValues(objMask.Field.Name) = objMask.ControlValue1.Text
+        Next
+        Return colValues
     End Function
 
     'returns a namevaluecollection of rowdata indexed by objaddress
     'to be updated into a search run from non-default maskORDER.
     Private Function UpdateMoveRequestSelection(ByVal objMaskPageInfo As clsMaskPageInfo) As NameValueCollection
+        ' A moved record takes the movement's new location and recipient.
+        Dim colValues As New NameValueCollection
+        Dim objRecords As clsTable = CType(Application("Tables"), clsTableDictionary).Item(objMaskPageInfo.SearchPageInfo.TableName)
+        For Each arrPair As String() In New String()() {New String() {gobjDatabase.SystemField.cNEWLOCATIONID, "LocationID"}, New String() {gobjDatabase.SystemField.cRECIPIENTPERSONID, "PersonID"}}
+            Dim objField As clsField = GetField(PageTable, arrPair(0))
+            If objField IsNot Nothing AndAlso GetField(objRecords, arrPair(1)) IsNot Nothing Then
+                Dim strValue As String = objMaskPageInfo.MaskObjCollection(objField.Name).ControlValue1.Text
+                If strValue <> "" Then colValues(arrPair(1)) = strValue
+            End If
+        Next
+        Return colValues
     End Function
 
     ''' <summary>
@@ -813,6 +1165,8 @@ Public Class frmMask
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
 
         UnlockRecord()
+        MaskPageInfo.MaskObjCollection = Nothing
+        MaskPageInfo.LinkTableInfoCollection = Nothing
         MaskPageInfo.PageIndex += 1
         Response.Redirect(MaskPageInfo.URL)
 
@@ -821,6 +1175,8 @@ Public Class frmMask
     Private Sub btnPrev_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
 
         UnlockRecord()
+        MaskPageInfo.MaskObjCollection = Nothing
+        MaskPageInfo.LinkTableInfoCollection = Nothing
         MaskPageInfo.PageIndex -= 1
         Response.Redirect(MaskPageInfo.URL)
 
@@ -849,6 +1205,8 @@ Public Class frmMask
         Select Case eMaskType
             Case clsMaskPageInfo.enumMaskType.Modify : eMethod = clsDBConstants.Methods.cMODIFY
             Case clsMaskPageInfo.enumMaskType.Delete : eMethod = clsDBConstants.Methods.cDELETE
+            Case clsMaskPageInfo.enumMaskType.Move : eMethod = clsDBConstants.Methods.cMOVE
+            Case clsMaskPageInfo.enumMaskType.Request : eMethod = clsDBConstants.Methods.cREQUEST
             Case Else : eMethod = If(clsMaskPageInfo.IsAddMaskType(eMaskType), clsDBConstants.Methods.cADD, clsDBConstants.Methods.cVIEW)
         End Select
         clsAuditTrail.CreateAuditTrailRecord(Me.Profile, PageTable, clsMethod.GetItem(eMethod, gobjDatabase), 0, intID, strExternalID, objTransaction)
@@ -862,6 +1220,44 @@ Public Class frmMask
     ''' </summary>
     Private Function CreateSavedSearchXML(ByVal objSPI As clsSearchPageInfo) As String
 
+        Dim objText As New IO.StringWriter
+        Dim objXW As New XmlTextWriter(objText)
+
+        objXW.WriteStartElement("SavedSearch")
+        objXW.WriteAttributeString("Table", objSPI.TableName)
+        If objSPI.BoolSearch IsNot Nothing Then
+            objXW.WriteAttributeString("Type", enumSavedSearchType.BOOLEAN.ToString)
+            objXW.WriteElementString("Boolean", objSPI.SQL)
+        ElseIf objSPI.AdvancedSearch IsNot Nothing Then
+            objXW.WriteAttributeString("Type", enumSavedSearchType.ADVANCED.ToString)
+            RecurseAddSavedSearchXML(objXW, objSPI.AdvancedSearch)
+        Else
+            objXW.WriteAttributeString("Type", enumSavedSearchType.FILTER.ToString)
+            AddSavedSearchFieldsXML(objXW, objSPI.FilterData)
+        End If
+        objXW.WriteEndElement()
+        objXW.Flush()
+        Return objText.ToString
+
+    End Function
+
+    ''' <summary>The filters of a saved search (its Field elements) as mask values of the table's fields.</summary>
+    Public Shared Function ReadSavedSearchXML(ByVal strXML As String, ByVal objTable As clsTable) As clsMaskObjDictionary
+
+        Dim objXML As New XmlDocument
+        Dim colMasks As New clsMaskObjDictionary
+
+        objXML.LoadXml(strXML)
+        For Each objNode As XmlElement In objXML.DocumentElement.SelectNodes("Field")
+            Dim objField As clsField = objTable.Fields(objNode.GetAttribute("Name"))
+            Dim blnRange As Boolean = objNode.HasAttribute("Value2")
+            Dim objMask As New clsMaskObj(objField, Nothing, If(blnRange, clsMaskPageInfo.enumMaskType.Range, clsMaskPageInfo.enumMaskType.View))
+            objMask.ControlValue1 = New clsMaskControlValue(objNode.GetAttribute("Value1"))
+            If blnRange Then objMask.ControlValue2 = New clsMaskControlValue(objNode.GetAttribute("Value2"))
+            colMasks.Add(objField.Name, objMask)
+        Next
+        Return colMasks
+
     End Function
 
     ''' <summary>
@@ -870,6 +1266,17 @@ Public Class frmMask
     ''' Simultaneously build the XML to save the advanced search
     ''' </summary>
     Private Sub RecurseAddSavedSearchXML(ByVal objXW As XmlTextWriter, ByVal objAS As clsAdvancedSearch)
+
+        objXW.WriteStartElement("Search")
+        objXW.WriteAttributeString("Table", objAS.Table.Name)
+        If objAS.ForeignKeyField IsNot Nothing Then objXW.WriteAttributeString("ForeignKey", objAS.ForeignKeyField.Name)
+        AddSavedSearchFieldsXML(objXW, objAS.MetaData)
+        If objAS.SearchJoins IsNot Nothing Then
+            For Each objEntry As DictionaryEntry In objAS.SearchJoins
+                RecurseAddSavedSearchXML(objXW, CType(objEntry.Value, clsAdvancedSearch))
+            Next
+        End If
+        objXW.WriteEndElement()
 
     End Sub
 
@@ -880,6 +1287,15 @@ Public Class frmMask
     ''' Spool the XML Fields for each member of the DG.
     ''' </summary>
     Private Sub AddSavedSearchFieldsXML(ByVal objXW As XmlTextWriter, ByVal colMetadata As clsMaskObjDictionary)
+
+        If colMetadata Is Nothing Then Exit Sub
+        For Each objMask As clsMaskObj In colMetadata.Values
+            objXW.WriteStartElement("Field")
+            objXW.WriteAttributeString("Name", objMask.Field.Name)
+            objXW.WriteAttributeString("Value1", objMask.ControlValue1.Text)
+            If objMask.IsRangeControl AndAlso objMask.ControlValue2 IsNot Nothing AndAlso objMask.ControlValue2.Text <> "" Then objXW.WriteAttributeString("Value2", objMask.ControlValue2.Text)
+            objXW.WriteEndElement()
+        Next
 
     End Sub
 

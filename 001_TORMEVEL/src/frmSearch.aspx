@@ -22,6 +22,8 @@
         <k1:ImageButton ID="btnNextPage" runat="server" AlternateText="Next page" />
       </p>
       <asp:Table ID="tblMethods" runat="server" />
+      <p><asp:DropDownList ID="cboSavedSearch" runat="server" /> <asp:Button ID="btnLoadSearch" runat="server" Text="Load search" /></p>
+      <k1:ImageButton ID="btnSelect" runat="server" AlternateText="Select" />
       <k1:ImageButton ID="btnBack" runat="server" AlternateText="Back" />
     </asp:Panel>
   </form>

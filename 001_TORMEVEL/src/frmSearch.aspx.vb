@@ -20,6 +20,9 @@ Public Class frmSearch
     Protected WithEvents btnNextPage As K1Controls.ImageButton
     Protected WithEvents tblMethods As System.Web.UI.WebControls.Table
     Protected WithEvents btnBack As K1Controls.ImageButton
+    Protected WithEvents btnSelect As K1Controls.ImageButton
+    Protected WithEvents cboSavedSearch As System.Web.UI.WebControls.DropDownList
+    Protected WithEvents btnLoadSearch As System.Web.UI.WebControls.Button
 
     Protected WithEvents phTypeSelect As System.Web.UI.WebControls.PlaceHolder
 
@@ -87,6 +90,9 @@ Public Class frmSearch
             LoadButton(btnPrevPage, clsDBConstants.Buttons.cBTNPREVPAGE)
             LoadButton(btnNextPage, clsDBConstants.Buttons.cBTNNEXTPAGE)
             LoadButton(btnBack, clsDBConstants.Buttons.cBTNBACK)
+            LoadButton(btnSelect, clsDBConstants.Buttons.cBTNOK)
+            btnSelect.Visible = IsSelection()
+            LoadSavedSearches()
             BindGrid()
         End If
 
@@ -101,6 +107,12 @@ Public Class frmSearch
         colMethods.Add(New clsExpectedMethod("btnModify", clsDBConstants.Methods.cMODIFY, AddressOf btnModify_Click))
         colMethods.Add(New clsExpectedMethod("btnDelete", clsDBConstants.Methods.cDELETE, AddressOf btnDelete_Click))
         colMethods.Add(New clsExpectedMethod("btnExport", clsDBConstants.Methods.cEXPORT, AddressOf btnExport_Click))
+        colMethods.Add(New clsExpectedMethod("btnClone", clsDBConstants.Methods.cCLONE, AddressOf btnClone_Click))
+        colMethods.Add(New clsExpectedMethod("btnMove", clsDBConstants.Methods.cMOVE, AddressOf btnMove_Click))
+        colMethods.Add(New clsExpectedMethod("btnRequest", clsDBConstants.Methods.cREQUEST, AddressOf btnRequest_Click))
+        colMethods.Add(New clsExpectedMethod("btnMetadata", clsDBConstants.Methods.cMETADATA, AddressOf btnMetadata_Click))
+        colMethods.Add(New clsExpectedMethod("btnRange", clsDBConstants.Methods.cRANGE, AddressOf btnRange_Click))
+        colMethods.Add(New clsExpectedMethod("btnSaveSearch", clsDBConstants.Methods.cSAVESEARCH, AddressOf btnSaveSearch_Click))
         Return colMethods
 
     End Function
@@ -321,18 +333,104 @@ Public Class frmSearch
         OpenSelection(clsMaskPageInfo.enumMaskType.Delete)
     End Sub
 
-    ''' <summary>The mask over the selected records; without a selection the user is told to make one.</summary>
-    Private Sub OpenSelection(ByVal eType As clsMaskPageInfo.enumMaskType)
+    ''' <summary>
+    ''' The mask over the selected records (of the table named, or of this one); without a
+    ''' selection the user is told to make one.
+    ''' </summary>
+    Private Sub OpenSelection(ByVal eType As clsMaskPageInfo.enumMaskType, Optional ByVal strTable As String = "")
         If SearchPageInfo.SelectedIDs.Count = 0 Then
             SearchPageInfo.MessageInfo = New clsMessageInfo("Select one or more records first.")
             BindGrid()
         Else
-            Me.NavigateToMaskPage(clsSystemUIForms.cMASK, eType, PageTable, New Hashtable(SearchPageInfo.SelectedIDs), SearchPageInfo, False)
+            Me.NavigateToMaskPage(clsSystemUIForms.cMASK, eType, If(strTable = "", PageTable, CType(Application("Tables"), clsTableDictionary).Item(strTable)), _
+             New Hashtable(SearchPageInfo.SelectedIDs), SearchPageInfo, False)
         End If
     End Sub
 
     Private Sub btnExport_Click(ByVal sender As Object, ByVal e As EventArgs)
         Response.Redirect("frmExport.aspx?tableid=" & PageTable.ID)
+    End Sub
+
+    Private Sub btnClone_Click(ByVal sender As Object, ByVal e As EventArgs)
+        OpenSelection(clsMaskPageInfo.enumMaskType.Clone)
+    End Sub
+
+    ''' <summary>A movement, or a request, of each selected record: the mask of the movement or request table.</summary>
+    Private Sub btnMove_Click(ByVal sender As Object, ByVal e As EventArgs)
+        OpenSelection(clsMaskPageInfo.enumMaskType.Move, gobjDatabase.SystemTable.cMOVEMENT)
+    End Sub
+
+    Private Sub btnRequest_Click(ByVal sender As Object, ByVal e As EventArgs)
+        OpenSelection(clsMaskPageInfo.enumMaskType.Request, gobjDatabase.SystemTable.cREQUEST)
+    End Sub
+
+    ''' <summary>The fields ticked in the mask are written into every selected record.</summary>
+    Private Sub btnMetadata_Click(ByVal sender As Object, ByVal e As EventArgs)
+        OpenSelection(clsMaskPageInfo.enumMaskType.Metadata)
+    End Sub
+
+    ''' <summary>The mask as a search form: ranges, or a search to save.</summary>
+    Private Sub btnRange_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Me.NavigateToMaskPage(clsSystemUIForms.cMASK, clsMaskPageInfo.enumMaskType.Range, PageTable, New Hashtable, SearchPageInfo, False)
+    End Sub
+
+    Private Sub btnSaveSearch_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Me.NavigateToMaskPage(clsSystemUIForms.cMASK, clsMaskPageInfo.enumMaskType.SaveSearch, PageTable, New Hashtable, SearchPageInfo, False)
+    End Sub
+
+#End Region
+
+#Region " Selection for a mask "
+
+    ''' <summary>Whether the search picks records for the mask before it: a linked record, links or a document.</summary>
+    Private Function IsSelection() As Boolean
+        Return SearchPageInfo.LinkedObj IsNot Nothing OrElse SearchPageInfo.TableLinkInfo IsNot Nothing OrElse SearchPageInfo.SearchType = clsSearchPageInfo.enumSearchType.SelectEDOC
+    End Function
+
+    ''' <summary>
+    ''' The records chosen go back to the mask: each as a new link, or the one record as the linked
+    ''' record or the document.
+    ''' </summary>
+    Private Sub btnSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelect.Click
+        Dim colIDs As New ArrayList(SearchPageInfo.SelectedIDs.Values)
+        If SearchPageInfo.TableLinkInfo IsNot Nothing Then
+            If SearchPageInfo.TableLinkInfo.TempInsertedLinkIDs Is Nothing Then SearchPageInfo.TableLinkInfo.TempInsertedLinkIDs = New Hashtable
+            For Each intID As Integer In colIDs
+                SearchPageInfo.TableLinkInfo.TempInsertedLinkIDs(intID.ToString) = intID.ToString
+            Next
+        ElseIf colIDs.Count <> 1 Then
+            SearchPageInfo.MessageInfo = New clsMessageInfo("Select one record.")
+            BindGrid()
+            Return
+        ElseIf SearchPageInfo.SearchType = clsSearchPageInfo.enumSearchType.SelectEDOC Then
+            CType(PageInfos(PageInfos.Count - 2), clsMaskPageInfo).SelectedEDOCID = CInt(colIDs(0))
+        Else
+            SearchPageInfo.LinkedObj.Text = CStr(colIDs(0))
+        End If
+        Me.NavigateBack()
+    End Sub
+
+#End Region
+
+#Region " Saved searches "
+
+    ''' <summary>The searches of the table the profile saved.</summary>
+    Private Sub LoadSavedSearches()
+        cboSavedSearch.DataSource = gobjDatabase.GetDataTableByValues("SELECT ID, Name FROM " & gobjDatabase.SQLWord(gobjDatabase.SystemTable.cSAVEDSEARCH) & " WHERE TableID = " _
+         & gobjDatabase.ParameterName("p0") & " AND ProfileID = " & gobjDatabase.ParameterName("p1") & " ORDER BY Name", New Object() {PageTable.ID, Me.Profile.ID})
+        cboSavedSearch.DataTextField = "Name"
+        cboSavedSearch.DataValueField = "ID"
+        cboSavedSearch.DataBind()
+        cboSavedSearch.Visible = cboSavedSearch.Items.Count > 0
+        btnLoadSearch.Visible = cboSavedSearch.Visible
+    End Sub
+
+    ''' <summary>A saved search's filters (frmMask.CreateSavedSearchXML) become the search's.</summary>
+    Private Sub btnLoadSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadSearch.Click
+        Dim dtSearch As DataTable = gobjDatabase.GetItem(gobjDatabase.SystemTable.cSAVEDSEARCH, CInt(cboSavedSearch.SelectedValue))
+        SearchPageInfo.FilterData = frmMask.ReadSavedSearchXML(CStr(dtSearch.Rows(0)("SearchXML")), PageTable)
+        SearchPageInfo.FirstRow = 0
+        Response.Redirect(SearchPageInfo.URL)
     End Sub
 
 #End Region

@@ -66,9 +66,12 @@ Public Class ucCalendar
     Private Sub SetDateText()
         ' Text that is only spaces counts as empty and clears the field.
         If Len(Trim(Me.MaskControlValue.Text)) > 0 Then
-            ' The cast parses with the current culture and throws if the text is not a date;
-            ' output is two-digit day, two-digit month, four-digit year.
-            Dim strDate As String = CType(Me.MaskControlValue.Text, Date).ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+            ' Text already day/month/year stays so; a stored date is cast in the current culture
+            ' and throws if the text is not a date. Output is two-digit day, two-digit month,
+            ' four-digit year.
+            Dim dtDate As Date
+            If Not Date.TryParseExact(Me.MaskControlValue.Text, "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtDate) Then dtDate = CType(Me.MaskControlValue.Text, Date)
+            Dim strDate As String = dtDate.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
             Me.MaskControlValue.Text = strDate
         Else
             Me.MaskControlValue.Text = String.Empty

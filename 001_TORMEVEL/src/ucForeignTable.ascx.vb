@@ -17,52 +17,82 @@ Public Class ucForeignTable
     End Sub
 
     Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        AddHandler btnChangeSelection.ServerClick, AddressOf btnChangeSelection_ServerClick
     End Sub
 
     Public Property PageBase() As clsPageBase
         Get
-            Return Nothing
+            Return m_objPageBase
         End Get
         Set(ByVal Value As clsPageBase)
+            m_objPageBase = Value
         End Set
     End Property
 
     Public Property UIFormInfo() As clsUIFormInfo
         Get
-            Return Nothing
+            Return m_objUIFormInfo
         End Get
         Set(ByVal Value As clsUIFormInfo)
+            m_objUIFormInfo = Value
         End Set
     End Property
 
     Public Property FieldLink() As clsFieldLink
         Get
-            Return Nothing
+            Return m_objFieldLink
         End Get
         Set(ByVal Value As clsFieldLink)
+            m_objFieldLink = Value
         End Set
     End Property
 
 
     Public Property TableLinkInfo() As clsTableLinkInfo
         Get
-            Return Nothing
+            Return m_objTableLinkInfo
         End Get
         Set(ByVal Value As clsTableLinkInfo)
+            m_objTableLinkInfo = Value
         End Set
     End Property
 
     Public Property TableCollection() As clsTableDictionary
         Get
-            Return Nothing
+            Return m_colTables
         End Get
         Set(ByVal Value As clsTableDictionary)
+            m_colTables = Value
         End Set
     End Property
 
+    ''' <summary>The value of the mask's field that refers to the parent record.</summary>
+    Private ReadOnly Property LinkValue() As clsMaskControlValue
+        Get
+            Return CType(m_objPageBase.PageInfo, clsMaskPageInfo).MaskObjCollection(m_objTableLinkInfo.PrimeLinkField.Name).ControlValue1
+        End Get
+    End Property
 
+    ''' <summary>The parent record the mask's record refers to: its name and external ID, or that there is none.</summary>
     Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         'Put user code to initialize the page here
+        Dim tblParent As New Table
+        Dim objRow As New TableRow
+        Dim objDR As DataRow = Nothing
+
+        If LinkValue.Text <> "" Then objDR = ObjectDBCommands.FirstRow(m_objTableLinkInfo.ForeignTable.Database.GetItem(m_objTableLinkInfo.ForeignTable.Name, CInt(LinkValue.Text)))
+        If objDR Is Nothing Then
+            objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, New LiteralControl("(none)")))
+        Else
+            For Each strColumn As String In New String() {"Name", "ExternalID"}
+                If objDR.Table.Columns.Contains(strColumn) Then
+                    objRow.Cells.Add(CreateTableCell(VerticalAlign.Top, HorizontalAlign.Left, Unit.Empty, New LiteralControl(System.Web.HttpUtility.HtmlEncode(Convert.ToString(objDR(strColumn))))))
+                End If
+            Next
+        End If
+        tblParent.Rows.Add(objRow)
+        Me.Controls.AddAt(0, tblParent)
+        btnChangeSelection.Visible = clsMaskPageInfo.IsAddModifyMaskType(CType(m_objPageBase.PageInfo, clsMaskPageInfo).MaskType)
     End Sub
 
     ''' <summary>
@@ -94,7 +124,10 @@ Public Class ucForeignTable
 
     End Function
 
+    ''' <summary>Another parent record, picked through the search page of the parent table.</summary>
     Private Sub btnChangeSelection_ServerClick(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+        m_objPageBase.NavigateToSearchPage(New clsSearchPageInfo(clsSystemUIForms.cSEARCH, m_objTableLinkInfo.ForeignTable.Name, m_objTableLinkInfo.PrimeLinkField.Name, New Hashtable, _
+         Nothing, LinkValue, Nothing, New clsMaskObjDictionary, clsSearchPageInfo.enumSearchType.ViewOnly, Nothing, "", Nothing))
     End Sub
 
 End Class

@@ -123,12 +123,33 @@ Public Class ucLink
         End If
 
     End Sub
-    Public Overrides Sub CreateScripts()
-
+    ''' <summary>The linked record's identifier; the buttons where the mask takes an entry.</summary>
+    Public Overrides Sub Initialize()
+        Me.LinkTable = CType(Application("Tables"), clsTableDictionary).Item(m_objMask.Field.ForeignTableID).Name
+        Me.SetValue()
+        Dim blnEdit As Boolean = Not IsReadOnly
+        txtLink.ReadOnly = Not blnEdit
+        tdLinkSearch.Visible = blnEdit
+        tdLink.Visible = blnEdit
+        tdDelete.Visible = blnEdit
+        tdLinkView.Visible = (Me.MaskControlValue.Text <> "")
     End Sub
 
-    Private Sub btnLink_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnLink.Click
+    ''' <summary>Clear empties the identifier and marks the link to be cleared when the form is posted.</summary>
+    Public Overrides Sub CreateScripts()
+        btnClear.OnClientClick = "document.getElementById('" & txtLink.ClientID & "').value = ''; document.getElementById('" & txtDelete.ClientID & "').value = '1'; return false;"
+    End Sub
 
+    ''' <summary>The record whose identifier (or ID) was typed becomes the linked record.</summary>
+    Private Sub btnLink_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnLink.Click
+        Dim strDigits As String = System.Text.RegularExpressions.Regex.Match(txtLink.Text, "\d+$").Value
+        Dim objTable As clsTable = CType(Application("Tables"), clsTableDictionary).Item(Me.LinkTable)
+        If strDigits <> "" AndAlso ObjectDBCommands.FirstRow(gobjDatabase.GetItem(objTable.Name, CInt(strDigits))) IsNot Nothing Then
+            Me.MaskControlValue.Text = CInt(strDigits).ToString
+        Else
+            m_objPage.PageInfo.MessageInfo = New clsMessageInfo("There is no record " & txtLink.Text & " in " & objTable.Name & ".")
+        End If
+        Me.SetValue()
     End Sub
 
     Private Sub txtLink_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtLink.TextChanged
@@ -139,15 +160,21 @@ Public Class ucLink
 
     End Sub
 
+    ''' <summary>The search of the linked table picks the record; it comes back as the field's value.</summary>
     Private Sub btnLinkSearch_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnLinkSearch.Click
-
+        m_objPage.NavigateToSearchPage(New clsSearchPageInfo(clsSystemUIForms.cSEARCH, Me.LinkTable, m_objMask.Field.Name, New Hashtable, Nothing, Me.MaskControlValue, _
+         Nothing, New clsMaskObjDictionary, clsSearchPageInfo.enumSearchType.ViewOnly, Nothing, "", Nothing))
     End Sub
 
     Private Sub txtDelete_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDelete.TextChanged
-
+        If txtDelete.Text = "1" Then Me.MaskControlValue.Text = ""
+        txtDelete.Text = ""
     End Sub
 
+    ''' <summary>The linked record in the mask.</summary>
     Private Sub btnLinkView_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnLinkView.Click
-
+        Dim intID As Integer = CInt(Me.MaskControlValue.Text)
+        m_objPage.NavigateToMaskPage(clsSystemUIForms.cMASK, clsMaskPageInfo.enumMaskType.View, CType(Application("Tables"), clsTableDictionary).Item(Me.LinkTable), _
+         New Hashtable From {{intID, intID}}, Nothing, False)
     End Sub
 End Class

@@ -100,16 +100,16 @@ Public Class ucLinkTable
     ''' </summary>
     Public Sub CreateScripts()
         'Lookup onclick
-        Me.btnChangeSelection.Attributes.Add("onclick", "NewSelectTableLink(""" & Me.m_objTableLinkInfo.FieldName & """, """ & Me.m_objTableLinkInfo.ID & """ ,""" & Me.m_objTableLinkInfo.PrimeLinkField.Name & """, """ & Me.m_objTableLinkInfo.ReadOnly1to1 & """, ""Edit"")")
+        Me.btnChangeSelection.Attributes.Add("onclick", "NewSelectTableLink(""" & Me.m_objTableLinkInfo.FieldName & """, """ & Me.m_objTableLinkInfo.ID & """ ,""" & Me.m_objTableLinkInfo.PrimeLinkField.Name & """, """ & Me.m_objTableLinkInfo.ReadOnly1to1 & """, ""Edit"");")
     End Sub
     Private Sub btnChangeSelection_ServerClick(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnChangeSelection.ServerClick
         ' In read-only mode only a message is shown and the selection dialog is not opened.
         If CType(Me.PageBase.PageInfo, clsMaskPageInfo).MaskType = clsMaskPageInfo.enumMaskType.View Then
             Me.m_objPageBase.RegisterStartupScript("TableLinkDialog.ReadOnly", "<script>TableLinkDialog.ReadOnly('Cannot select related record within a search results record!');</script>")
         Else
-            ' Clicking btnShowHide from script posts back to its ServerClick, so the selection
-            ' area toggles together with opening the dialog.
-            Me.m_objPageBase.RegisterStartupScript("TableLinkDialog", "<script>OpenTableLink('Hide-UnHide'); " & "eval('" & Me.btnShowHide.ClientID & "').click();" & "</script>")
+            ' The records to link are picked through the search page of the linked table.
+            Me.m_objPageBase.NavigateToSearchPage(New clsSearchPageInfo(clsSystemUIForms.cSEARCH, Me.m_objTableLinkInfo.ForeignTable.Name, "", New Hashtable, Nothing, Nothing, _
+             Me.m_objTableLinkInfo, New clsMaskObjDictionary, clsSearchPageInfo.enumSearchType.Normal, Nothing, "", Nothing))
         End If
     End Sub
     Public Sub BindDataGrid()
@@ -127,7 +127,11 @@ Public Class ucLinkTable
                 ' Count. Fields do not survive a postback, so this must run on each request before
                 ' they use it.
                 Me.m_objDataView = New DataView(Me.m_objTableLinkInfo.LinkValues)
+                Me.m_objDataView.RowFilter = clsTableLinkInfo.enumTLStatus.TLStatus.ToString & " <> '" & clsTableLinkInfo.enumLinkStatus.Deleted.ToString & "'"
                 Me.dgLT_List.DataSource = Me.m_objDataView
+
+                ' The page of the list the user was on.
+                Me.dgLT_List.CurrentPageIndex = Math.Min(CType(Me.PageBase.PageInfo, clsMaskPageInfo).GetPageIndex(Me.ID), Math.Max(0, (Me.m_objDataView.Count - 1) \ Me.dgLT_List.PageSize))
 
                 ' Runs before DataBind and uses CurrentPageIndex as it stands.
                 Me.EnableDisableTableNavigation()
@@ -178,12 +182,32 @@ Public Class ucLinkTable
             ' cell. The cast fails if the template differs.
             btnViewTableLink = CType(e.Item.Cells(intName).Controls(1), System.Web.UI.WebControls.ImageButton)
             btnViewTableLink.CommandArgument = Me.m_objTableLinkInfo.PrimeLinkField.Name
-            btnViewTableLink.Attributes.Add("onclick", "ViewTableLink(""" & Me.TableLinkInfo.FieldName & """ , """ & Me.TableLinkInfo.ForeignLinkField.Name & """, """ & "View" & """, """ & Me.TableLinkInfo.Level & """)")
+            btnViewTableLink.Attributes.Add("onclick", "ViewTableLink(""" & Me.TableLinkInfo.FieldName & """ , """ & Me.TableLinkInfo.ForeignLinkField.Name & """, """ & "View" & """, """ & Me.TableLinkInfo.Level & """);")
         End If
     End Sub
 
+    ''' <summary>The linked records in the mask, one after the other.</summary>
     Private Sub btnViewMask_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
-        'Obsolete function
+        Dim colIDs As New Hashtable
+        For Each objRow As DataRowView In Me.m_objDataView
+            colIDs(CInt(objRow("ID"))) = CInt(objRow("ID"))
+        Next
+        Me.PageBase.NavigateToMaskPage(clsSystemUIForms.cMASK, clsMaskPageInfo.enumMaskType.View, Me.m_objTableLinkInfo.ForeignTable, colIDs, Nothing, False)
+    End Sub
+
+    ''' <summary>A row's View opens its record in the mask; its Remove drops the link when the record is saved.</summary>
+    Private Sub dgLT_List_ItemCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles dgLT_List.ItemCommand
+        Dim intID As Integer = CInt(Me.dgLT_List.DataKeys(e.Item.ItemIndex))
+        If e.CommandName = "Remove" Then
+            For Each objRow As DataRow In Me.m_objTableLinkInfo.LinkValues.Select("ID = " & intID)
+                objRow(clsTableLinkInfo.enumTLStatus.TLStatus.ToString) = If(CStr(objRow(clsTableLinkInfo.enumTLStatus.TLStatus.ToString)) = clsTableLinkInfo.enumLinkStatus.NewLink.ToString, "", clsTableLinkInfo.enumLinkStatus.Deleted.ToString)
+                If CStr(objRow(clsTableLinkInfo.enumTLStatus.TLStatus.ToString)) = "" Then objRow.Delete()
+            Next
+            Me.m_objTableLinkInfo.LinkValues.AcceptChanges()
+            Me.BindDataGrid()
+        ElseIf e.CommandName = "View" Then
+            Me.PageBase.NavigateToMaskPage(clsSystemUIForms.cMASK, clsMaskPageInfo.enumMaskType.View, Me.m_objTableLinkInfo.ForeignTable, New Hashtable From {{intID, intID}}, Nothing, False)
+        End If
     End Sub
 
 
@@ -223,11 +247,12 @@ Public Class ucLinkTable
 
         'Save the state to show the selection or remove the selection area
         If Me.txtExpanded.Text = "1" Then
-            'Show the selection area if the page is unexpanded and vice versa
-            Me.SetToUnexpanded()
-        Else
+            'Hide the selection area if it is shown and vice versa
             Me.SetToExpanded()
+        Else
+            Me.SetToUnexpanded()
         End If
+        Me.m_objTableLinkInfo.IsExpanded = (Me.txtExpanded.Text = "1")
     End Sub
 
     ''' <summary>
@@ -247,10 +272,14 @@ Public Class ucLinkTable
 
     Private Sub txtExpanded_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtExpanded.TextChanged
 
+        Me.m_objTableLinkInfo.IsExpanded = (Me.txtExpanded.Text = "1")
 
     End Sub
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        ' The list is shown as it was left.
+        If Me.m_objTableLinkInfo.IsExpanded Then Me.SetToUnexpanded() Else Me.SetToExpanded()
 
         ' A read-only one-to-one link hides both selection buttons.
         If Me.m_objTableLinkInfo.ReadOnly1to1 = True Then
@@ -262,6 +291,7 @@ Public Class ucLinkTable
     Private Sub NavigateDataGrid()
         'Get the number of pages in the datagrid
         Dim intNumPages As Integer
+        CType(Me.PageBase.PageInfo, clsMaskPageInfo).AddUpdatePageIndex(Me.ID, Me.dgLT_List.CurrentPageIndex)
         ' An unset or empty view skips DataBind, leaving the grid as it was.
         If Not Me.m_objDataView Is Nothing AndAlso Me.m_objDataView.Count > 0 Then
             intNumPages = ((Me.m_objDataView.Count - 1) \ Me.dgLT_List.PageSize)

@@ -150,8 +150,7 @@ Public Class DataLayerTests
     <Fact>
     Public Sub LinksAreInsertedAndDeletedAndTheLastMovementFound()
         m_objDatabase.ExecuteSQL("CREATE TABLE LinkBoxFolder (BoxID INT, FolderID INT)")
-        m_objDatabase.ExecuteSQL("CREATE TABLE Movement (ID INT PRIMARY KEY, ExternalID NVARCHAR(50), SecurityID INT, TypeID INT, PhysicalID INT, MovedDate DATETIME)")
-        m_objDatabase.ExecuteSQL("INSERT INTO Movement VALUES (1, 'M1', 0, 0, 7, '2026-01-02'), (2, 'M2', 0, 0, 7, '2026-03-04'), (3, 'M3', 0, 0, 8, '2026-05-06')")
+        m_objDatabase.ExecuteSQL("INSERT INTO Movement (ID, ExternalID, PhysicalID, MovedDate) VALUES (901, 'M1', 907, '2026-01-02'), (902, 'M2', 907, '2026-03-04'), (903, 'M3', 908, '2026-05-06')")
         Dim objLinks As clsTable = TableNamed("LinkBoxFolder")
 
         m_objDatabase.InsertLink(objLinks, "BoxID", 1, "FolderID", 10)
@@ -162,8 +161,8 @@ Public Class DataLayerTests
         m_objDatabase.DeleteLink(objLinks, "BoxID", 2, "FolderID", 0)
         Assert.Equal("1-11", LinkText())
 
-        Assert.Equal("M2", m_objDatabase.GetPreviousMovement(TableNamed("Movement"), 7).ExternalID)
-        Assert.Null(m_objDatabase.GetPreviousMovement(TableNamed("Movement"), 9))
+        Assert.Equal("M2", m_objDatabase.GetPreviousMovement(TableNamed("Movement"), 907).ExternalID)
+        Assert.Null(m_objDatabase.GetPreviousMovement(TableNamed("Movement"), 909))
     End Sub
 
     Private Function LinkText() As String

@@ -41,9 +41,8 @@ Public Class MainPageTests
         End Try
         Dim dgTables As WebControls.DataGrid = CType(GetControl(objPage, "dgTables"), WebControls.DataGrid)
         Assert.Equal("<a href=""frmSearch.aspx?tableid=1"" title=""AuditTrail"" target=""_new"">AuditTrail</a>", dgTables.Items(0).Cells(0).Text)
-        Dim objLast As WebControls.DataGridItem = dgTables.Items(dgTables.Items.Count - 1)
-        Assert.Equal("SystemVariable", objLast.Cells(1).Text)
-        Assert.False(objLast.Cells(2).Enabled)
+        Dim objItem As WebControls.DataGridItem = dgTables.Items.Cast(Of WebControls.DataGridItem).Single(Function(objRow) objRow.Cells(1).Text = "SystemVariable")
+        Assert.False(objItem.Cells(2).Enabled)
     End Sub
 
     <Fact>

@@ -2,8 +2,6 @@
 ' **************************************************************************
 '	MaskTests : the record mask (frmMask) saving, numbering, refusing and
 '	locking records of the seeded Person table of the stand-in database.
-'	The field controls need the page compiler, so each test gives the page
-'	its mask objects with the values a user entered.
 ' **************************************************************************
 <Collection("Database")>
 Public Class MaskTests
@@ -14,35 +12,6 @@ Public Class MaskTests
         m_objDatabase = clsDatabaseBase.GetInstance(clsDatabaseBase.enumDatabaseType.SQLServer, objStandIn.ConnectionString)
         gobjDatabase = m_objDatabase
     End Sub
-
-    ''' <summary>A mask page of Person for the profile, with the field values given (name, value, ...).</summary>
-    Private Function OpenMask(ByVal objProfile As clsProfile, ByVal eType As clsMaskPageInfo.enumMaskType, ByVal intID As Integer, ByVal ParamArray arrValues() As String) As frmMask
-        Dim objPage As New frmMask
-        Dim colTables As New clsTableDictionary
-        Dim objSession As SessionState.IHttpSessionState = PageRequest.Open(objPage, "frmMask.aspx")
-        colTables.LoadAll()
-        objPage.Application("Tables") = colTables
-        objSession(gcsSESSION_PROFILE) = objProfile
-        objSession(gcsSESSION_PAGEINFOS) = New clsPageInfoCollection From {New clsSearchPageInfo(clsSystemUIForms.cSEARCH, "Person", "", New Hashtable, Nothing, Nothing, Nothing, Nothing, clsSearchPageInfo.enumSearchType.Normal, Nothing, "", Nothing), _
-         New clsMaskPageInfo(clsSystemUIForms.cMASK, "Person", eType, New Hashtable From {{intID, intID}}, Nothing, Nothing, Nothing, Int32.MinValue)}
-        PageRequest.Run(objPage, "PageBase_Load", New Object() {Nothing})
-
-        Dim colMasks As New clsMaskObjDictionary
-        Dim objTable As clsTable = colTables.Item("Person")
-        For intLoop As Integer = 0 To arrValues.Length - 2 Step 2
-            Dim objMask As New clsMaskObj(objTable.Fields(arrValues(intLoop)), Nothing, eType)
-            objMask.ControlValue1 = New clsMaskControlValue(arrValues(intLoop + 1))
-            objMask.AutoNumberFormat = objMask.Field.AutoNumberFormat
-            objMask.IsVisible = True
-            colMasks.Add(arrValues(intLoop), objMask)
-        Next
-        objPage.GetType().GetField("m_colMaskObjs", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(objPage, colMasks)
-        Return objPage
-    End Function
-
-    Private Shared Function Save(ByVal objPage As frmMask) As Boolean
-        Return CBool(objPage.GetType().GetMethod("SaveData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objPage, Nothing))
-    End Function
 
     Private Function Person(ByVal strName As String) As DataRow
         Dim dtRows As DataTable = m_objDatabase.GetDataTableByValues("SELECT * FROM Person WHERE Name = @p0", New Object() {strName})
@@ -57,7 +26,7 @@ Public Class MaskTests
     Public Sub RecordIsAddedModifiedAndDeletedWithItsAuditRows()
         Dim objAdmin As clsProfile = clsProfile.Login("admin", "tormevel", m_objDatabase)
         Try
-            Assert.True(Save(OpenMask(objAdmin, clsMaskPageInfo.enumMaskType.Add, 0, "Name", "Mask Added", "BirthDate", "24/12/1990", "Extension", "7", "IsActive", "True", "TaxNumber", "")))
+            Assert.True(Save(OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Add, 0, "Name", "Mask Added", "BirthDate", "24/12/1990", "Extension", "7", "IsActive", "True", "TaxNumber", "")))
             Dim objDR As DataRow = Person("Mask Added")
             Assert.Equal(New Date(1990, 12, 24), CDate(objDR("BirthDate")))
             Assert.Equal(7, CInt(objDR("Extension")))
@@ -65,14 +34,14 @@ Public Class MaskTests
             Dim intID As Integer = CInt(objDR("ID"))
 
             Dim strCipher As String = New clsEncryption().EncryptBase64("TX-1")
-            Assert.True(Save(OpenMask(objAdmin, clsMaskPageInfo.enumMaskType.Modify, intID, "Name", "Mask Modified", "Extension", "", "TaxNumber", strCipher)))
+            Assert.True(Save(OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Modify, intID, "Name", "Mask Modified", "Extension", "", "TaxNumber", strCipher)))
             objDR = Person("Mask Modified")
             Assert.Equal(intID, CInt(objDR("ID")))
             Assert.True(IsDBNull(objDR("Extension")))
             Assert.Equal("TX-1", New clsEncryption().DecryptBase64(CStr(objDR("TaxNumber"))))
             Assert.Equal(4, CInt(LastAudit()("MethodID")))
 
-            Assert.True(Save(OpenMask(objAdmin, clsMaskPageInfo.enumMaskType.Delete, intID)))
+            Assert.True(Save(OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Delete, intID)))
             Assert.Null(Person("Mask Modified"))
             Assert.Equal(5, CInt(LastAudit()("MethodID")))
             Assert.Equal(3, CInt(LastAudit()("TableID")))
@@ -86,19 +55,19 @@ Public Class MaskTests
         Dim objAdmin As clsProfile = clsProfile.Login("admin", "tormevel", m_objDatabase)
         Try
             Dim intLast As Integer = m_objDatabase.ExecuteScalar("SELECT SequentialNumberLastValue FROM AutoNumberFormat WHERE ID = 1")
-            Assert.True(Save(OpenMask(objAdmin, clsMaskPageInfo.enumMaskType.Add, 0, "Name", "Numbered", "EmployeeNumber", "")))
+            Assert.True(Save(OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Add, 0, "Name", "Numbered", "EmployeeNumber", "")))
             Assert.Equal("P-" & (intLast + 1).ToString("0000"), Person("Numbered")("EmployeeNumber"))
             Dim intID As Integer = CInt(Person("Numbered")("ID"))
 
             ' Too short for P-[SEQUENCE]: refused, and the record keeps its number.
-            Dim objPage As frmMask = OpenMask(objAdmin, clsMaskPageInfo.enumMaskType.Modify, intID, "Name", "Renumbered", "EmployeeNumber", "P-12")
+            Dim objPage As frmMask = OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Modify, intID, "Name", "Renumbered", "EmployeeNumber", "P-12")
             Assert.False(Save(objPage))
             Assert.Contains("has not been completed", objPage.PageInfo.MessageInfo.Message)
             Assert.Equal("Numbered", Person("Numbered")("Name"))
-            Assert.True(Save(OpenMask(objAdmin, clsMaskPageInfo.enumMaskType.Modify, intID, "Name", "Renumbered", "EmployeeNumber", "P-0777")))
+            Assert.True(Save(OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Modify, intID, "Name", "Renumbered", "EmployeeNumber", "P-0777")))
             Assert.Equal("P-0777", Person("Renumbered")("EmployeeNumber"))
 
-            objPage = OpenMask(objAdmin, clsMaskPageInfo.enumMaskType.Add, 0, "Name", " ", "Extension", "3")
+            objPage = OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Add, 0, "Name", " ", "Extension", "3")
             Assert.False(Save(objPage))
             Assert.Equal("Name must be filled in.", objPage.PageInfo.MessageInfo.Message)
             Assert.Equal(0, m_objDatabase.ExecuteScalar("SELECT COUNT(*) FROM Person WHERE Extension = 3"))
@@ -115,20 +84,70 @@ Public Class MaskTests
         Dim objAdmin As clsProfile = clsProfile.Login("admin", "tormevel", m_objDatabase)
         Dim Lock As Func(Of frmMask, Boolean) = Function(objPage) CBool(objPage.GetType().GetMethod("LockRecord", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objPage, Nothing))
         Try
-            Dim objPage As frmMask = OpenMask(objLocker, clsMaskPageInfo.enumMaskType.Modify, 61)
+            Dim objPage As frmMask = OpenMask(objLocker, "Person", clsMaskPageInfo.enumMaskType.Modify, 61)
             Assert.True(Lock(objPage))
 
-            objPage = OpenMask(objAdmin, clsMaskPageInfo.enumMaskType.Modify, 61)
+            objPage = OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Modify, 61)
             Assert.False(Lock(objPage))
             Assert.Equal("/frmSearch.aspx", objPage.Response.RedirectLocation)
             Assert.Equal("The record is being modified by Lena Locker.", objPage.PageInfo.MessageInfo.Message)
 
             ' The locker logs off: the record is free.
             clsFormMain.LogOffUser(objPage.Application, objPage.Session, objLocker, False)
-            Assert.True(Lock(OpenMask(objAdmin, clsMaskPageInfo.enumMaskType.Modify, 61)))
+            Assert.True(Lock(OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Modify, 61)))
         Finally
             HttpContext.Current = Nothing
         End Try
     End Sub
 
 End Class
+
+' **************************************************************************
+'	MaskPage : a record mask (frmMask) on a request of its own. The field
+'	controls need the page compiler, so the page is given its mask objects
+'	with the values a user entered.
+' **************************************************************************
+Public Module MaskPage
+
+    ''' <summary>A mask page of a table for the profile, over the record given, with the field values given (name, value, ...).</summary>
+    Public Function OpenMask(ByVal objProfile As clsProfile, ByVal strTable As String, ByVal eType As clsMaskPageInfo.enumMaskType, ByVal intID As Integer, ByVal ParamArray arrValues() As String) As frmMask
+        Dim objPage As New frmMask
+        Dim colTables As New clsTableDictionary
+        Dim objSession As SessionState.IHttpSessionState = PageRequest.Open(objPage, "frmMask.aspx")
+        colTables.LoadAll()
+        objPage.Application("Tables") = colTables
+        objSession(gcsSESSION_PROFILE) = objProfile
+        Dim objSearch As New clsSearchPageInfo(clsSystemUIForms.cSEARCH, strTable, "", New Hashtable, Nothing, Nothing, Nothing, Nothing, clsSearchPageInfo.enumSearchType.Normal, Nothing, "", Nothing)
+        Dim objMaskPageInfo As New clsMaskPageInfo(clsSystemUIForms.cMASK, strTable, eType, New Hashtable From {{intID, intID}}, Nothing, Nothing, objSearch, Int32.MinValue)
+        objSession(gcsSESSION_PAGEINFOS) = New clsPageInfoCollection From {objSearch, objMaskPageInfo}
+        PageRequest.Run(objPage, "PageBase_Load", New Object() {Nothing})
+
+        Dim colMasks As New clsMaskObjDictionary
+        Dim objTable As clsTable = colTables.Item(strTable)
+        For intLoop As Integer = 0 To arrValues.Length - 2 Step 2
+            Dim objMask As New clsMaskObj(objTable.Fields(arrValues(intLoop)), Nothing, eType)
+            objMask.ControlValue1 = New clsMaskControlValue(arrValues(intLoop + 1))
+            objMask.AutoNumberFormat = objMask.Field.AutoNumberFormat
+            objMask.IsVisible = True
+            objMask.MaskPageInfo = objMaskPageInfo
+            colMasks.Add(arrValues(intLoop), objMask)
+        Next
+        objMaskPageInfo.MaskObjCollection = colMasks
+        SetField(objPage, "m_colMaskObjs", colMasks)
+        Return objPage
+    End Function
+
+    Public Function Save(ByVal objPage As frmMask) As Boolean
+        Return CBool(objPage.GetType().GetMethod("SaveData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objPage, Nothing))
+    End Function
+
+    ''' <summary>Sets a private field of the page, as its own code would have.</summary>
+    Public Sub SetField(ByVal objPage As Page, ByVal strField As String, ByVal objValue As Object)
+        objPage.GetType().GetField(strField, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(objPage, objValue)
+    End Sub
+
+    Public Function GetField(ByVal objPage As Page, ByVal strField As String) As Object
+        Return objPage.GetType().GetField(strField, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(objPage)
+    End Function
+
+End Module

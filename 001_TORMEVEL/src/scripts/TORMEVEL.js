@@ -112,3 +112,8 @@ function closeCalendar(blnOK) {
   hidePanel('panCalendar');
   return false;
 }
+
+// Many-to-many links (ucLinkTable): the selection button and the rows' view buttons post back.
+function NewSelectTableLink(strLinkName, strKey, strField, strReadOnly, strMode) { return true; }
+function ViewTableLink(strLinkName, strField, strMode, strLevel) { return true; }
+var TableLinkDialog = { ReadOnly: function (strMessage) { showMessageBox(strMessage, '', '', ''); } };

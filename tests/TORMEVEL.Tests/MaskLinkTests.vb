@@ -1,0 +1,118 @@
+
+' **************************************************************************
+'	MaskLinkTests : the record mask's links, documents, clones and saved
+'	searches, saved through its own save path to the stand-in database.
+' **************************************************************************
+<Collection("Database")>
+Public Class MaskLinkTests
+
+    Private ReadOnly m_objDatabase As clsDatabaseBase
+    Private ReadOnly m_objAdmin As clsProfile
+
+    Public Sub New(ByVal objStandIn As StandInFixture)
+        m_objDatabase = clsDatabaseBase.GetInstance(clsDatabaseBase.enumDatabaseType.SQLServer, objStandIn.ConnectionString)
+        gobjDatabase = m_objDatabase
+        m_objAdmin = clsProfile.Login("admin", "tormevel", m_objDatabase)
+    End Sub
+
+    ''' <summary>The page's many-to-many link (there is one link table for each of Person and MetadataProfile).</summary>
+    Private Shared Function LinkInfo(ByVal objPage As frmMask) As clsTableLinkInfo
+        PageRequest.Run(objPage, "GetLinkTableCollection")
+        Return CType(GetField(objPage, "m_colTableLinkInfos"), clsTableLinkInfoDictionary).Values.Cast(Of clsTableLinkInfo).Single
+    End Function
+
+    Private Function LinkCount(ByVal intPersonID As Integer, ByVal intFolderID As Integer) As Integer
+        Return m_objDatabase.ExecuteScalar("SELECT COUNT(*) FROM LinkPersonMetadataProfile WHERE PersonID = " & intPersonID & " AND MetadataProfileID = " & intFolderID)
+    End Function
+
+    <Fact>
+    Public Sub OneToManyAndManyToManyLinksAreSavedAndRemoved()
+        m_objDatabase.ExecuteSQL("INSERT INTO Person (ID, Name) VALUES (70, 'Link Owner')")
+        m_objDatabase.ExecuteSQL("INSERT INTO MetadataProfile (ID, Name) VALUES (70, 'Linked Folder')")
+        Try
+            ' The location field holds the linked record; the folder picked through the search becomes a new link.
+            Dim objPage As frmMask = OpenMask(m_objAdmin, "Person", clsMaskPageInfo.enumMaskType.Modify, 70, "Name", "Link Owner", "LocationID", "2")
+            LinkInfo(objPage).TempInsertedLinkIDs = New Hashtable From {{"70", "70"}}
+            Assert.Equal(clsTableLinkInfo.enumLinkStatus.NewLink.ToString, LinkInfo(objPage).LinkValues.Rows.Find(70)("TLStatus"))
+            Assert.True(Save(objPage))
+            Assert.Equal(2, m_objDatabase.ExecuteScalar("SELECT LocationID FROM Person WHERE ID = 70"))
+            Assert.Equal(1, LinkCount(70, 70))
+
+            ' Both removed.
+            objPage = OpenMask(m_objAdmin, "Person", clsMaskPageInfo.enumMaskType.Modify, 70, "Name", "Link Owner", "LocationID", "")
+            LinkInfo(objPage).LinkValues.Rows.Find(70)("TLStatus") = clsTableLinkInfo.enumLinkStatus.Deleted.ToString
+            Assert.True(Save(objPage))
+            Assert.Equal(0, m_objDatabase.ExecuteScalar("SELECT COUNT(*) FROM Person WHERE ID = 70 AND LocationID IS NOT NULL"))
+            Assert.Equal(0, LinkCount(70, 70))
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DocumentUploadedInChunksIsSavedWithItsRecordAndReadBack()
+        Dim arrBytes(9999) As Byte
+        Call New Random(7).NextBytes(arrBytes)
+        Try
+            Dim objPage As frmMask = OpenMask(m_objAdmin, "tblEDOC", clsMaskPageInfo.enumMaskType.Add, 0, "Name", "Chunked", "Image", "10000")
+            ' The first chunk makes the session's temporary file of the field (167, the Image field), the next is appended.
+            Dim objFileInfo As New clsFileInfo("", "application/octet-stream", arrBytes.Length, 0, "167", Now, "chunked.bin", "chunked.bin")
+            objFileInfo.FileAndPath = clsFileInfo.SaveTempFileForProfile(objFileInfo, arrBytes.Take(6000).ToArray, objPage.Session.SessionID, "0", "167")
+            clsFileInfo.AppendToTempFileForProfile(objFileInfo, arrBytes.Skip(6000).ToArray)
+            clsFileInfo.AddFileInfoCollectionToApplication(objPage.Application, objPage.Session.SessionID, "167", objFileInfo)
+            Assert.True(Save(objPage))
+
+            Dim strFile As String = IO.Path.GetTempFileName()
+            m_objDatabase.ReadBLOB(Nothing, "tblEDOC", "Image", m_objDatabase.ExecuteScalar("SELECT ID FROM tblEDOC WHERE Name = 'Chunked'"), strFile)
+            Assert.Equal(arrBytes, IO.File.ReadAllBytes(strFile))
+            Assert.False(IO.File.Exists(objFileInfo.FileAndPath))
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CloneIsANewRecordOfTheTypeWithItsLinksAndANewNumber()
+        m_objDatabase.ExecuteSQL("INSERT INTO Person (ID, Name) VALUES (71, 'Folder Keeper')")
+        m_objDatabase.ExecuteSQL("INSERT INTO MetadataProfile (ID, Name, TypeID, ExternalID) VALUES (71, 'Clone Source', 1, 'F-09999')")
+        m_objDatabase.ExecuteSQL("INSERT INTO LinkPersonMetadataProfile (PersonID, MetadataProfileID) VALUES (71, 71)")
+        Try
+            Dim objPage As frmMask = OpenMask(m_objAdmin, "MetadataProfile", clsMaskPageInfo.enumMaskType.Clone, 71, "Name", "Clone Copy", "ExternalID", "", "Pages", "3")
+            LinkInfo(objPage)
+            Assert.True(Save(objPage))
+            Dim objDR As DataRow = m_objDatabase.GetDataTableBySQL("SELECT * FROM MetadataProfile WHERE Name = 'Clone Copy'").Rows(0)
+            Assert.Equal(1, CInt(objDR("TypeID")))
+            Assert.Equal(3, CInt(objDR("Pages")))
+            Assert.Matches("^F-\d{5}$", CStr(objDR("ExternalID")))
+            Assert.NotEqual("F-09999", objDR("ExternalID"))
+            Assert.Equal(1, LinkCount(71, CInt(objDR("ID"))))
+            Assert.Equal(1, LinkCount(71, 71))
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SavedSearchIsWrittenAsXMLAndReadBack()
+        Try
+            Dim objPage As frmMask = OpenMask(m_objAdmin, "Person", clsMaskPageInfo.enumMaskType.SaveSearch, 0, "Name", "Ann", "Extension", "7", "BirthDate", "")
+            SetField(objPage, "m_txtSearchName", New WebControls.TextBox With {.Text = "Anns"})
+            objPage.Validate()
+            Assert.Equal("/frmSearch.aspx", PageRequest.Run(objPage, "btnOK_Click1", Nothing, EventArgs.Empty))
+
+            objPage = OpenMask(m_objAdmin, "Person", clsMaskPageInfo.enumMaskType.SaveSearch, 0, "Name", "Anne")
+            SetField(objPage, "m_txtSearchName", New WebControls.TextBox With {.Text = "Anns"})
+            objPage.Validate()
+            PageRequest.Run(objPage, "btnOK_Click1", Nothing, EventArgs.Empty)
+
+            Dim dtSaved As DataTable = m_objDatabase.GetDataTableBySQL("SELECT * FROM SavedSearch WHERE Name = 'Anns'")
+            Assert.Equal(1, dtSaved.Rows.Count)
+            Dim colFilters As clsMaskObjDictionary = frmMask.ReadSavedSearchXML(CStr(dtSaved.Rows(0)("SearchXML")), CType(objPage.Application("Tables"), clsTableDictionary).Item("Person"))
+            Assert.Equal({"Name"}, colFilters.Keys.Cast(Of String).ToArray)
+            Assert.Equal("Anne", colFilters("Name").ControlValue1.Text)
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+End Class
