@@ -21,7 +21,8 @@ CREATE TABLE UserProfile (
   IsCaptureAdmin BIT NOT NULL DEFAULT 0,
   IsDefault BIT NOT NULL DEFAULT 0,
   SecurityGroupID INT NULL,
-  PersonID INT NULL
+  PersonID INT NULL,
+  NominatedSecurityID INT NULL
 );
 
 -- Values the application shows or reads by ID (clsSystemVariables).
@@ -77,7 +78,9 @@ CREATE TABLE `Table` (
   TypeID INT NULL,
   UniqueIdentifier NVARCHAR(50) NULL,
   CaptionID INT NULL,
-  IconID INT NULL
+  IconID INT NULL,
+  Audit BIT NOT NULL DEFAULT 0,
+  IsTypeDependent BIT NOT NULL DEFAULT 0
 );
 
 CREATE TABLE Field (
@@ -374,3 +377,54 @@ CREATE VIEW tsubTableLink AS
     b.ID fitableLinkFieldID, 1 fiVisibleInd, b.SortOrder fiSortOrder, t.CaptionID fiCaptionID
   FROM Field a JOIN Field b ON b.TableID = a.TableID AND b.ID <> a.ID JOIN `Table` t ON t.ID = a.TableID
   WHERE t.Name LIKE 'Link%' AND a.ForeignTableID IS NOT NULL AND b.ForeignTableID IS NOT NULL;
+
+-- The installation's configuration (clsK1Configuration, SPSys_K1Config_Get_Default, the web
+-- services' GET_K1_CONFIGURATION).
+CREATE TABLE K1Configuration (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  SessionTimeout INT NULL,
+  AuditLogins BIT NOT NULL DEFAULT 0,
+  AuditLogoffs BIT NOT NULL DEFAULT 0,
+  AuditUnsuccessfulLogins BIT NOT NULL DEFAULT 0,
+  InstallDate DATE NULL,
+  AdminEmail NVARCHAR(255) NULL,
+  InstallDir NVARCHAR(255) NULL,
+  ProductSerialNumber NVARCHAR(50) NULL,
+  HelpFile NVARCHAR(255) NULL
+);
+
+-- The errors clients report (REPORT_ERROR of the web services).
+CREATE TABLE Error (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ErrorDate DATETIME NULL,
+  Error NVARCHAR(4000) NULL,
+  OccurredIn NVARCHAR(255) NULL,
+  StackTrace TEXT NULL,
+  CreatedByApplication NVARCHAR(100) NULL
+);
+
+-- The securities records and profiles may be given (clsSecurity, GET_SECURITIES).
+CREATE TABLE Security (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL
+);
+
+-- The languages of the user interface (clsLanguage: its short name is its help folder).
+CREATE TABLE Language (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  ShortName NVARCHAR(10) NULL
+);

@@ -117,6 +117,12 @@ BEGIN
   SELECT * FROM AutoNumberFormatMultipleSequence s WHERE s.AutoNumberFormatID = AutoNumberID ORDER BY s.ID;
 END //
 
+-- The installation's configuration.
+CREATE PROCEDURE SPSys_K1Config_Get_Default()
+BEGIN
+  SELECT * FROM K1Configuration ORDER BY ID LIMIT 1;
+END //
+
 -- The auto-fill rules and auto-number formats (clsDatabaseBase.ExecSP*_fncls*_Get); Origin says who
 -- asks and changes nothing here.
 CREATE PROCEDURE fnclsAutoFills_Get(IN Origin INT)

@@ -106,3 +106,13 @@ INSERT INTO TableMethod (TableID, MethodID) VALUES
   (5, 8), (5, 10), (5, 13), (5, 21), (5, 22), (5, 23), (3, 13), (3, 23), (6, 3), (6, 4), (6, 5), (6, 12), (8, 12), (9, 12), (9, 4);
 INSERT INTO LinkSecurityGroupTableMethod (SecurityGroupID, TableMethodID)
   SELECT 1, m.ID FROM TableMethod m WHERE m.ID NOT IN (SELECT TableMethodID FROM LinkSecurityGroupTableMethod);
+
+-- The installation: log ons and log offs audited; the types of the file folders; the security
+-- the administrator is nominated for; the interface language.
+INSERT INTO K1Configuration (Name, SessionTimeout, AuditLogins, AuditLogoffs, AuditUnsuccessfulLogins, InstallDate, AdminEmail)
+VALUES ('TORMEVEL', 20, 1, 1, 1, '2026-01-01', 'admin@localhost');
+UPDATE `Table` SET IsTypeDependent = 1 WHERE ID = 5;
+INSERT INTO Security (ID, Name) VALUES (1, 'Public'), (2, 'Confidential');
+UPDATE UserProfile SET NominatedSecurityID = 1 WHERE UserName = 'admin';
+INSERT INTO Language (ID, Name, ShortName) VALUES (1, 'English', 'EN');
+

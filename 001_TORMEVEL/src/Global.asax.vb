@@ -8,7 +8,12 @@ Public Class clsGlobal
     Inherits System.Web.HttpApplication
 
     Private Sub Application_Start(ByVal sender As Object, ByVal e As System.EventArgs)
-        gobjDatabase = clsDatabaseBase.GetInstance()
+        LoadApplication(Application)
+    End Sub
+
+    ''' <summary>Loads the application state from gobjDatabase (made from the settings when there is none yet).</summary>
+    Public Shared Sub LoadApplication(ByVal Application As System.Web.HttpApplicationState)
+        If gobjDatabase Is Nothing Then gobjDatabase = clsDatabaseBase.GetInstance()
         gobjDatabase.TableInfo = New clsTableInfo
         frmLoadApplication.LoadTableInfo(gobjDatabase, gobjDatabase.TableInfo)
         frmLoadApplication.LoadAppVariables(Application, True)

@@ -670,15 +670,25 @@ Public MustInherit Class clsDatabaseBase
 	' **************************************************************************
 	Public Shared Function GetSecureDataTable(ByVal objTable As clsTable, ByVal objProfile As clsProfile, ByVal colMetadata As clsMaskObjDictionary) As DataTable
 		Dim dtRows As DataTable = objTable.Database.GetDataTableBySQL("SELECT * FROM [" & objTable.Name & "]")
-
-		' A row that carries a security ID is kept only where the profile has that access.
-		If dtRows.Columns.Contains("SecurityID") Then
-			For Each objDR As DataRow In dtRows.Select("SecurityID > 0")
-				If Not objProfile.HasAccess(CInt(objDR("SecurityID"))) Then dtRows.Rows.Remove(objDR)
-			Next
-		End If
+		RemoveInaccessibleRows(dtRows, objProfile)
 		Return dtRows
 	End Function
+
+	''' <summary>The rows a selection selects (BuildSQL), less those the selection's profile may not see, as a table named after the selection's table.</summary>
+	Public Shared Function GetSecureDataTable(ByVal objSelectInfo As clsSelectInfo) As DataTable
+		Dim dtRows As DataTable = objSelectInfo.Table.Database.GetDataTableBySQL(objSelectInfo.Table.Database.BuildSQL(objSelectInfo))
+		RemoveInaccessibleRows(dtRows, objSelectInfo.Profile)
+		dtRows.TableName = objSelectInfo.Table.Name
+		Return dtRows
+	End Function
+
+	''' <summary>A row that carries a security ID is kept only where the profile has that access.</summary>
+	Private Shared Sub RemoveInaccessibleRows(ByVal dtRows As DataTable, ByVal objProfile As clsProfile)
+		If Not dtRows.Columns.Contains("SecurityID") Then Exit Sub
+		For Each objDR As DataRow In dtRows.Select("SecurityID > 0")
+			If Not objProfile.HasAccess(CInt(objDR("SecurityID"))) Then dtRows.Rows.Remove(objDR)
+		Next
+	End Sub
 	' **************************************************************************
 	' Name : AppendToCommaString
 	' Purpose : This function takes a var String and appends the 

@@ -282,6 +282,7 @@ Public Class clsSystemSettings
     Public Const cWEBSERVICEURL As String = "WebServiceURL"
     Public Const cINSTALLDIR As String = "InstallDir"
     Public Const cGEMINDEXDIR As String = "GEMIndex"
+    Public Const cISYSINDEXDIR As String = "ISYSIndex"
 End Class
 
 Public Class clsSystemLicenceInfo

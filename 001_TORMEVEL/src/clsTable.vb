@@ -21,6 +21,8 @@ Public Class clsTable
 	Private m_intIconID As Integer
 	Private m_colFields As clsFieldDictionary
 	Private m_eAccessType As enumTableAccessType = enumTableAccessType.Normal
+	Private m_blnAudit As Boolean
+	Private m_blnIsTypeDependent As Boolean
 #End Region
 
 #Region "Constructors"
@@ -32,6 +34,8 @@ Public Class clsTable
 		MyBase.New(objDR, objDatabase)
 		If objDR IsNot Nothing AndAlso objDR.Table.Columns.Contains("CaptionID") Then m_intCaptionID = GetInt(objDR("CaptionID"))
 		If objDR IsNot Nothing AndAlso objDR.Table.Columns.Contains("IconID") Then m_intIconID = GetInt(objDR("IconID"))
+		If objDR IsNot Nothing AndAlso objDR.Table.Columns.Contains("Audit") Then m_blnAudit = blnConvToBoo(objDR("Audit"))
+		If objDR IsNot Nothing AndAlso objDR.Table.Columns.Contains("IsTypeDependent") Then m_blnIsTypeDependent = blnConvToBoo(objDR("IsTypeDependent"))
 	End Sub
 
 	Public Sub New(ByVal intTableID As Integer, ByVal objDatabase As clsDatabaseBase, ByVal eAccessType As enumTableAccessType)
@@ -71,6 +75,20 @@ Public Class clsTable
 		Get
 			If m_intIconID <= 0 Then Return Nothing
 			Return clsIcon.GetItem(m_intIconID, m_objDatabase)
+		End Get
+	End Property
+
+	''' <summary>Whether the methods run on the table's records are audited.</summary>
+	Public ReadOnly Property Audit() As Boolean
+		Get
+			Return m_blnAudit
+		End Get
+	End Property
+
+	''' <summary>Whether the table's records have types (Type), whose fields may differ.</summary>
+	Public ReadOnly Property IsTypeDependent() As Boolean
+		Get
+			Return m_blnIsTypeDependent
 		End Get
 	End Property
 

@@ -28,4 +28,13 @@ Public Class ISYSAsp
 		Return colIDs
 	End Function
 
+	''' <summary>
+	''' Brings the index up to date (blnFull: rebuilds it). The stand-in's index is its folder of
+	''' text files, read afresh by each search, so there is nothing to compile: it answers
+	''' whether the folder can be read.
+	''' </summary>
+	Public Function UpdateIndex(ByVal blnFull As Boolean) As Boolean
+		Return IndexDirectory <> "" AndAlso IO.Directory.Exists(IndexDirectory)
+	End Function
+
 End Class

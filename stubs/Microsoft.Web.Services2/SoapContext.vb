@@ -1,36 +1,29 @@
 ' **************************************************************************
 '	Stand-in for WSE 2.0 (Microsoft.Web.Services2, not available): the SOAP
-'	context, the username token and its manager, and attachments.
+'	context of a message, with its security (tokens, signatures, timestamp)
+'	and attachments. On the server RequestSoapContext.Current is the context
+'	WebServicesExtension read from the request's header; on the client
+'	WebServicesClientProtocol.RequestSoapContext is written into each request.
 ' **************************************************************************
 Public Class SoapContext
 
+    Public ReadOnly Property Security As New Security.Security
+
+    Public ReadOnly Property Attachments As New List(Of Attachments.Attachment)
+
 End Class
 
-Namespace Security.Tokens
+''' <summary>The context of the request the current web method answers.</summary>
+Public NotInheritable Class RequestSoapContext
 
-    Public Class UsernameToken
+    Friend Const cITEM_KEY As String = "Microsoft.Web.Services2.RequestSoapContext"
 
-        Public Property Username() As String
+    ''' <summary>Nothing outside a request, or when the request did not pass WebServicesExtension.</summary>
+    Public Shared ReadOnly Property Current As SoapContext
+        Get
+            If System.Web.HttpContext.Current Is Nothing Then Return Nothing
+            Return CType(System.Web.HttpContext.Current.Items(cITEM_KEY), SoapContext)
+        End Get
+    End Property
 
-    End Class
-
-    ''' <summary>Looks up the password for a username token's user.</summary>
-    Public MustInherit Class UsernameTokenManager
-
-        Protected Overridable Function AuthenticateToken(ByVal objToken As UsernameToken) As String
-            Return Nothing
-        End Function
-
-    End Class
-
-End Namespace
-
-Namespace Attachments
-
-    Public Class Attachment
-
-        Public Property Stream() As System.IO.Stream
-
-    End Class
-
-End Namespace
+End Class

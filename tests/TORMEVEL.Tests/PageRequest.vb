@@ -16,22 +16,37 @@ Public Module PageRequest
     ''' the page reads the application's web configuration.
     ''' </summary>
     Public Function Open(ByVal objPage As Page, ByVal strPage As String, Optional ByVal strQuery As String = "", Optional ByVal objSession As SessionState.IHttpSessionState = Nothing) As SessionState.IHttpSessionState
-        If AppDomain.CurrentDomain.GetData(".appVPath") Is Nothing Then
-            Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
-            Do Until IO.File.Exists(IO.Path.Combine(strRoot, "001_TORMEVEL", "src", "web.config"))
-                strRoot = IO.Path.GetDirectoryName(strRoot.TrimEnd("/"c))
-            Loop
-            AppDomain.CurrentDomain.SetData(".appPath", IO.Path.Combine(strRoot, "001_TORMEVEL", "src") & "/")
-            AppDomain.CurrentDomain.SetData(".appVPath", "/")
-        End If
+        UseWebApplication()
         Output = New IO.StringWriter
         Dim objContext As New HttpContext(New HttpRequest(strPage, "http://127.0.0.1/" & strPage, strQuery), New HttpResponse(Output))
-        If objSession Is Nothing Then objSession = New SessionState.HttpSessionStateContainer("test", _
-         New SessionState.SessionStateItemCollection, New HttpStaticObjectsCollection, 20, True, HttpCookieMode.UseCookies, SessionState.SessionStateMode.InProc, False)
+        If objSession Is Nothing Then objSession = NewSession()
         SessionState.SessionStateUtility.AddHttpSessionStateToContext(objContext, objSession)
         HttpContext.Current = objContext
         GetType(Page).GetMethod("SetContext", m_cFLAGS).Invoke(objPage, New Object() {objContext})
         Return objSession
+    End Function
+
+    ''' <summary>Makes the process the web application at 001_TORMEVEL/src, as its host would.</summary>
+    Public Sub UseWebApplication()
+        If AppDomain.CurrentDomain.GetData(".appVPath") IsNot Nothing Then Exit Sub
+        Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(strRoot, "001_TORMEVEL", "src", "web.config"))
+            strRoot = IO.Path.GetDirectoryName(strRoot.TrimEnd("/"c))
+        Loop
+        AppDomain.CurrentDomain.SetData(".appPath", IO.Path.Combine(strRoot, "001_TORMEVEL", "src") & "/")
+        AppDomain.CurrentDomain.SetData(".appVPath", "/")
+        ' Mono's key for a hosted application: its configuration is the folder's web.config. What
+        ' was read before (by a page made before its request) is read again.
+        AppDomain.CurrentDomain.SetData(".:!MonoAspNetHostedApp!:.", "yes")
+        For Each strCache As String In New String() {"configurations", "configPaths", "sectionCache"}
+            Dim objCache As Object = GetType(System.Web.Configuration.WebConfigurationManager).GetField(strCache, Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing)
+            objCache.GetType().GetMethod("Clear").Invoke(objCache, Nothing)
+        Next
+    End Sub
+
+    Public Function NewSession() As SessionState.IHttpSessionState
+        Return New SessionState.HttpSessionStateContainer("test", _
+         New SessionState.SessionStateItemCollection, New HttpStaticObjectsCollection, 20, True, HttpCookieMode.UseCookies, SessionState.SessionStateMode.InProc, False)
     End Function
 
     ''' <summary>Puts a control where the markup would have put it.</summary>

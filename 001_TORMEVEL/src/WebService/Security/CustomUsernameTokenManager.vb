@@ -30,7 +30,13 @@ Namespace WebService.Security
         ''' travel in the token.
         ''' </summary>
         Protected Overrides Function AuthenticateToken(ByVal objUsernameToken As UsernameToken) As String
-
+            ' Nothing for a user name no profile holds.
+            Dim objDatabase As clsDatabaseBase = ObjectDBCommands.DB()
+            Dim dtProfiles As DataTable = objDatabase.GetDataTableByValues("SELECT " & objDatabase.SQLWord(objDatabase.SystemField.cPASSWORD) & " FROM " & _
+             objDatabase.SQLWord(objDatabase.SystemTable.cUSERPROFILE) & " WHERE " & objDatabase.SQLWord(objDatabase.SystemField.cUSERNAME) & " = " & _
+             objDatabase.ParameterName("p0"), New Object() {objUsernameToken.Username})
+            If dtProfiles.Rows.Count = 0 Then Return Nothing
+            Return CStr(IfNull(dtProfiles.Rows(0)(0), Nothing))
         End Function
 
     End Class
