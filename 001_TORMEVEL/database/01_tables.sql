@@ -290,7 +290,10 @@ CREATE TABLE MetadataProfile (
   Notes NVARCHAR(1000) NULL,
   LocationID INT NULL,
   PersonID INT NULL,
-  Barcode NVARCHAR(50) NULL
+  Barcode NVARCHAR(50) NULL,
+  StatusID INT NULL,
+  Status NVARCHAR(50) NULL,
+  ParentMetadataProfileID INT NULL
 );
 
 -- Captions of tables, fields and links (clsCaption).
@@ -427,4 +430,16 @@ CREATE TABLE Language (
   TypeID INT NULL,
   UniqueIdentifier NVARCHAR(50) NULL,
   ShortName NVARCHAR(10) NULL
+);
+
+-- The statuses of file folders, documents and boxes; Code is the clsSystemCode they count as
+-- (Active or Inactive) for the barcode menu.
+CREATE TABLE Status (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  Code NVARCHAR(20) NULL
 );

@@ -116,3 +116,16 @@ INSERT INTO Security (ID, Name) VALUES (1, 'Public'), (2, 'Confidential');
 UPDATE UserProfile SET NominatedSecurityID = 1 WHERE UserName = 'admin';
 INSERT INTO Language (ID, Name, ShortName) VALUES (1, 'English', 'EN');
 
+-- The barcode menu (MainMenu.aspx): barcodes of an action officer, the locations and some file
+-- folders, a document and a box; which metadata profile types are file folders, documents and
+-- boxes (the XML of MDPTypes.asmx); the statuses.
+UPDATE Person SET Barcode = 'AO001' WHERE ID = 1;
+UPDATE Location SET Barcode = 'LOC-RO' WHERE ID = 1;
+UPDATE Location SET Barcode = 'LOC-AR' WHERE ID = 2;
+INSERT INTO MetadataProfile (ID, Name, TypeID, Barcode, LocationID) VALUES
+  (1, 'Staff records 2025', 1, 'F0001', 1), (2, 'Budget 2026', 1, 'F0002', 1), (3, 'Lease agreement', 2, 'D0001', 1),
+  (4, 'Archive box 1', 3, 'B0001', 2);
+INSERT INTO SystemVariable (Name, Value) VALUES ('MDPTypes',
+  '<MDPTypes><FileTypes><Type ID="1">File Folder</Type></FileTypes><DocumentTypes><Type ID="2">Document</Type></DocumentTypes><BoxTypes><Type ID="3">Box</Type></BoxTypes></MDPTypes>');
+INSERT INTO Status (ID, Name, Code) VALUES (1, 'Current', 'Active'), (2, 'Closed', 'Inactive'), (3, 'Archived', 'Inactive');
+

@@ -180,7 +180,7 @@ Public Class clsFileInfo
       Throw New UnauthorizedAccessException("The file path lies outside the temporary folder.")
     End If
 
-    fs = New FileStream(strPath, FileMode.OpenOrCreate, FileAccess.Write)
+    fs = New FileStream(strPath, FileMode.Create, FileAccess.Write)
 
     fs.Write(arrBytes, 0, arrBytes.Length)
 

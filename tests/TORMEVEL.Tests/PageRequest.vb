@@ -15,10 +15,11 @@ Public Module PageRequest
     ''' process is first made the web application at 001_TORMEVEL/src, as its host would, so that
     ''' the page reads the application's web configuration.
     ''' </summary>
-    Public Function Open(ByVal objPage As Page, ByVal strPage As String, Optional ByVal strQuery As String = "", Optional ByVal objSession As SessionState.IHttpSessionState = Nothing) As SessionState.IHttpSessionState
+    Public Function Open(ByVal objPage As Page, ByVal strPage As String, Optional ByVal strQuery As String = "", Optional ByVal objSession As SessionState.IHttpSessionState = Nothing, _
+     Optional ByVal objPosted As PostedRequest = Nothing) As SessionState.IHttpSessionState
         UseWebApplication()
         Output = New IO.StringWriter
-        Dim objContext As New HttpContext(New HttpRequest(strPage, "http://127.0.0.1/" & strPage, strQuery), New HttpResponse(Output))
+        Dim objContext As HttpContext = If(objPosted Is Nothing, New HttpContext(New HttpRequest(strPage, "http://127.0.0.1/" & strPage, strQuery), New HttpResponse(Output)), New HttpContext(objPosted))
         If objSession Is Nothing Then objSession = NewSession()
         SessionState.SessionStateUtility.AddHttpSessionStateToContext(objContext, objSession)
         HttpContext.Current = objContext
@@ -60,9 +61,78 @@ Public Module PageRequest
 
     ''' <summary>Runs the page's method; returns where it sent the user, or "" when the page stayed.</summary>
     Public Function Run(ByVal objPage As Page, ByVal strMethod As String, ByVal ParamArray arrArguments() As Object) As String
-        objPage.GetType().GetMethod(strMethod, m_cFLAGS).Invoke(objPage, arrArguments)
+        objPage.GetType().GetMethod(strMethod, m_cFLAGS Or Reflection.BindingFlags.Public).Invoke(objPage, arrArguments)
         If objPage.Response.StatusCode <> 302 Then Return ""
         Return objPage.Response.RedirectLocation
     End Function
 
 End Module
+
+' **************************************************************************
+'	PostedRequest : one HTTP request with its headers and body, as ASP.NET
+'	reads it from its host, and the answer it writes.
+' **************************************************************************
+Public Class PostedRequest
+    Inherits Hosting.SimpleWorkerRequest
+
+    Private ReadOnly m_strMethod As String
+    Private ReadOnly m_colHeaders As Specialized.NameValueCollection
+    Private ReadOnly m_arrBody() As Byte
+    Public ReadOnly Output As New IO.MemoryStream
+    Public StatusCode As Integer = 200
+    Public ContentType As String
+
+    Public Sub New(ByVal strPath As String, ByVal strQuery As String, ByVal strMethod As String, ByVal colHeaders As Specialized.NameValueCollection, ByVal arrBody() As Byte)
+        MyBase.New(strPath.TrimStart("/"c), strQuery.TrimStart("?"c), IO.TextWriter.Null)
+        m_strMethod = strMethod
+        m_colHeaders = colHeaders
+        m_arrBody = arrBody
+    End Sub
+
+    ''' <summary>A form posted with one file in the field strField (multipart/form-data).</summary>
+    Public Shared Function WithFile(ByVal strPath As String, ByVal strField As String, ByVal strFileName As String, ByVal strContent As String) As PostedRequest
+        Dim strBoundary As String = "----" & Guid.NewGuid.ToString("N")
+        Dim strBody As String = "--" & strBoundary & vbCrLf & "Content-Disposition: form-data; name=""" & strField & """; filename=""" & strFileName & """" & vbCrLf & _
+         "Content-Type: text/plain" & vbCrLf & vbCrLf & strContent & vbCrLf & "--" & strBoundary & "--" & vbCrLf
+        Dim arrBody() As Byte = Text.Encoding.UTF8.GetBytes(strBody)
+        Return New PostedRequest(strPath, "", "POST", New Specialized.NameValueCollection From {{"Content-Type", "multipart/form-data; boundary=" & strBoundary}, _
+         {"Content-Length", arrBody.Length.ToString}}, arrBody)
+    End Function
+
+    Public Overrides Function GetHttpVerbName() As String
+        Return m_strMethod
+    End Function
+
+    Public Overrides Function GetKnownRequestHeader(ByVal intIndex As Integer) As String
+        Return m_colHeaders(GetKnownRequestHeaderName(intIndex))
+    End Function
+
+    Public Overrides Function GetUnknownRequestHeader(ByVal strName As String) As String
+        Return m_colHeaders(strName)
+    End Function
+
+    Public Overrides Function GetUnknownRequestHeaders() As String()()
+        Return m_colHeaders.AllKeys.Where(Function(strName) GetKnownRequestHeaderIndex(strName) < 0).Select(Function(strName) New String() {strName, m_colHeaders(strName)}).ToArray()
+    End Function
+
+    Public Overrides Function GetPreloadedEntityBody() As Byte()
+        Return m_arrBody
+    End Function
+
+    Public Overrides Function IsEntireEntityBodyIsPreloaded() As Boolean
+        Return True
+    End Function
+
+    Public Overrides Sub SendStatus(ByVal intStatusCode As Integer, ByVal strDescription As String)
+        StatusCode = intStatusCode
+    End Sub
+
+    Public Overrides Sub SendKnownResponseHeader(ByVal intIndex As Integer, ByVal strValue As String)
+        If intIndex = HeaderContentType Then ContentType = strValue
+    End Sub
+
+    Public Overrides Sub SendResponseFromMemory(ByVal arrData() As Byte, ByVal intLength As Integer)
+        Output.Write(arrData, 0, intLength)
+    End Sub
+
+End Class

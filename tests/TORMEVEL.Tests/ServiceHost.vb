@@ -53,7 +53,8 @@ Public Class ServiceHost
         objListenerContext.Request.InputStream.CopyTo(objBody)
         m_arrLastBody = objBody.ToArray()
         m_strLastAction = objListenerContext.Request.Headers("SOAPAction")
-        Dim objWorker As New SoapWorkerRequest(objListenerContext.Request, objBody.ToArray())
+        Dim objWorker As New PostedRequest(objListenerContext.Request.Url.AbsolutePath, objListenerContext.Request.Url.Query, objListenerContext.Request.HttpMethod, _
+         objListenerContext.Request.Headers, objBody.ToArray())
         Dim objContext As New HttpContext(objWorker)
         SessionState.SessionStateUtility.AddHttpSessionStateToContext(objContext, PageRequest.NewSession())
         HttpContext.Current = objContext
@@ -111,58 +112,5 @@ Public Class ServiceHost
         m_objListener.Close()
     End Sub
 
-    ''' <summary>One HTTP request as ASP.NET reads it, and the answer it writes.</summary>
-    Private Class SoapWorkerRequest
-        Inherits Hosting.SimpleWorkerRequest
-
-        Private ReadOnly m_objRequest As Net.HttpListenerRequest
-        Private ReadOnly m_arrBody() As Byte
-        Public ReadOnly Output As New IO.MemoryStream
-        Public StatusCode As Integer = 200
-        Public ContentType As String
-
-        Public Sub New(ByVal objRequest As Net.HttpListenerRequest, ByVal arrBody() As Byte)
-            MyBase.New(objRequest.Url.AbsolutePath.TrimStart("/"c), objRequest.Url.Query.TrimStart("?"c), IO.TextWriter.Null)
-            m_objRequest = objRequest
-            m_arrBody = arrBody
-        End Sub
-
-        Public Overrides Function GetHttpVerbName() As String
-            Return m_objRequest.HttpMethod
-        End Function
-
-        Public Overrides Function GetKnownRequestHeader(ByVal intIndex As Integer) As String
-            Return m_objRequest.Headers(GetKnownRequestHeaderName(intIndex))
-        End Function
-
-        Public Overrides Function GetUnknownRequestHeader(ByVal strName As String) As String
-            Return m_objRequest.Headers(strName)
-        End Function
-
-        Public Overrides Function GetUnknownRequestHeaders() As String()()
-            Return m_objRequest.Headers.AllKeys.Where(Function(strName) GetKnownRequestHeaderIndex(strName) < 0).Select(Function(strName) New String() {strName, m_objRequest.Headers(strName)}).ToArray()
-        End Function
-
-        Public Overrides Function GetPreloadedEntityBody() As Byte()
-            Return m_arrBody
-        End Function
-
-        Public Overrides Function IsEntireEntityBodyIsPreloaded() As Boolean
-            Return True
-        End Function
-
-        Public Overrides Sub SendStatus(ByVal intStatusCode As Integer, ByVal strDescription As String)
-            StatusCode = intStatusCode
-        End Sub
-
-        Public Overrides Sub SendKnownResponseHeader(ByVal intIndex As Integer, ByVal strValue As String)
-            If intIndex = HeaderContentType Then ContentType = strValue
-        End Sub
-
-        Public Overrides Sub SendResponseFromMemory(ByVal arrData() As Byte, ByVal intLength As Integer)
-            Output.Write(arrData, 0, intLength)
-        End Sub
-
-    End Class
 
 End Class

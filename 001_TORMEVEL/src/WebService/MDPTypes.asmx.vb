@@ -27,15 +27,22 @@ Public Class MDPTypes
 #End Region
 
     <WebMethod(EnableSession:=True)> Public Function GetMDPTypesNoSecurity() As System.Data.DataSet
-
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        Dim objDS As New System.Data.DataSet
+        objDS.Tables.Add(clsMetadataProfile.GetTypes(GetDatabaseObject()))
+        Return objDS
     End Function
 
 
     ''' <summary>compiles and returns data on all MDP's</summary>
     <WebMethod(EnableSession:=True)> Public Function GetMDPXML() As String
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        Return clsMetadataProfile.GetTypesXML(GetDatabaseObject())
     End Function
 
     <WebMethod(EnableSession:=True)> Public Sub SaveMDPXML(ByVal strXML As String)
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        clsMetadataProfile.SaveTypesXML(GetDatabaseObject(), strXML)
     End Sub
 
 End Class

@@ -92,7 +92,7 @@ Namespace WebService
 		Protected m_blnStrict As Boolean
 
 		''' <summary>The fault a web method answers when Validate refuses its request.</summary>
-		Private Const cstrNOT_VALIDATED As String = "The request could not be validated: it must be signed by a known user and sent by a known client."
+		Protected Const cstrNOT_VALIDATED As String = "The request could not be validated: it must be signed by a known user and sent by a known client."
 		Private Const cstrNO_TABLE_ACCESS As String = "The table does not exist or the profile has no access to it."
 
 		'**********************************************************************
