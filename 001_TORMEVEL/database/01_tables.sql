@@ -443,3 +443,16 @@ CREATE TABLE Status (
   UniqueIdentifier NVARCHAR(50) NULL,
   Code NVARCHAR(20) NULL
 );
+
+-- The reports the S1 client saves (Report.asmx): the report's document is a tblEDOC row.
+CREATE TABLE SavedReport (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(255) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  UniqueIdentifier NVARCHAR(50) NULL,
+  EDOCID INT NULL,
+  ProfileID INT NULL,
+  TableID INT NULL
+);

@@ -87,6 +87,12 @@ Public Const cDT_LOGGEDINUSER_SESSIONID As String = "SessionID"
 Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     Public Const cDT_LOGGEDINUSER_LICENCE As String = "Licence"
 
+    ''' <summary>The Application entries of the DRM's status and of the ISYS re-index status.</summary>
+    Private Const cGLOBAL_APP_STARTED As String = "GlobalAppStarted"
+    Private Const cISYS_REINDEX_STATUS As String = "IsysReIndexStatus"
+    Private Const cISYS_REINDEX_MESSAGE As String = "IsysReIndexMessage"
+    Private Const cISYS_REINDEX_UPDATED As String = "IsysReIndexUpdated"
+
 #End Region
 
 
@@ -97,7 +103,11 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     ''' </summary>
     <WebMethod()> _
     Public Function ReloadApplicationVariables() As Boolean
-        Return False
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        Application.Remove("AppVariables")
+        Application.Remove("AppVariablesXML")
+        clsGlobal.LoadApplication(Application)
+        Return True
     End Function
 
     ''' <summary>
@@ -106,7 +116,10 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     ''' </summary>
     <WebMethod()> _
     Public Function SendActivationKey(ByVal arrBytes As Byte()) As Boolean
-        Return False
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        ' The file clsActivationKey reads.
+        IO.File.WriteAllBytes(gSysDir & clsSystemFiles.cstrACTIVATIONKEY_FILE, arrBytes)
+        Return True
     End Function
 
     ''' <summary>
@@ -115,7 +128,18 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     ''' </summary>
     <WebMethod()> _
     Public Function SetConnectionInfo(ByRef strConn As String, ByRef eType As Integer) As Boolean
-        Return False
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        ' Where GetInstance reads them on the next start: the string in the encrypted connection
+        ' file, the type in the application's settings.
+        IO.File.WriteAllText(gSysDir & clsSystemFiles.cstrCONNECTION_FILE, New clsEncryption().EncryptBase64(strConn))
+        Dim strType As String = CType(eType, clsDatabaseBase.enumDatabaseType).ToString
+        If Not String.Equals(ConfigurationManager.AppSettings(clsSystemSettings.cCONNECTIONTYPE), strType, StringComparison.OrdinalIgnoreCase) Then
+            Dim objConfiguration As System.Configuration.Configuration = System.Web.Configuration.WebConfigurationManager.OpenWebConfiguration("~")
+            objConfiguration.AppSettings.Settings.Remove(clsSystemSettings.cCONNECTIONTYPE)
+            objConfiguration.AppSettings.Settings.Add(clsSystemSettings.cCONNECTIONTYPE, strType)
+            objConfiguration.Save()
+        End If
+        Return True
     End Function
 
     '''<summary>
@@ -126,7 +150,8 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     '''Currently, we query the Aplication object for GlobalAppStarted
     '''</remarks>
     Public Shared Function DRMRunning(ByVal Application As HttpApplicationState) As Boolean
-        Return False
+        Dim objDRMStatus As clsDRMStatus = TryCast(Application(cGLOBAL_APP_STARTED), clsDRMStatus)
+        Return objDRMStatus IsNot Nothing AndAlso objDRMStatus.InUse
     End Function
 
 #End Region
@@ -141,6 +166,15 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     '</summary> 
     <WebMethod()> _
     Public Function DRMStart(ByRef strUser As String, ByVal blnInUse As Boolean, ByRef intSessionTimeout As Integer) As String
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        UpdateDRMGlobalVar(New clsDRMStatus(strUser, blnInUse), strUser, blnInUse)
+        ' The session time-out of the installation, when its configuration can be read; the
+        ' server's version comes back.
+        Try
+            intSessionTimeout = GetK1Configuration().SessionTimeout
+        Catch ex As Exception
+        End Try
+        Return GetType(DRM).Assembly.GetName().Version.ToString
     End Function
 
     '<summary> 
@@ -149,7 +183,10 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     '</summary> 
     <WebMethod()> _
         Public Function DRMRefresh(ByVal strUser As String, ByVal blnInUse As Boolean) As Boolean
-        Return False
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        Dim objDRMStatus As clsDRMStatus = TryCast(Application(cGLOBAL_APP_STARTED), clsDRMStatus)
+        UpdateDRMGlobalVar(If(objDRMStatus, New clsDRMStatus(strUser, blnInUse)), strUser, blnInUse)
+        Return True
     End Function
 
     '<summary> 
@@ -158,6 +195,13 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     '</summary> 
     Private Sub UpdateDRMGlobalVar(ByVal objDRMStatus As clsDRMStatus, ByVal strUser As String, ByVal blnInUse As Boolean)
 
+        objDRMStatus.User = strUser
+        objDRMStatus.InUse = blnInUse
+        objDRMStatus.LastActivity = DateTime.Now
+        Application.Lock()
+        Application(cGLOBAL_APP_STARTED) = objDRMStatus
+        Application.UnLock()
+
     End Sub
 
     '<summary> 
@@ -165,6 +209,9 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     '</summary> 
     <WebMethod()> _
     Public Function DRMClose() As Boolean
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        Application.Remove(cGLOBAL_APP_STARTED)
+        Return True
     End Function
 
     ''' <summary>
@@ -173,18 +220,41 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     ''' </summary>
     <WebMethod()> _
     Public Function GetLoggedInUsers(ByVal strAppVar As String) As DataSet
-
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        Dim objDS As New DataSet
+        objDS.Tables.Add(GetLoggedInUsersDataTable(strAppVar))
+        Return objDS
     End Function
 
     ''' <summary>
     ''' A function to return the information needed to create
-    ''' a DT object to represent the user who have TACIT connections
+    ''' a DT object to represent the users who hold seats of the product's licence
     ''' </summary>
     Private Function GetLoggedInUsersDataTable(ByVal strAppVar As String) As DataTable
 
+        Dim objDT As New DataTable("LoggedInUsers")
+        objDT.Columns.Add(cDT_LOGGEDINUSER_PROFILEID, GetType(Integer))
+        objDT.Columns.Add(cDT_LOGGEDINUSER_USERNAME, GetType(String))
+        objDT.Columns.Add(cDT_LOGGEDINUSER_LASTACTION, GetType(DateTime))
+        objDT.Columns.Add(cDT_LOGGEDINUSER_SESSIONTIMEOUT, GetType(Integer))
+        objDT.Columns.Add(cDT_LOGGEDINUSER_IDLETIME, GetType(Integer))
+        objDT.Columns.Add(cDT_LOGGEDINUSER_SESSIONID, GetType(String))
+        objDT.Columns.Add(cDT_LOGGEDINUSER_APPLICATION, GetType(String))
+        objDT.Columns.Add(cDT_LOGGEDINUSER_LICENCE, GetType(String))
+        ' Only a licence the licence reader loaded holds seats.
+        Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(strAppVar), clsLicenceInfo)
+        If objLicenceInfo IsNot Nothing Then AddUserDataTableRow(strAppVar, objDT, objLicenceInfo)
+        Return objDT
+
     End Function
 
+    ''' <summary>A row for each seat of the licence; the idle time is in minutes.</summary>
     Private Sub AddUserDataTableRow(ByVal strAppVar As String, ByVal objDT As DataTable, ByVal objLicenceInfo As clsLicenceInfo)
+
+        For Each objLicence As clsLicence In objLicenceInfo.Licences.Values
+            objDT.Rows.Add(objLicence.ProfileID, objLicence.UserName, objLicence.LastAction, objLicence.SessionTimeout, _
+             CInt(DateTime.Now.Subtract(objLicence.LastAction).TotalMinutes), objLicence.SessionID, strAppVar, objLicence.Licence)
+        Next
 
     End Sub
     ''' <summary>
@@ -193,6 +263,9 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     ''' </summary>
     <WebMethod()> _
         Public Sub RemoveLicence(ByVal strSessionID As String, ByVal strAppVar As String)
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(strAppVar), clsLicenceInfo)
+        If objLicenceInfo IsNot Nothing AndAlso objLicenceInfo.Licences.Contains(strSessionID) Then objLicenceInfo.Licences.Remove(strSessionID)
     End Sub
 
     ''' <summary>
@@ -200,6 +273,12 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     ''' </summary>
     <WebMethod()> _
     Public Sub RemoveAllLicences()
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        ' The seats of every product's licence.
+        For Each objField As Reflection.FieldInfo In GetType(clsSystemLicenceInfo).GetFields()
+            Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(CStr(objField.GetValue(Nothing))), clsLicenceInfo)
+            If objLicenceInfo IsNot Nothing Then objLicenceInfo.Licences.Clear()
+        Next
     End Sub
 
     ''' <summary>
@@ -208,6 +287,10 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     ''' </summary>
     <WebMethod()> _
      Public Function IsysInstalled(ByRef blnIsysInstalled As Boolean) As Boolean
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        ' Installed when the setting names an index the engine can read.
+        blnIsysInstalled = New ISYS.ISYSAsp With {.IndexDirectory = ConfigurationManager.AppSettings(clsSystemSettings.cISYSINDEXDIR)}.UpdateIndex(False)
+        Return True
     End Function
 
     ''' <summary>
@@ -216,6 +299,13 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     ''' </summary>
     <WebMethod()> _
       Public Function UpdateReindexStatus(ByVal intStatus As Integer, ByVal strMessage As String) As Boolean
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        Application.Lock()
+        Application(cISYS_REINDEX_STATUS) = intStatus
+        Application(cISYS_REINDEX_MESSAGE) = strMessage
+        Application(cISYS_REINDEX_UPDATED) = DateTime.Now
+        Application.UnLock()
+        Return True
     End Function
 
     ''' <summary>
@@ -224,12 +314,25 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     ''' </summary>
     <WebMethod()> _
          Public Function CheckIsysReIndexStatus(ByRef intStatus As Integer, ByRef strMessage As String, ByRef dtlastUpdated As DateTime) As Boolean
-
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        ' False, and the STOPPED status, when no re-index status has been recorded.
+        If Application(cISYS_REINDEX_STATUS) Is Nothing Then
+            intStatus = enumIsysStatus.STOPPED
+            Return False
+        End If
+        intStatus = CInt(Application(cISYS_REINDEX_STATUS))
+        strMessage = CStr(Application(cISYS_REINDEX_MESSAGE))
+        dtlastUpdated = CDate(Application(cISYS_REINDEX_UPDATED))
+        Return True
     End Function
 
     <WebMethod()> _
   Public Function DeleteReIndex() As Boolean
-
+        If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+        Application.Remove(cISYS_REINDEX_STATUS)
+        Application.Remove(cISYS_REINDEX_MESSAGE)
+        Application.Remove(cISYS_REINDEX_UPDATED)
+        Return True
     End Function
 
 #End Region
@@ -244,11 +347,11 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     '    5) prod the password
     '--------------------------------------------------------------------
     Private Function IsMessageSigned(ByVal context As SoapContext) As Boolean
-
+        Return MyBase.IsMessageSigned(context)
     End Function
 
     Private Function GetBodySigningToken(ByVal requestContext As SoapContext) As UsernameToken
-        Return Nothing
+        Return MyBase.GetBodySigningToken(requestContext)
     End Function
 
 

@@ -39,6 +39,10 @@ Implements IDisposable
   Private m_strXML As String
   Private m_objIsys As ISYS.ISYSAsp
   Private m_blnExceededIsysLimit As Boolean
+  Private m_colFieldAliases As Hashtable
+
+  ''' <summary>The SQL comparison of each SEARCH operator number.</summary>
+  Private Shared ReadOnly m_arrOperators() As String = {"=", ">", "<", ">=", "<>", "<="}
 
 #End Region
 
@@ -285,20 +289,59 @@ End Function
   End Sub
 
   ''' <summary>
-  ''' Write query.
+  ''' Write query: a SEARCH element with a field id is the field's alias, its operator and its
+  ''' value (a value still "?" is no condition); any other element joins the conditions of its
+  ''' AND…, OR… and SEARCH children with OR when its name starts with OR, else with AND.
   ''' </summary>
   Private Sub RecurseBuildQuery(ByVal objNode As System.Xml.XmlNode)
-    'not required - query built from Here-Page and booleanSearchhery
+    Dim objID As XmlNode = objNode.Attributes.GetNamedItem("id")
+    If objNode.Name = "SEARCH" AndAlso objID IsNot Nothing Then
+      Dim strValue As String = objNode.InnerText.Trim
+      If strValue = "?" Then
+        m_strQuery &= "1 = 1"
+        Exit Sub
+      End If
+      Dim strAlias As String = CStr(If(m_colFieldAliases?(CInt(objID.Value)), "F" & objID.Value))
+      Dim objOperator As XmlNode = objNode.Attributes.GetNamedItem("operator")
+      m_strQuery &= strAlias & " " & m_arrOperators(If(objOperator Is Nothing, 0, CInt(objOperator.Value))) & " " & SQLValue(strValue)
+      Exit Sub
+    End If
+
+    Dim colChildren As New List(Of XmlNode)
+    For Each objChild As XmlNode In objNode.ChildNodes
+      If objChild.Name = "SEARCH" OrElse objChild.Name.StartsWith("AND") OrElse objChild.Name.StartsWith("OR") Then colChildren.Add(objChild)
+    Next
+    If colChildren.Count > 1 Then m_strQuery &= "("
+    For intLoop As Integer = 0 To colChildren.Count - 1
+      If intLoop > 0 Then m_strQuery &= If(objNode.Name.StartsWith("OR"), " OR ", " AND ")
+      RecurseBuildQuery(colChildren(intLoop))
+    Next
+    If colChildren.Count > 1 Then m_strQuery &= ")"
   End Sub
 
+  ''' <summary>A value of the search as SQL: a number as written, any other text (quoted or not) as a string literal.</summary>
+  Private Shared Function SQLValue(ByVal strValue As String) As String
+    Dim dblNumber As Double
+    If Double.TryParse(strValue, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, dblNumber) Then Return dblNumber.ToString(Globalization.CultureInfo.InvariantCulture)
+    If strValue.Length >= 2 AndAlso strValue.StartsWith("'") AndAlso strValue.EndsWith("'") Then strValue = strValue.Substring(1, strValue.Length - 2).Replace("''", "'")
+    Return clsDatabaseBase.SQLString(strValue)
+  End Function
+
 ''' <summary>
-''' Create a clsAdvancedSearch object and returns the WHERE filter for it.
+''' Create a clsAdvancedSearch object and returns the WHERE filter for it: the search's
+''' conditions with each field ID replaced by its alias in colFieldAliases (F and the ID when it
+''' has none); "" when the search is empty.
 ''' </summary>
 Public Function GetWhereFilter(ByVal colFieldAliases As Hashtable) As String
 
-	' The method always returns Nothing and does not read colFieldAliases, so callers must
-	' handle a Nothing filter.
-	Return Nothing
+	m_colFieldAliases = colFieldAliases
+	m_strQuery = ""
+	If m_strXML Is Nothing OrElse m_strXML.StartsWith("<Null/>") Then Return m_strQuery
+	Dim objXMLDoc As New System.Xml.XmlDocument
+	objXMLDoc.XmlResolver = Nothing
+	objXMLDoc.LoadXml(m_strXML)
+	RecurseBuildQuery(objXMLDoc.DocumentElement)
+	Return m_strQuery
 
   End Function
 

@@ -316,6 +316,15 @@ Public Class clsDatabaseSQL
 			Dim blnExceededIsysLimit As Boolean
 			Dim colFilters As Collection = If(.AdvancedSearch Is Nothing, New Collection, GetDataTableFilters(blnExceededIsysLimit, .AdvancedSearch, .IsysEngine))
 			AddMaskFilters(blnExceededIsysLimit, colFilters, .Table.Name, .Metadata, Nothing, .IsysEngine, .EqualTo)
+			' A boolean search names the table's fields by their IDs.
+			If .BooleanSearch IsNot Nothing Then
+				Dim colAliases As New Hashtable
+				For Each objField As clsField In .Table.Fields
+					colAliases(objField.ID) = AppendToFilterFieldName(.Table.Name, objField.Name)
+				Next
+				Dim strBoolean As String = .BooleanSearch.GetWhereFilter(colAliases)
+				If strBoolean <> "" Then colFilters.Add(strBoolean)
+			End If
 			.ExceededIsysLimit = blnExceededIsysLimit
 			strSQL &= AppendFiltersToSql(colFilters, .WhereString)
 			If blnCount Then Return strSQL

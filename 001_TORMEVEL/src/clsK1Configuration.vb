@@ -10,12 +10,14 @@ Public Class clsK1Configuration
 	Private m_blnAuditLogins As Boolean
 	Private m_blnAuditLogoffs As Boolean
 	Private m_strAdminEmail As String
+	Private m_intSessionTimeout As Integer
 
 	Private Sub New(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase)
 		MyBase.New(objDR, objDatabase)
 		m_blnAuditLogins = blnConvToBoo(objDR(objDatabase.SystemField.cAUDITLOGINS))
 		m_blnAuditLogoffs = blnConvToBoo(objDR(objDatabase.SystemField.cAUDITLOGOFFS))
 		m_strAdminEmail = strConvToStr(objDR(objDatabase.SystemField.cADMINEMAIL))
+		m_intSessionTimeout = intConvToInt(objDR(objDatabase.SystemField.cSESSIONTIMEOUT))
 	End Sub
 
 	''' <summary>Whether log ons are written to the audit trail.</summary>
@@ -35,6 +37,13 @@ Public Class clsK1Configuration
 	Public ReadOnly Property AdminEmail() As String
 		Get
 			Return m_strAdminEmail
+		End Get
+	End Property
+
+	''' <summary>The minutes a session lasts without activity.</summary>
+	Public ReadOnly Property SessionTimeout() As Integer
+		Get
+			Return m_intSessionTimeout
 		End Get
 	End Property
 

@@ -5,4 +5,13 @@ Option Explicit On
 ''' </summary>
 Public Class clsLicenceInfo
 
+    Private ReadOnly m_colLicences As New clsLicenceDictionary
+
+    ''' <summary>The seats in use, by the session ID that holds each.</summary>
+    Friend ReadOnly Property Licences() As clsLicenceDictionary
+        Get
+            Return m_colLicences
+        End Get
+    End Property
+
 End Class

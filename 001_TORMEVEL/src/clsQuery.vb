@@ -156,7 +156,8 @@ Public Class clsQuery
         ' after it, and STEP4 a Boolean operator. Each step moves intIndex itself; this loop
         ' only skips spaces and stops at the end of the text.
         Do
-            SkipWhiteSpace(intIndex)
+            ' STEP3 reads the space after a value itself: that space is where an operator may follow.
+            If m_intProcessStep <> enumQueryStep.STEP3 Then SkipWhiteSpace(intIndex)
             If intIndex >= intLen Then Exit Do
             Select Case m_intProcessStep
                 Case enumQueryStep.STEP1
@@ -171,7 +172,7 @@ Public Class clsQuery
         Loop
 
         'add base table to xml
-        objNode = CreateTableNode(objXMLDoc, objRoot, "", strTable, Nothing, "")
+        objNode = CreateTableNode(objXMLDoc, objRoot, "TABLE", strTable, Nothing, "")
         objGroupRoot.AppendChild(objNode)
 
         AddTablesVariablesToXML()
@@ -366,6 +367,9 @@ Public Class clsQuery
             Case enumQueryChars.LEFT_PAREN
                 m_intGroupLevel = m_intGroupLevel + 1
                 intIndex = intIndex + 1
+            Case Else
+                ' Any other character: STEP4 looks for an operator from here on.
+                m_intProcessStep = enumQueryStep.STEP4
         End Select
     End Sub
 
@@ -384,6 +388,10 @@ Public Class clsQuery
             m_strToken = ""
         End If
         Dim strSearch As String = m_strQuery.Substring(intIndex)
+        ' The operator the rest of the query starts with.
+        For Each strOperator As String In New String() {"AND NOT ", "OR NOT ", "AND ", "OR "}
+            If strSearch.ToUpper.StartsWith(strOperator) Then strSearch = strOperator : Exit For
+        Next
         Select Case strSearch.ToUpper
             Case "AND "
                 m_eOPType = clsQuery.enumOpType.AND
@@ -432,6 +440,9 @@ Public Class clsQuery
         Dim strTableRef As String
         Dim strTable As String
         If Not m_objDB Is Nothing Then strTable = m_objDB.GetTableName(m_strBaseTable)
+        ' The other tables are joined to the base table, which is there already.
+        strTableRef = strTable
+        If strTable IsNot Nothing Then m_colHashTable(strTable) = strTable
         m_blnHasVariables = False
 
         ' strTable is declared outside the loop. A variable without a table part therefore

@@ -40,7 +40,12 @@ Public Class ServiceHost
             Catch ex As Net.HttpListenerException
                 Exit Do
             End Try
-            Answer(objListenerContext)
+            Try
+                Answer(objListenerContext)
+            Catch ex As Exception
+                objListenerContext.Response.StatusCode = 500
+                objListenerContext.Response.Close()
+            End Try
         Loop
     End Sub
 

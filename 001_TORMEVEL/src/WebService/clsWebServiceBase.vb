@@ -93,7 +93,7 @@ Namespace WebService
 
 		''' <summary>The fault a web method answers when Validate refuses its request.</summary>
 		Protected Const cstrNOT_VALIDATED As String = "The request could not be validated: it must be signed by a known user and sent by a known client."
-		Private Const cstrNO_TABLE_ACCESS As String = "The table does not exist or the profile has no access to it."
+		Protected Const cstrNO_TABLE_ACCESS As String = "The table does not exist or the profile has no access to it."
 
 		'**********************************************************************
 		' For XP applications we will restrict logins to user profiles.
@@ -1035,7 +1035,7 @@ Namespace WebService
         ' .* if bitten by something funny, check the version numbers match those in web.config:
         ' assembly="Microsoft.Web.Services2, Version=2.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35" />
         '**************************************************************
-        Private Function IsMessageSigned(ByVal objContext As SoapContext) As Boolean
+        Protected Function IsMessageSigned(ByVal objContext As SoapContext) As Boolean
             Return GetBodySigningToken(objContext) IsNot Nothing
         End Function
 
@@ -1043,7 +1043,7 @@ Namespace WebService
         ''' Step 3 of the sequence above. The signer is returned as a WSE 2.0 UsernameToken, not a
         ''' general security token.
         ''' </summary>
-        Private Function GetBodySigningToken(ByVal objRequestContext As SoapContext) As UsernameToken
+        Protected Function GetBodySigningToken(ByVal objRequestContext As SoapContext) As UsernameToken
             For Each objSignature As MessageSignature In objRequestContext.Security.Elements.OfType(Of MessageSignature)()
                 If (objSignature.SignatureOptions And SignatureOptions.IncludeSoapBody) <> 0 AndAlso TypeOf objSignature.SigningToken Is UsernameToken Then
                     Return CType(objSignature.SigningToken, UsernameToken)
