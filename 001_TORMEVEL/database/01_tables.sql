@@ -260,7 +260,8 @@ CREATE TABLE Person (
   IsActive BIT NULL,
   TaxNumber NVARCHAR(200) NULL,
   LocationID INT NULL,
-  Barcode NVARCHAR(50) NULL
+  Barcode NVARCHAR(50) NULL,
+  WorkEmail NVARCHAR(255) NULL
 );
 
 CREATE TABLE Location (
@@ -455,4 +456,168 @@ CREATE TABLE SavedReport (
   EDOCID INT NULL,
   ProfileID INT NULL,
   TableID INT NULL
+);
+
+-- RecCapture (Capture.asmx): the agents that capture files, their filters (monitored folders) and the
+-- rules the filters apply, the rules' parts, the global word lists, the tags (fields a rule fills),
+-- the administrators' e-mails, the configuration and the queue of captured files.
+
+-- An agent, by machine.
+CREATE TABLE CaptureAgents (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  MachineName NVARCHAR(255) NULL,
+  IP NVARCHAR(50) NULL,
+  Port INT NULL,
+  EAT INT NULL,
+  Mode INT NULL,
+  MaxConnections INT NULL,
+  WorkingDirectory NVARCHAR(255) NULL,
+  Status INT NULL
+);
+
+-- A folder an agent monitors.
+CREATE TABLE CaptureFilters (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  AgentID INT NOT NULL,
+  MonitoredDirectory NVARCHAR(255) NULL,
+  ExtensionID INT NULL,
+  InitialSweep BIT NULL,
+  AlwaysSweep BIT NULL,
+  IncludeSubDir BIT NULL,
+  ExcludeString NVARCHAR(255) NULL,
+  ExcludeAttributes INT NULL,
+  Status INT NULL,
+  PendingStatus INT NULL,
+  LastUpdated DATETIME NULL
+);
+
+-- The rules of a filter, in rank order.
+CREATE TABLE CaptureFilterRules (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  FilterID INT NOT NULL,
+  RuleID INT NOT NULL,
+  Rank INT NULL
+);
+
+-- A rule: how a captured file is matched and filed.
+CREATE TABLE CaptureRules (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Name NVARCHAR(100) NULL,
+  Description NVARCHAR(255) NULL,
+  NoMatchType INT NULL,
+  NoMatchSecurityID INT NULL,
+  NoMatchMDPID INT NULL,
+  NoMatchCloneExternalID NVARCHAR(50) NULL,
+  MatchType INT NULL,
+  MatchTagID INT NULL,
+  MatchSecurityID INT NULL,
+  EDOCDuplicate INT NULL,
+  AbstractType INT NULL,
+  AbstractLength INT NULL,
+  AbstractText NVARCHAR(1000) NULL,
+  AbstractRemoveStopWords BIT NULL,
+  ExternalIDType INT NULL,
+  CustomExternalID NVARCHAR(50) NULL,
+  EDOCType INT NULL,
+  DocumentTypeID INT NULL,
+  CaptureAll BIT NULL
+);
+
+-- The document attributes a rule sets.
+CREATE TABLE CaptureEDOCAttributes (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  RuleID INT NOT NULL,
+  Attribute NVARCHAR(100) NULL,
+  Value NVARCHAR(255) NULL
+);
+
+-- The keywords a rule looks for.
+CREATE TABLE CaptureKeywords (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  RuleID INT NOT NULL,
+  Keyword NVARCHAR(100) NULL,
+  StartSearch INT NULL,
+  EndSearch INT NULL,
+  Rank INT NULL,
+  ExpressionOperator INT NULL
+);
+
+-- The lines and paragraphs of a rule's abstract.
+CREATE TABLE CaptureLineParagraph (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  RuleID INT NOT NULL,
+  Line INT NULL,
+  Paragraph INT NULL
+);
+
+-- The global seed list.
+CREATE TABLE CaptureSeedList (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Word NVARCHAR(100) NULL,
+  Value INT NULL
+);
+
+-- A rule's weights of seed list words.
+CREATE TABLE CaptureRulesSeedList (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  RuleID INT NOT NULL,
+  SeedListID INT NOT NULL,
+  Value INT NULL
+);
+
+-- The words abstracts leave out.
+CREATE TABLE CaptureStopWords (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Word NVARCHAR(100) NULL
+);
+
+-- The file extensions filters capture.
+CREATE TABLE CaptureExtensions (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Extension NVARCHAR(20) NULL,
+  ExcludeString NVARCHAR(255) NULL
+);
+
+-- The fields of a table a rule can fill, with their tags.
+CREATE TABLE CaptureTags (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  TableName NVARCHAR(128) NULL,
+  FieldName NVARCHAR(128) NULL,
+  Tag NVARCHAR(100) NULL
+);
+
+-- The tags of a rule.
+CREATE TABLE CaptureLinkRuleTags (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  RuleID INT NOT NULL,
+  TagID INT NOT NULL
+);
+
+-- The people told of exceptions and errors.
+CREATE TABLE CaptureAdminEmails (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  PersonID INT NOT NULL
+);
+
+-- How RecCapture reports.
+CREATE TABLE CaptureConfiguration (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ReportExceptions BIT NULL,
+  ReportErrors BIT NULL,
+  ReportStatistics INT NULL,
+  ReportStyle INT NULL,
+  EmailServer NVARCHAR(255) NULL
+);
+
+-- The captured files waiting for the queue processor.
+CREATE TABLE CaptureQueue (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  FilterID INT NULL,
+  FilePath NVARCHAR(500) NULL,
+  FileName NVARCHAR(255) NULL,
+  OriginalPath NVARCHAR(500) NULL,
+  CreatedDate DATETIME NULL,
+  ModifiedDate DATETIME NULL,
+  [Offset] DOUBLE NULL,
+  ContentType NVARCHAR(100) NULL
 );

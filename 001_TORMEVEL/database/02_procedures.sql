@@ -123,6 +123,12 @@ BEGIN
   SELECT * FROM K1Configuration ORDER BY ID LIMIT 1;
 END //
 
+-- The RecCapture filters whose agent is gone.
+CREATE PROCEDURE SPLon_Orphan_Get_List()
+BEGIN
+  SELECT f.* FROM CaptureFilters f LEFT JOIN CaptureAgents a ON a.ID = f.AgentID WHERE a.ID IS NULL ORDER BY f.ID;
+END //
+
 -- The auto-fill rules and auto-number formats (clsDatabaseBase.ExecSP*_fncls*_Get); Origin says who
 -- asks and changes nothing here.
 CREATE PROCEDURE fnclsAutoFills_Get(IN Origin INT)

@@ -152,10 +152,16 @@ Public Class Capture
   End Sub
 
   Protected Overrides Sub InitialiseMembers()
+    ' The configuration tool that logs on takes the exclusive lock when it is free.
+    If GetTokenUserName() <> "" AndAlso Not ConfigToolRunning(Application) Then ConfigToolStart(GetTokenUserName())
   End Sub
 
   Protected Overrides Function GetValidClients() As clsClientDictionary
-    Return Nothing
+    Dim colClients As New clsClientDictionary
+    colClients.Add(WebServiceClients.cCAPTURE_AGENT)
+    colClients.Add(WebServiceClients.cCAPTURE_CONFIGTOOL)
+    colClients.Add(WebServiceClients.cCAPTURE_QUEUE_PROCESSOR)
+    Return colClients
   End Function
 
   ''' <summary>
@@ -166,22 +172,29 @@ Public Class Capture
   ''' </summary>
   <WebMethod(EnableSession:=True)> _
   Public Function VALIDATE_K1_INSTALLATION(ByVal strAppVar As String, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return CheckProperInstallation(GetUserProfile(), strAppVar, clsSystemFiles.cstrLICENCE_FILE_CAPTURE, strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function HAS_EXCLUSIVE_LOCK() As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return HasExclusiveLock()
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function IS_AGENT_REGISTERED(ByVal intID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Dim objDS As DataSet = GetRows(gobjDatabase.SystemTable.cCAPTUREAGENTS, strErrorMessage, New clsDBParameter("ID", intID))
+    Return objDS IsNot Nothing AndAlso objDS.Tables(0).Rows.Count > 0
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DOES_AGENT_EXIST(ByVal strMachineName As String, ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Dim objDS As DataSet = GetRows(gobjDatabase.SystemTable.cCAPTUREAGENTS, strErrorMessage, New clsDBParameter("MachineName", strMachineName))
+    If objDS Is Nothing OrElse objDS.Tables(0).Rows.Count = 0 Then Return 0
+    Return CInt(objDS.Tables(0).Rows(0)(cstr_COLUMNNAME_ID))
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -190,12 +203,15 @@ Public Class Capture
       ByVal intEAT As Integer, _
       ByVal strWorkingDirectory As String, _
       ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTUREAGENTS, strErrorMessage, New clsDBParameter("MachineName", strMachineName), New clsDBParameter("IP", GetIPAddress()), New clsDBParameter("Port", intPort), New clsDBParameter("EAT", intEAT), _
+     New clsDBParameter("WorkingDirectory", strWorkingDirectory), New clsDBParameter("Mode", CInt(enumAgentMode.NONE)), New clsDBParameter("Status", CInt(enumAgentStatus.STOPPED)))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_AGENTS(ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTUREAGENTS, strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -206,7 +222,9 @@ Public Class Capture
       ByVal intMaxConnections As Integer, _
       ByVal strWorkingDirectory As String, _
       ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTUREAGENTS, intID, strErrorMessage, New clsDBParameter("Port", intPort), New clsDBParameter("EAT", intEAT), New clsDBParameter("Mode", CInt(eMode)), _
+     New clsDBParameter("MaxConnections", intMaxConnections), New clsDBParameter("WorkingDirectory", strWorkingDirectory))
   End Function
 
   ''' <summary>
@@ -216,22 +234,32 @@ Public Class Capture
   ''' </summary>
   <WebMethod(MessageName:="UPDATE_AGENT2", EnableSession:=True)> _
   Public Function UPDATE_AGENT(ByVal intID As Integer, ByVal eStatus As enumAgentStatus, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTUREAGENTS, intID, strErrorMessage, New clsDBParameter("Status", CInt(eStatus)))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function UNREGISTER_AGENT(ByVal intID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The agent goes with its filters.
+    Return InTransaction(Sub(objDatabase, objTransaction)
+                           For Each objDR As DataRow In objDatabase.GetList(gobjDatabase.SystemTable.cCAPTUREFILTERS, cstr_COLUMNNAME_AGENTID, intID, objTransaction).Rows
+                             DeleteFilter(CInt(objDR(cstr_COLUMNNAME_ID)), intID, objDatabase, objTransaction)
+                           Next
+                           DeleteRows(gobjDatabase.SystemTable.cCAPTUREAGENTS, objTransaction, New clsDBParameter("ID", intID))
+                         End Sub, strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_AGENT(ByVal intAgentID As Integer, ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTUREAGENTS, strErrorMessage, New clsDBParameter("ID", intAgentID))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_AGENT_FILTERS(ByVal intAgentID As Integer, ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTUREFILTERS, strErrorMessage, New clsDBParameter("AgentID", intAgentID))
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -245,7 +273,10 @@ Public Class Capture
       ByVal eExcludeAttributes As Integer, _
       ByVal eStatus As enumFilterStatus, _
       ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTUREFILTERS, intFilterID, strErrorMessage, New clsDBParameter("MonitoredDirectory", strMonitoredDirectory), CreateForeignKeyParameter("ExtensionID", intExtensionID), _
+     New clsDBParameter("InitialSweep", blnIntialSweep), New clsDBParameter("AlwaysSweep", blnAlwaysSweep), New clsDBParameter("IncludeSubDir", blnIncludeSubDir), New clsDBParameter("ExcludeString", strExcludeString), _
+     New clsDBParameter("ExcludeAttributes", eExcludeAttributes), New clsDBParameter("Status", CInt(eStatus)))
   End Function
 
   ''' <summary>
@@ -257,7 +288,8 @@ Public Class Capture
       ByVal eStatus As enumFilterStatus, _
       ByVal dtLastUpdated As DateTime, _
       ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTUREFILTERS, intFilterID, strErrorMessage, New clsDBParameter("Status", CInt(eStatus)), New clsDBParameter("LastUpdated", dtLastUpdated))
   End Function
 
   ''' <summary>
@@ -269,7 +301,8 @@ Public Class Capture
       ByVal blnIntialSweep As Boolean, _
       ByVal dtLastUpdated As DateTime, _
       ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTUREFILTERS, intFilterID, strErrorMessage, New clsDBParameter("InitialSweep", blnIntialSweep), New clsDBParameter("LastUpdated", dtLastUpdated))
   End Function
 
   ''' <summary>
@@ -282,7 +315,11 @@ Public Class Capture
       ByVal ePendingStatus As enumFilterStatus, _
       ByVal dtLastUpdated As DateTime, _
       ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    For Each intFilterID As Integer In arrFilterID
+      If Not UpdateRow(gobjDatabase.SystemTable.cCAPTUREFILTERS, intFilterID, strErrorMessage, New clsDBParameter("Status", CInt(eStatus)), New clsDBParameter("PendingStatus", CInt(ePendingStatus)), New clsDBParameter("LastUpdated", dtLastUpdated)) Then Return False
+    Next
+    Return True
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -296,42 +333,70 @@ Public Class Capture
     ByVal eExcludeAttributes As Integer, _
 		ByVal eStatus As enumFilterStatus, _
 		ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTUREFILTERS, strErrorMessage, New clsDBParameter("AgentID", intAgentID), New clsDBParameter("MonitoredDirectory", strMonitoredDirectory), CreateForeignKeyParameter("ExtensionID", intExtensionID), _
+     New clsDBParameter("InitialSweep", blnInitialSweep), New clsDBParameter("AlwaysSweep", blnAlwaysSweep), New clsDBParameter("IncludeSubDir", blnSubDir), New clsDBParameter("ExcludeString", strExcludeString), _
+     New clsDBParameter("ExcludeAttributes", eExcludeAttributes), New clsDBParameter("Status", CInt(eStatus)))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_FILTER(ByVal intID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteFilter(intID, 0, objDatabase, objTransaction), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_FILTERS(ByVal intAgentID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction)
+                           For Each objDR As DataRow In objDatabase.GetList(gobjDatabase.SystemTable.cCAPTUREFILTERS, cstr_COLUMNNAME_AGENTID, intAgentID, objTransaction).Rows
+                             DeleteFilter(CInt(objDR(cstr_COLUMNNAME_ID)), intAgentID, objDatabase, objTransaction)
+                           Next
+                         End Sub, strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_FILTER_RULES(ByVal intFilterID As Integer, ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTUREFILTERRULES, strErrorMessage, New clsDBParameter("FilterID", intFilterID))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_ORPHAN_FILTERS(ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The filters whose agent is gone.
+    Try
+      Dim objDS As New DataSet
+      objDS.Tables.Add(GetDatabaseObject().GetDataTable(GetDatabaseObject().SystemStoredProcedure.cCAPTURE_GETORPHAN))
+      Return objDS
+    Catch ex As Exception
+      strErrorMessage = ex.Message
+      Return Nothing
+    End Try
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function UPDATE_FILTER_RULES(ByVal intFilterID As Integer, ByVal intRuleID As Integer, ByVal intRank As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Try
+      Return GetDatabaseObject().ExecuteByValues("UPDATE " & GetDatabaseObject().SQLWord(gobjDatabase.SystemTable.cCAPTUREFILTERRULES) & " SET Rank = " & GetDatabaseObject().ParameterName("p0") & _
+       " WHERE FilterID = " & GetDatabaseObject().ParameterName("p1") & " AND RuleID = " & GetDatabaseObject().ParameterName("p2"), New Object() {intRank, intFilterID, intRuleID}, Nothing) > 0
+    Catch ex As Exception
+      strErrorMessage = ex.Message
+      Return False
+    End Try
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function INSERT_FILTER_RULES(ByVal intFilterID As Integer, ByVal intRuleID As Integer, ByVal intRank As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTUREFILTERRULES, strErrorMessage, New clsDBParameter("FilterID", intFilterID), New clsDBParameter("RuleID", intRuleID), New clsDBParameter("Rank", intRank)) > 0
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_FILTER_RULES(ByVal intFilterID As Integer, ByVal intRuleID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteLinkedFilterRules(intFilterID, 0, intRuleID, objDatabase, objTransaction), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -355,7 +420,14 @@ Public Class Capture
       ByVal intDocumentTypeID As Integer, _
       ByVal blnCaptureAll As Boolean, _
       ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTURERULES, strErrorMessage, New clsDBParameter("Name", strRuleName), New clsDBParameter("Description", strDescription), New clsDBParameter("NoMatchType", CInt(eNoMatchType)), _
+     CreateForeignKeyParameter("NoMatchSecurityID", intNoMatchSecurityID), CreateForeignKeyParameter("NoMatchMDPID", intNoMatchMDPID), New clsDBParameter("NoMatchCloneExternalID", strNoMatchCloneExternalID), _
+     New clsDBParameter("MatchType", CInt(eMatchType)), CreateForeignKeyParameter("MatchTagID", intMatchTagID), CreateForeignKeyParameter("MatchSecurityID", intMatchSecurityID), _
+     New clsDBParameter("EDOCDuplicate", CInt(eEDOCDuplicate)), New clsDBParameter("AbstractType", CInt(eAbstractType)), New clsDBParameter("AbstractLength", intAbstractLength), _
+     New clsDBParameter("AbstractText", strAbstractText), New clsDBParameter("AbstractRemoveStopWords", blnAbstractRemoveStopWords), New clsDBParameter("ExternalIDType", CInt(eExternalIDType)), _
+     New clsDBParameter("CustomExternalID", strCustomExternalID), New clsDBParameter("EDOCType", intEDOCType), CreateForeignKeyParameter("DocumentTypeID", intDocumentTypeID), _
+     New clsDBParameter("CaptureAll", blnCaptureAll))
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -380,42 +452,56 @@ Public Class Capture
       ByVal intDocumentTypeID As Integer, _
       ByVal blnCaptureAll As Boolean, _
       ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTURERULES, intID, strErrorMessage, New clsDBParameter("Name", strRuleName), New clsDBParameter("Description", strDescription), New clsDBParameter("NoMatchType", CInt(eNoMatchType)), _
+     CreateForeignKeyParameter("NoMatchSecurityID", intNoMatchSecurityID), CreateForeignKeyParameter("NoMatchMDPID", intNoMatchMDPID), New clsDBParameter("NoMatchCloneExternalID", strNoMatchCloneExternalID), _
+     New clsDBParameter("MatchType", CInt(eMatchType)), CreateForeignKeyParameter("MatchTagID", intMatchTagID), CreateForeignKeyParameter("MatchSecurityID", intMatchSecurityID), _
+     New clsDBParameter("EDOCDuplicate", CInt(eEDOCDuplicate)), New clsDBParameter("AbstractType", CInt(eAbstractType)), New clsDBParameter("AbstractLength", intAbstractLength), _
+     New clsDBParameter("AbstractText", strAbstractText), New clsDBParameter("AbstractRemoveStopWords", blnAbstractRemoveStopWords), New clsDBParameter("ExternalIDType", CInt(eExternalIDType)), _
+     New clsDBParameter("CustomExternalID", strCustomExternalID), New clsDBParameter("EDOCType", intEDOCType), CreateForeignKeyParameter("DocumentTypeID", intDocumentTypeID), _
+     New clsDBParameter("CaptureAll", blnCaptureAll))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_RULES(ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTURERULES, strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_RULE(ByVal intID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteRule(intID, objDatabase, objTransaction), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_RULE_ATTRIBUTES(ByVal intRuleID As Integer, ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTUREEDOCATTRIBUTES, strErrorMessage, New clsDBParameter("RuleID", intRuleID))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function ADD_RULE_ATTRIBUTE(ByVal intRuleID As Integer, ByVal strAttribute As String, ByVal strValue As String, ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTUREEDOCATTRIBUTES, strErrorMessage, New clsDBParameter("RuleID", intRuleID), New clsDBParameter("Attribute", strAttribute), New clsDBParameter("Value", strValue))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function UPDATE_RULE_ATTRIBUTE(ByVal intID As Integer, ByVal strValue As String, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTUREEDOCATTRIBUTES, intID, strErrorMessage, New clsDBParameter("Value", strValue))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_RULE_ATTRIBUTE(ByVal intID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteRuleAttributes(intID, 0, objDatabase, objTransaction), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_RULE_KEYWORDS(ByVal intRuleID As Integer, ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTUREKEYWORDS, strErrorMessage, New clsDBParameter("RuleID", intRuleID))
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -426,7 +512,9 @@ Public Class Capture
       ByVal intRank As Integer, _
       ByVal intExpressionOperator As Integer, _
       ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTUREKEYWORDS, strErrorMessage, New clsDBParameter("RuleID", intRuleID), New clsDBParameter("Keyword", strKeyword), New clsDBParameter("StartSearch", intStartSearch), New clsDBParameter("EndSearch", intEndSearch), _
+     New clsDBParameter("Rank", intRank), New clsDBParameter("ExpressionOperator", intExpressionOperator))
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -437,127 +525,185 @@ Public Class Capture
       ByVal intRank As Integer, _
       ByVal intExpressionOperator As Integer, _
       ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTUREKEYWORDS, intID, strErrorMessage, New clsDBParameter("Keyword", strKeyword), New clsDBParameter("StartSearch", intStartSearch), New clsDBParameter("EndSearch", intEndSearch), _
+     New clsDBParameter("Rank", intRank), New clsDBParameter("ExpressionOperator", intExpressionOperator))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_RULE_KEYWORD(ByVal intID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteRuleKeywords(intID, 0, objDatabase, objTransaction), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_RULE_TAGS(ByVal intRuleID As Integer, ByVal strTableName As String, ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The rule's tags on fields of the table.
+    Try
+      Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+      Dim objDS As New DataSet
+      objDS.Tables.Add(objDatabase.GetDataTableByValues("SELECT t.*, l.ID AS LinkID FROM " & objDatabase.SQLWord(gobjDatabase.SystemTable.cCAPTURELINKRULETAGS) & " l, " & objDatabase.SQLWord(gobjDatabase.SystemTable.cCAPTURETAGS) & _
+       " t WHERE l.TagID = t.ID AND l.RuleID = " & objDatabase.ParameterName("p0") & " AND t.TableName = " & objDatabase.ParameterName("p1"), New Object() {intRuleID, strTableName}))
+      Return objDS
+    Catch ex As Exception
+      strErrorMessage = ex.Message
+      Return Nothing
+    End Try
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function ADD_RULE_TAG(ByVal intRuleID As Integer, ByVal intTagID As Integer, ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTURELINKRULETAGS, strErrorMessage, New clsDBParameter("RuleID", intRuleID), New clsDBParameter("TagID", intTagID))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_RULE_TAG(ByVal intRuleID As Integer, ByVal intTagID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteLinkedRuleTags(intTagID, intRuleID, objDatabase, objTransaction), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_RULE_SEEDLIST(ByVal intRuleID As Integer, ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTURERULESSEEDLIST, strErrorMessage, New clsDBParameter("RuleID", intRuleID))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function ADD_RULE_SEEDWORD(ByVal intRuleID As Integer, ByVal intSeedListID As Integer, ByVal intValue As Integer, ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTURERULESSEEDLIST, strErrorMessage, New clsDBParameter("RuleID", intRuleID), New clsDBParameter("SeedListID", intSeedListID), New clsDBParameter("Value", intValue))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function UPDATE_RULE_SEEDWORD(ByVal intRuleID As Integer, ByVal intSeedListID As Integer, ByVal intValue As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Try
+      Return GetDatabaseObject().ExecuteByValues("UPDATE " & GetDatabaseObject().SQLWord(gobjDatabase.SystemTable.cCAPTURERULESSEEDLIST) & " SET Value = " & GetDatabaseObject().ParameterName("p0") & _
+       " WHERE RuleID = " & GetDatabaseObject().ParameterName("p1") & " AND SeedListID = " & GetDatabaseObject().ParameterName("p2"), New Object() {intValue, intRuleID, intSeedListID}, Nothing) > 0
+    Catch ex As Exception
+      strErrorMessage = ex.Message
+      Return False
+    End Try
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_RULE_SEEDWORD(ByVal intRuleID As Integer, ByVal intSeedListID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteRuleSeedList(0, intRuleID, intSeedListID, objDatabase, objTransaction), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_EXTENSIONS(ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTUREEXTENSIONS, strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function ADD_EXTENSION(ByVal strExtension As String, ByVal strExcludeString As String, ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTUREEXTENSIONS, strErrorMessage, New clsDBParameter("Extension", strExtension), New clsDBParameter("ExcludeString", strExcludeString))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function UPDATE_EXTENSION(ByVal intID As Integer, ByVal strExtension As String, ByVal strExcludeString As String, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTUREEXTENSIONS, intID, strErrorMessage, New clsDBParameter("Extension", strExtension), New clsDBParameter("ExcludeString", strExcludeString))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_EXTENSION(ByVal intID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteRows(gobjDatabase.SystemTable.cCAPTUREEXTENSIONS, objTransaction, New clsDBParameter("ID", intID)), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function LOAD_TAGS(ByVal strTableName As String, ByVal intUserProfile As Integer, ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The table's tags, first brought in line with its fields.
+    Dim objTable As clsTable = GetTable_byName(strTableName)
+    If objTable Is Nothing OrElse Not HasTableAccess(intUserProfile, strTableName) Then
+      strErrorMessage = cstrNO_TABLE_ACCESS
+      Return Nothing
+    End If
+    SynchroniseTags(objTable, "")
+    Return GetRows(gobjDatabase.SystemTable.cCAPTURETAGS, strErrorMessage, New clsDBParameter("TableName", objTable.Name))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function UPDATE_TAG(ByVal intTagID As String, ByVal strTag As String, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTURETAGS, CInt(intTagID), strErrorMessage, New clsDBParameter("Tag", strTag))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_TAG_FIELDS(ByVal strTableName As String, ByRef strErrorMessage As String) As ArrayList
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Dim objTable As clsTable = GetTable_byName(strTableName)
+    If objTable Is Nothing Then
+      strErrorMessage = cstrNO_TABLE_ACCESS
+      Return Nothing
+    End If
+    Return GetTagFields(objTable, False)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_GLOBAL_SEEDLIST(ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTURESEEDLIST, strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function ADD_GLOBAL_SEEDLIST_WORD(ByVal strWord As String, ByVal intValue As Integer, ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTURESEEDLIST, strErrorMessage, New clsDBParameter("Word", strWord), New clsDBParameter("Value", intValue))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function UPDATE_GLOBAL_SEEDLIST_WORD(ByVal intID As Integer, ByVal strWord As String, ByVal intValue As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTURESEEDLIST, intID, strErrorMessage, New clsDBParameter("Word", strWord), New clsDBParameter("Value", intValue))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_GLOBAL_SEEDLIST_WORD(ByVal intID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The word leaves the rules' seed lists too.
+    Return InTransaction(Sub(objDatabase, objTransaction)
+                           DeleteRuleSeedList(0, 0, intID, objDatabase, objTransaction)
+                           DeleteRows(gobjDatabase.SystemTable.cCAPTURESEEDLIST, objTransaction, New clsDBParameter("ID", intID))
+                         End Sub, strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_STOPWORDS(ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTURESTOPWORDS, strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function ADD_STOPWORD(ByVal strWord As String, ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTURESTOPWORDS, strErrorMessage, New clsDBParameter("Word", strWord))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function UPDATE_STOPWORD(ByVal intID As Integer, ByVal strWord As String, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTURESTOPWORDS, intID, strErrorMessage, New clsDBParameter("Word", strWord))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_STOPWORD(ByVal intID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteRows(gobjDatabase.SystemTable.cCAPTURESTOPWORDS, objTransaction, New clsDBParameter("ID", intID)), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_LINE_PARAGRAPH(ByVal intRuleID As Integer, ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTURELINEPARAGRAPH, strErrorMessage, New clsDBParameter("RuleID", intRuleID))
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -565,7 +711,8 @@ Public Class Capture
       ByVal intLine As Integer, _
       ByVal intParagraph As Integer, _
       ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTURELINEPARAGRAPH, strErrorMessage, New clsDBParameter("RuleID", intRuleID), New clsDBParameter("Line", intLine), New clsDBParameter("Paragraph", intParagraph))
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -573,32 +720,48 @@ Public Class Capture
       ByVal intLine As Integer, _
       ByVal intParagraph As Integer, _
       ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTURELINEPARAGRAPH, intID, strErrorMessage, New clsDBParameter("Line", intLine), New clsDBParameter("Paragraph", intParagraph))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_LINE_PARAGRAPH(ByVal intID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteAbstractLineParagraphs(intID, 0, objDatabase, objTransaction), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_RULE_LINE_PARAGRAPHS(ByVal intRuleID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteAbstractLineParagraphs(0, intRuleID, objDatabase, objTransaction), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_EMAILS(ByRef strErrorMessage As String) As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The administrators' e-mail addresses: their people's work e-mail.
+    Try
+      Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+      Dim objDS As New DataSet
+      objDS.Tables.Add(objDatabase.GetDataTableBySQL("SELECT e.*, p.Name, p.WorkEmail FROM " & objDatabase.SQLWord(gobjDatabase.SystemTable.cCAPTUREADMINEMAILS) & " e, " & _
+       objDatabase.SQLWord(gobjDatabase.SystemTable.cPERSON) & " p WHERE e.PersonID = p.ID"))
+      Return objDS
+    Catch ex As Exception
+      strErrorMessage = ex.Message
+      Return Nothing
+    End Try
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function ADD_EMAIL(ByVal intPersonID As Integer, ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTUREADMINEMAILS, strErrorMessage, New clsDBParameter("PersonID", intPersonID))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function DELETE_EMAIL(ByVal intPersonID As Integer, ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return InTransaction(Sub(objDatabase, objTransaction) DeleteRows(gobjDatabase.SystemTable.cCAPTUREADMINEMAILS, objTransaction, New clsDBParameter("PersonID", intPersonID)), strErrorMessage)
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -608,7 +771,15 @@ Public Class Capture
       ByVal intReportStyle As Integer, _
       ByVal strEmailServer As String, _
       ByRef strErrorMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The one configuration record.
+    Dim objDS As DataSet = GetRows(gobjDatabase.SystemTable.cCAPTURECONFIGURATION, strErrorMessage)
+    If objDS Is Nothing OrElse objDS.Tables(0).Rows.Count = 0 Then
+      strErrorMessage = "There is no configuration yet."
+      Return False
+    End If
+    Return UpdateRow(gobjDatabase.SystemTable.cCAPTURECONFIGURATION, CInt(objDS.Tables(0).Rows(0)(cstr_COLUMNNAME_ID)), strErrorMessage, New clsDBParameter("ReportExceptions", blnReportExceptions), New clsDBParameter("ReportErrors", blnReportErrors), New clsDBParameter("ReportStatistics", intReportStatistics), _
+     New clsDBParameter("ReportStyle", intReportStyle), New clsDBParameter("EmailServer", strEmailServer))
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -618,12 +789,15 @@ Public Class Capture
       ByVal intReportStyle As Integer, _
       ByVal strEmailServer As String, _
       ByRef strErrorMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return AddRow(gobjDatabase.SystemTable.cCAPTURECONFIGURATION, strErrorMessage, New clsDBParameter("ReportExceptions", blnReportExceptions), New clsDBParameter("ReportErrors", blnReportErrors), New clsDBParameter("ReportStatistics", intReportStatistics), _
+     New clsDBParameter("ReportStyle", intReportStyle), New clsDBParameter("EmailServer", strEmailServer))
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function GET_CONFIGURATIONS() As DataSet
-    Return Nothing
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    Return GetRows(gobjDatabase.SystemTable.cCAPTURECONFIGURATION, "")
   End Function
 
   <WebMethod(EnableSession:=True)> _
@@ -632,7 +806,14 @@ Public Class Capture
       ByVal strCreatedBy As String, _
       ByRef strNominatedSecurityID As String, _
       ByRef strWarningMessage As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The installation, then a seat of the RecCapture licence, then the log on; the profile's ID.
+    Dim objProfile As clsProfile = GetUserProfile()
+    If Not CheckProperInstallation(objProfile, strAppVar, strLicenseFile, strWarningMessage) Then Return 0
+    If Not CheckLicense(objProfile, strAppVar, strCreatedBy, strWarningMessage) Then Return 0
+    If Not CreateLoginRecord(objProfile, strCreatedBy, strWarningMessage) Then Return 0
+    strNominatedSecurityID = CStr(IfNull(GetFieldValue(gobjDatabase.SystemTable.cUSERPROFILE, gobjDatabase.SystemField.cNOMINATEDSECURITYID, objProfile.ID), ""))
+    Return objProfile.ID
   End Function
 
   ''' <summary>
@@ -641,11 +822,23 @@ Public Class Capture
   ''' </summary>
   <WebMethod(EnableSession:=True)> _
   Public Sub DELETE_LICENSE(ByVal intProfileID As String, ByVal strAppVar As String, ByVal strCreatedBy As String)
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The session's seat is freed and the configuration tool's lock released; the log off is audited.
+    Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(strAppVar), clsLicenceInfo)
+    If objLicenceInfo IsNot Nothing AndAlso objLicenceInfo.Licences.Contains(Session.SessionID) Then objLicenceInfo.Licences.Remove(Session.SessionID)
+    ConfigToolClose(GetTokenUserName())
+    Dim objProfile As clsProfile = GetUserProfile_byID(CInt(intProfileID))
+    If objProfile IsNot Nothing AndAlso IsAudited(Nothing, clsDBConstants.Methods.cDELETE) Then clsAuditTrail.CreateAuditTrailRecord(objProfile, clsAuditTrail.enumAuditType.LOGOFF, strCreatedBy)
   End Sub
 
   <WebMethod(EnableSession:=True)> _
   Public Function REFRESH_LICENSE() As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The session's seat of the RecCapture licence acts again; Expired when it holds none.
+    Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(clsSystemLicenceInfo.cRECCAPTURE), clsLicenceInfo)
+    If objLicenceInfo Is Nothing OrElse Not objLicenceInfo.Licences.Contains(Session.SessionID) Then Return enumLicenseStatus.Expired
+    objLicenceInfo.Licences(Session.SessionID).LastAction = DateTime.Now
+    Return enumLicenseStatus.Current
   End Function
 
   ''' <summary>
@@ -653,101 +846,195 @@ Public Class Capture
   ''' </summary>
   <WebMethod(EnableSession:=True)> _
   Public Function GET_LICENSE_INFO(ByRef intTotalRemaining As Integer, ByRef intTotalDocs As Integer, ByRef strMessage As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The documents bought and remaining on the RecCapture licence's serial numbers.
+    If Not CheckLicense(GetUserProfile(), clsSystemLicenceInfo.cRECCAPTURE, WebServiceClients.cCAPTURE_QUEUE_PROCESSOR, strMessage) Then Return False
+    Dim arrSerialNumbers As New ArrayList
+    GetLicenseTotals(GetCounterTableXML(), "LICENCE", arrSerialNumbers, intTotalDocs, intTotalRemaining)
+    Return True
   End Function
 
   <WebMethod(EnableSession:=True)> _
   Public Function VALIDATE_CLONE_EXTERNALID(ByVal intMDPID As Integer, ByVal strCloneExternalID As String, ByVal intUserProfileID As Integer, ByRef strError As String) As Boolean
-    Return False
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' A metadata profile of the type with that external ID, which the profile may see, can be cloned.
+    Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+    Dim dtRows As DataTable = objDatabase.GetDataTableByValues("SELECT ID, SecurityID FROM " & objDatabase.SQLWord(cnstrMetadataProfileTableName) & " WHERE ExternalID = " & _
+     objDatabase.ParameterName("p0") & " AND TypeID = " & objDatabase.ParameterName("p1"), New Object() {strCloneExternalID, GetTypeID(cnstrMetadataProfileTableName, intMDPID)})
+    Dim objProfile As clsProfile = GetUserProfile_byID(intUserProfileID)
+    If dtRows.Rows.Count = 0 OrElse (intConvToInt(dtRows.Rows(0)("SecurityID")) > 0 AndAlso Not objProfile.HasAccess(CInt(dtRows.Rows(0)("SecurityID")))) Then
+      strError = "There is no record " & strCloneExternalID & " to clone."
+      Return False
+    End If
+    Return True
   End Function
 
   ''' <summary> Configuration Tool running on client </summary>
   Public Shared Function ConfigToolRunning(ByVal Application As System.Web.HttpApplicationState) As Boolean
-    Return False
+    Dim objStatus As clsDRMStatus = TryCast(Application(cstr_CONFIGTOOL_STATUS), clsDRMStatus)
+    Return objStatus IsNot Nothing AndAlso objStatus.InUse
   End Function
 
   ''' <summary> Gets the IP Address of the callee </summary>
   Private Function GetIPAddress() As String
-    Return Nothing
+    Return Context.Request.UserHostAddress
   End Function
 
   Private Function HasExclusiveLock() As Boolean
-    Return False
+    ' The signed user's configuration tool holds the lock, or takes it when no other tool does.
+    Dim strUser As String = GetTokenUserName()
+    Dim objStatus As clsDRMStatus = TryCast(Application(cstr_CONFIGTOOL_STATUS), clsDRMStatus)
+    If objStatus Is Nothing OrElse Not objStatus.InUse Then
+      ConfigToolStart(strUser)
+      Return True
+    End If
+    If objStatus.User <> strUser Then Return False
+    Return ConfigToolRefresh(strUser)
   End Function
 
   ''' <summary> Begin config tool </summary>
   Private Function ConfigToolStart(ByVal strUser As String) As String
-    Return Nothing
+    UpdateConfigToolGlobalVar(New clsDRMStatus(strUser, True), strUser, True)
+    Return strUser
   End Function
 
   Private Function ConfigToolRefresh(ByVal strUser As String) As Boolean
-    Return False
+    UpdateConfigToolGlobalVar(If(TryCast(Application(cstr_CONFIGTOOL_STATUS), clsDRMStatus), New clsDRMStatus(strUser, True)), strUser, True)
+    Return True
   End Function
 
   Private Function ConfigToolClose(ByVal strUser As String) As Boolean
-    Return False
+    ' Only the user holding the lock releases it.
+    Dim objStatus As clsDRMStatus = TryCast(Application(cstr_CONFIGTOOL_STATUS), clsDRMStatus)
+    If objStatus Is Nothing OrElse objStatus.User <> strUser Then Return False
+    Application.Remove(cstr_CONFIGTOOL_STATUS)
+    Return True
   End Function
 
   Private Sub UpdateConfigToolGlobalVar(ByVal objDRMStatus As clsDRMStatus, ByVal strUser As String, ByVal blnInUse As Boolean)
+    objDRMStatus.User = strUser
+    objDRMStatus.InUse = blnInUse
+    objDRMStatus.LastActivity = DateTime.Now
+    Application.Lock()
+    Application(cstr_CONFIGTOOL_STATUS) = objDRMStatus
+    Application.UnLock()
   End Sub
 
   Private Sub DeleteRule(ByVal intID As Integer, ByVal objDatabaseBase As clsDatabaseBase, ByVal objTransaction As clsTransaction)
+    ' The rule with everything that belongs to it.
+    DeleteRuleAttributes(0, intID, objDatabaseBase, objTransaction)
+    DeleteRuleKeywords(0, intID, objDatabaseBase, objTransaction)
+    DeleteAbstractLineParagraphs(0, intID, objDatabaseBase, objTransaction)
+    DeleteRuleSeedList(0, intID, 0, objDatabaseBase, objTransaction)
+    DeleteLinkedRuleTags(0, intID, objDatabaseBase, objTransaction)
+    DeleteLinkedFilterRules(0, 0, intID, objDatabaseBase, objTransaction)
+    DeleteRows(gobjDatabase.SystemTable.cCAPTURERULES, objTransaction, New clsDBParameter("ID", intID))
   End Sub
 
   Private Sub DeleteRuleAttributes(ByVal intID As Integer, ByVal intRuleID As Integer, ByVal objDatabaseBase As clsDatabaseBase, ByVal objTransaction As clsTransaction)
+    ' By ID, or all of a rule (a 0 leaves its column out).
+    DeleteRows(gobjDatabase.SystemTable.cCAPTUREEDOCATTRIBUTES, objTransaction, CreateForeignKeyParameter("ID", intID), CreateForeignKeyParameter("RuleID", intRuleID))
   End Sub
 
   Private Sub DeleteRuleKeywords(ByVal intID As Integer, ByVal intRuleID As Integer, ByVal objDatabaseBase As clsDatabaseBase, ByVal objTransaction As clsTransaction)
+    DeleteRows(gobjDatabase.SystemTable.cCAPTUREKEYWORDS, objTransaction, CreateForeignKeyParameter("ID", intID), CreateForeignKeyParameter("RuleID", intRuleID))
   End Sub
 
   Private Sub DeleteAbstractLineParagraphs(ByVal intID As Integer, ByVal intRuleID As Integer, ByVal objDatabaseBase As clsDatabaseBase, ByVal objTransaction As clsTransaction)
+    DeleteRows(gobjDatabase.SystemTable.cCAPTURELINEPARAGRAPH, objTransaction, CreateForeignKeyParameter("ID", intID), CreateForeignKeyParameter("RuleID", intRuleID))
   End Sub
 
   Private Sub DeleteRuleSeedList(ByVal intID As Integer, ByVal intRuleID As Integer, ByVal intSeedListID As Integer, ByVal objDatabaseBase As clsDatabaseBase, ByVal objTransaction As clsTransaction)
+    DeleteRows(gobjDatabase.SystemTable.cCAPTURERULESSEEDLIST, objTransaction, CreateForeignKeyParameter("ID", intID), CreateForeignKeyParameter("RuleID", intRuleID), CreateForeignKeyParameter("SeedListID", intSeedListID))
   End Sub
 
   Private Sub DeleteFilter(ByVal intID As Integer, ByVal intAgentID As Integer, ByVal objDatabaseBase As clsDatabaseBase, ByVal objTransaction As clsTransaction)
+    ' The filter with its rules' links.
+    DeleteLinkedFilterRules(intID, intAgentID, 0, objDatabaseBase, objTransaction)
+    DeleteRows(gobjDatabase.SystemTable.cCAPTUREFILTERS, objTransaction, CreateForeignKeyParameter("ID", intID), CreateForeignKeyParameter("AgentID", intAgentID))
   End Sub
 
   Private Sub DeleteLinkedRuleTags(ByVal intTagID As Integer, ByVal intRuleID As Integer, ByVal objDatabaseBase As clsDatabaseBase, ByVal objTransaction As clsTransaction)
+    DeleteRows(gobjDatabase.SystemTable.cCAPTURELINKRULETAGS, objTransaction, CreateForeignKeyParameter("TagID", intTagID), CreateForeignKeyParameter("RuleID", intRuleID))
   End Sub
 
   Private Sub DeleteLinkedFilterRules(ByVal intFilterID As Integer, ByVal intAgentID As Integer, ByVal intRuleID As Integer, ByVal objDatabaseBase As clsDatabaseBase, ByVal objTransaction As clsTransaction)
+    ' Links of the filter (or of the rule); the agent only names whose filters they were.
+    DeleteRows(gobjDatabase.SystemTable.cCAPTUREFILTERRULES, objTransaction, CreateForeignKeyParameter("FilterID", intFilterID), CreateForeignKeyParameter("RuleID", intRuleID))
   End Sub
 
   Private Function CreateForeignKeyParameter(ByVal strName As String, ByVal intValue As Integer) As clsDBParameter
-    Return Nothing
+    ' A key of 0 or less refers to nothing: a null.
+    Return New clsDBParameter(strName, If(intValue > 0, CObj(intValue), DBNull.Value))
   End Function
 
   Public Sub SynchroniseTags(ByVal objTable As clsTable, ByVal strPrefix As String)
+    ' A tag for each field of the table that has none (named by the prefix and the field's caption); the
+    ' tags of fields the table no longer has go.
+    Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+    Dim strMessage As String = ""
+    Dim dtTags As DataTable = GetRows(gobjDatabase.SystemTable.cCAPTURETAGS, strMessage, New clsDBParameter("TableName", objTable.Name)).Tables(0)
+    For Each strField As String In GetTagFields(objTable, True)
+      If dtTags.Select("FieldName = '" & strField.Replace("'", "''") & "'").Length = 0 Then
+        AddRow(gobjDatabase.SystemTable.cCAPTURETAGS, strMessage, New clsDBParameter("TableName", objTable.Name), New clsDBParameter("FieldName", strField), New clsDBParameter("Tag", strPrefix & objTable.Fields(strField).CaptionText))
+      End If
+    Next
+    For Each strField As String In GetInvalidTagFields(objTable)
+      DeleteRows(gobjDatabase.SystemTable.cCAPTURETAGS, Nothing, New clsDBParameter("TableName", objTable.Name), New clsDBParameter("FieldName", strField))
+    Next
   End Sub
 
   Private Function GetTagFields(ByVal objTable As clsTable, ByVal blnDatabaseName As Boolean) As ArrayList
-    Return Nothing
+    ' The fields a document's metadata can be captured into: all but the record's ID; their names in the
+    ' database, or their captions.
+    Dim colFields As New ArrayList
+    For Each objField As clsField In objTable.Fields
+      If Not String.Equals(objField.Name, cstr_COLUMNNAME_ID, StringComparison.OrdinalIgnoreCase) Then colFields.Add(If(blnDatabaseName, objField.Name, objField.CaptionText))
+    Next
+    Return colFields
   End Function
 
   ''' <summary> Gets a list of tags that are not valid </summary>
   Private Function GetInvalidTagFields(ByVal objTable As clsTable) As ArrayList
-    Return Nothing
+    ' The fields the table's tags name that the table does not have.
+    Dim colFields As New ArrayList
+    Dim colValid As ArrayList = GetTagFields(objTable, True)
+    For Each objDR As DataRow In GetRows(gobjDatabase.SystemTable.cCAPTURETAGS, "", New clsDBParameter("TableName", objTable.Name)).Tables(0).Rows
+      If Not colValid.Contains(CStr(objDR("FieldName"))) Then colFields.Add(CStr(objDR("FieldName")))
+    Next
+    Return colFields
   End Function
 
   ''' <summary>
   ''' ByRef lets this method replace the caller's ArrayList itself, not only change its contents.
   ''' </summary>
   Private Sub GetLicenseTotals(ByVal strXML As String, ByVal strTopNode As String, ByRef arrSerialNumbers As ArrayList, ByRef intTotalDocs As Integer, ByRef intTotalRemaining As Integer)
+    ' <strTopNode><SERIAL NUMBER="…" DOCS="n" REMAINING="m"/>…</strTopNode>: the serial numbers and the sums.
+    Dim objXMLDoc As New XmlDocument
+    objXMLDoc.LoadXml(strXML)
+    For Each objNode As XmlNode In objXMLDoc.SelectNodes("/" & strTopNode & "/SERIAL")
+      arrSerialNumbers.Add(GetAttribute(objNode, "NUMBER", ""))
+      intTotalDocs += CInt(GetAttribute(objNode, "DOCS", 0))
+      intTotalRemaining += CInt(GetAttribute(objNode, "REMAINING", 0))
+    Next
   End Sub
 
   ''' <summary> Gets the attribute requested from a node </summary>
   Private Function GetAttribute(ByVal objNode As XmlNode, ByVal strAttribute As String, ByVal objDefault As Object) As Object
-    Return Nothing
+    Dim objAttribute As XmlNode = objNode.Attributes.GetNamedItem(strAttribute)
+    If objAttribute Is Nothing Then Return objDefault
+    Return objAttribute.Value
   End Function
 
   Private Function GetNode(ByVal objNode As XmlNode, ByVal strNode As String, ByVal objDefault As Object) As Object
-    Return Nothing
+    Dim objChild As XmlNode = objNode.SelectSingleNode(strNode)
+    If objChild Is Nothing Then Return objDefault
+    Return objChild.InnerText
   End Function
 
   Private Function GetCounterTableXML() As String
-    Return Nothing
+    ' The document counters the licence reader keeps with the RecCapture licence.
+    Return CType(Application(clsSystemLicenceInfo.cRECCAPTURE), clsLicenceInfo).CounterXML
   End Function
 
   ''' <summary>
@@ -762,7 +1049,14 @@ Public Class Capture
       ByVal dtCreatedDate As DateTime, _
       ByVal strSessionVar As String, _
       ByRef strErrMsg As String) As Integer
-    Return 0
+    If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+    ' The signed user's finished upload is queued for the filter's rules.
+    Dim objFileInfo As clsFileInfo = clsFileInfo.GetFileInfo(Application, strSessionVar, UploadFieldID(GetUserProfile().ID))
+    If objFileInfo Is Nothing Then
+      strErrMsg = "No file has been uploaded."
+      Return 0
+    End If
+    Return AddToQueue(intFilterID, objFileInfo.FileAndPath, objFileInfo.OriginalFileName, objFileInfo.OriginalPath, dtCreatedDate, DateTime.Now, dblOffset, objFileInfo.ContentType, Nothing, strErrMsg)
   End Function
 
   ''' <summary>
@@ -778,7 +1072,91 @@ Public Class Capture
       ByVal strContentType As String, _
       ByVal objTransaction As clsTransaction, _
       ByRef strErrorMessage As String) As Integer
-    Return 0
+    Return AddRow(gobjDatabase.SystemTable.cCAPTUREQUEUE, strErrorMessage, New clsDBParameter("FilterID", intFilterID), New clsDBParameter("FilePath", strFilePath), New clsDBParameter("FileName", strFileName), _
+     New clsDBParameter("OriginalPath", strOriginalPath), New clsDBParameter("CreatedDate", dtCreatedDate), New clsDBParameter("ModifiedDate", dtModifiedDate), New clsDBParameter("Offset", dblOffset), New clsDBParameter("ContentType", strContentType))
   End Function
+
+#Region "Capture table helpers"
+
+  ''' <summary>A new row of the table with the values; its ID, or 0 with strErrorMessage.</summary>
+  Private Function AddRow(ByVal strTable As String, ByRef strErrorMessage As String, ByVal ParamArray arrValues() As clsDBParameter) As Integer
+    Try
+      Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+      Dim colValues As New ArrayList
+      Dim strNames As String = String.Join(", ", arrValues.Select(Function(objValue) objDatabase.SQLWord(objValue.Name)))
+      Dim strParameters As String = String.Join(", ", arrValues.Select(Function(objValue) objDatabase.ParameterName("p" & colValues.Add(objValue.Value))))
+      objDatabase.ExecuteByValues("INSERT INTO " & objDatabase.SQLWord(strTable) & " (" & strNames & ") VALUES (" & strParameters & ")", colValues, Nothing)
+      Return objDatabase.ExecuteScalar("SELECT MAX(ID) FROM " & objDatabase.SQLWord(strTable))
+    Catch ex As Exception
+      strErrorMessage = ex.Message
+      Return 0
+    End Try
+  End Function
+
+  ''' <summary>Writes the values into the row with the ID; False, with strErrorMessage, when there is none.</summary>
+  Private Function UpdateRow(ByVal strTable As String, ByVal intID As Integer, ByRef strErrorMessage As String, ByVal ParamArray arrValues() As clsDBParameter) As Boolean
+    Try
+      Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+      Dim colValues As New ArrayList
+      Dim strSets As String = String.Join(", ", arrValues.Select(Function(objValue) objDatabase.SQLWord(objValue.Name) & " = " & objDatabase.ParameterName("p" & colValues.Add(objValue.Value))))
+      If objDatabase.ExecuteByValues("UPDATE " & objDatabase.SQLWord(strTable) & " SET " & strSets & " WHERE ID = " & objDatabase.ParameterName("p" & colValues.Add(intID)), colValues, Nothing) > 0 Then Return True
+      strErrorMessage = "There is no row " & intID & " in " & strTable & "."
+      Return False
+    Catch ex As Exception
+      strErrorMessage = ex.Message
+      Return False
+    End Try
+  End Function
+
+  ''' <summary>The WHERE clause of the values that are not null (each column equal to its value), its values added to colValues.</summary>
+  Private Function WhereClause(ByVal objDatabase As clsDatabaseBase, ByVal arrWhere() As clsDBParameter, ByVal colValues As ArrayList) As String
+    Dim colConditions As New ArrayList
+    For Each objWhere As clsDBParameter In arrWhere.Where(Function(objValue) Not IsDBNull(objValue.Value))
+      colConditions.Add(objDatabase.SQLWord(objWhere.Name) & " = " & objDatabase.ParameterName("p" & colValues.Add(objWhere.Value)))
+    Next
+    Return If(colConditions.Count = 0, "", " WHERE " & String.Join(" AND ", colConditions.ToArray()))
+  End Function
+
+  ''' <summary>Deletes the rows the values select (a null value selects on nothing), in the transaction when one is given.</summary>
+  Private Function DeleteRows(ByVal strTable As String, ByVal objTransaction As clsTransaction, ByVal ParamArray arrWhere() As clsDBParameter) As Integer
+    Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+    Dim colValues As New ArrayList
+    Dim strWhere As String = WhereClause(objDatabase, arrWhere, colValues)
+    If strWhere = "" Then Return 0
+    Return objDatabase.ExecuteByValues("DELETE FROM " & objDatabase.SQLWord(strTable) & strWhere, colValues, objTransaction)
+  End Function
+
+  ''' <summary>The rows the values select, as a DataSet; Nothing with strErrorMessage when they cannot be read.</summary>
+  Private Function GetRows(ByVal strTable As String, ByRef strErrorMessage As String, ByVal ParamArray arrWhere() As clsDBParameter) As DataSet
+    Try
+      Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+      Dim colValues As New ArrayList
+      Dim dtRows As DataTable = objDatabase.GetDataTableByValues("SELECT * FROM " & objDatabase.SQLWord(strTable) & WhereClause(objDatabase, arrWhere, colValues) & " ORDER BY ID", colValues)
+      dtRows.TableName = strTable
+      Dim objDS As New DataSet
+      objDS.Tables.Add(dtRows)
+      Return objDS
+    Catch ex As Exception
+      strErrorMessage = ex.Message
+      Return Nothing
+    End Try
+  End Function
+
+  ''' <summary>Runs the work in one transaction; False, with strErrorMessage, when it fails (and nothing is kept).</summary>
+  Private Function InTransaction(ByVal objWork As Action(Of clsDatabaseBase, clsTransaction), ByRef strErrorMessage As String) As Boolean
+    Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+    Dim objTransaction As clsTransaction = objDatabase.BeginTransaction()
+    Try
+      objWork(objDatabase, objTransaction)
+      objDatabase.EndTransaction(objTransaction, True)
+      Return True
+    Catch ex As Exception
+      objDatabase.EndTransaction(objTransaction, False)
+      strErrorMessage = ex.Message
+      Return False
+    End Try
+  End Function
+
+#End Region
 
 End Class

@@ -6,4 +6,14 @@ Option Explicit On
 ''' </summary>
 Public Class clsDBParameter
 
+    Public Sub New(ByVal strName As String, ByVal objValue As Object)
+        Me.Name = strName
+        Me.Value = objValue
+    End Sub
+
+    Public ReadOnly Property Name() As String
+
+    ''' <summary>The value; DBNull.Value stands for a null.</summary>
+    Public ReadOnly Property Value() As Object
+
 End Class

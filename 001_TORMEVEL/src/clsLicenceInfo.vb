@@ -14,4 +14,7 @@ Public Class clsLicenceInfo
         End Get
     End Property
 
+    ''' <summary>The document counters of the licence (RecCapture), as the licence reader read them.</summary>
+    Friend Property CounterXML() As String
+
 End Class
