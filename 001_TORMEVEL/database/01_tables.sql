@@ -204,7 +204,12 @@ CREATE TABLE tblEDOC (
   FileExtension NVARCHAR(20) NULL,
   Width INT NULL,
   Height INT NULL,
-  Image LONGBLOB NULL
+  Image LONGBLOB NULL,
+  MetadataProfileID INT NULL,
+  CheckedOut BIT NOT NULL DEFAULT 0,
+  LastCheckOutPersonID INT NULL,
+  LastCheckOutTime DATETIME NULL,
+  CheckedInPersonID INT NULL
 );
 
 -- The record types of a table (clsType): a typed table's Add asks for one first (ucTypeSelect).

@@ -129,3 +129,11 @@ INSERT INTO SystemVariable (Name, Value) VALUES ('MDPTypes',
   '<MDPTypes><FileTypes><Type ID="1">File Folder</Type></FileTypes><DocumentTypes><Type ID="2">Document</Type></DocumentTypes><BoxTypes><Type ID="3">Box</Type></BoxTypes></MDPTypes>');
 INSERT INTO Status (ID, Name, Code) VALUES (1, 'Current', 'Active'), (2, 'Closed', 'Inactive'), (3, 'Archived', 'Inactive');
 
+
+-- The documents the office add-in saves (Button.asmx): numbered by their own format, filed under a
+-- metadata profile, checked out and in; their saves audited.
+INSERT INTO AutoNumberFormat (ID, Name, Format, SequentialNumberLength) VALUES (3, 'Document number', 'DOC-[SEQUENCE]', 5);
+INSERT INTO AutoFill (ID, Name, FillType, AutoNumberFormatID, AutoFillValue) VALUES (5, 'Document number', 10, 3, NULL);
+INSERT INTO Field (ID, Name, TableID, DataType, Length, SortOrder, ForeignTableID, AutoFillID) VALUES
+  (168, 'ExternalID', 6, 12, 50, 8, NULL, 5), (169, 'MetadataProfileID', 6, 8, 4, 9, 5, NULL), (170, 'CheckedOut', 6, 2, 1, 10, NULL, NULL);
+UPDATE `Table` SET Audit = 1 WHERE ID = 6;

@@ -857,16 +857,9 @@ Public Class Capture
   <WebMethod(EnableSession:=True)> _
   Public Function VALIDATE_CLONE_EXTERNALID(ByVal intMDPID As Integer, ByVal strCloneExternalID As String, ByVal intUserProfileID As Integer, ByRef strError As String) As Boolean
     If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
-    ' A metadata profile of the type with that external ID, which the profile may see, can be cloned.
-    Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
-    Dim dtRows As DataTable = objDatabase.GetDataTableByValues("SELECT ID, SecurityID FROM " & objDatabase.SQLWord(cnstrMetadataProfileTableName) & " WHERE ExternalID = " & _
-     objDatabase.ParameterName("p0") & " AND TypeID = " & objDatabase.ParameterName("p1"), New Object() {strCloneExternalID, GetTypeID(cnstrMetadataProfileTableName, intMDPID)})
-    Dim objProfile As clsProfile = GetUserProfile_byID(intUserProfileID)
-    If dtRows.Rows.Count = 0 OrElse (intConvToInt(dtRows.Rows(0)("SecurityID")) > 0 AndAlso Not objProfile.HasAccess(CInt(dtRows.Rows(0)("SecurityID")))) Then
-      strError = "There is no record " & strCloneExternalID & " to clone."
-      Return False
-    End If
-    Return True
+    If GetCloneMetadataProfile(intMDPID, strCloneExternalID, GetUserProfile_byID(intUserProfileID)) IsNot Nothing Then Return True
+    strError = "There is no record " & strCloneExternalID & " to clone."
+    Return False
   End Function
 
   ''' <summary> Configuration Tool running on client </summary>

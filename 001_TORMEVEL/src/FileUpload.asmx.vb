@@ -55,6 +55,12 @@ Public Class FileUpload
           ByVal dtFileCreated As Date, _
           ByVal strOriginalPath As String _
                           ) As Boolean
+        If Not validateRequest() Then Return False
+        ' The session's temporary file for the field, where the record mask takes it from.
+        Dim objFileInfo As New clsFileInfo("", strType, intSize, 0, strFieldID, dtFileCreated, strOriginalPath, strName)
+        objFileInfo.FileAndPath = clsFileInfo.SaveTempFileForProfile(objFileInfo, arrBytes, strProfileID, "0", strFieldID)
+        clsFileInfo.AddFileInfoCollectionToApplication(Application, strProfileID, strFieldID, objFileInfo)
+        Return True
     End Function
 
 
@@ -67,15 +73,26 @@ Public Class FileUpload
     ''' <param name="strFieldID">As above.</param>
     ''' <returns>True if successful.</returns>
     <WebMethod()> Public Function AppendToFile(ByVal arrBytes() As Byte, ByVal strProfileID As String, ByVal strFieldID As String) As Boolean
+        If Not validateRequest() Then Return False
+        Dim objFileInfo As clsFileInfo = clsFileInfo.GetFileInfo(Application, strProfileID, strFieldID)
+        If objFileInfo Is Nothing Then Return False
+        clsFileInfo.AppendToTempFileForProfile(objFileInfo, arrBytes)
+        Return True
     End Function
 
     Private Function validateRequest() As Boolean
+        Dim blnStrict As Boolean
+        Boolean.TryParse(System.Configuration.ConfigurationManager.AppSettings("strict"), blnStrict)
+        Return clsWebServiceBase.ValidateRequest(blnStrict)
     End Function
     Private Function GetTokenUserName() As String
+        Return clsWebServiceBase.GetTokenUserName()
     End Function
     Private Function IsMessageSigned(ByVal context As SoapContext) As Boolean
+        Return clsWebServiceBase.IsMessageSigned(context)
     End Function
     Private Function GetBodySigningToken(ByVal requestContext As SoapContext) As UsernameToken
+        Return clsWebServiceBase.GetBodySigningToken(requestContext)
     End Function
 
 End Class

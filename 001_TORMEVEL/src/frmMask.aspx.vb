@@ -1030,6 +1030,16 @@ Public Class frmMask
     ''' Check In the attached files.
     ''' </summary>
     Private Sub CheckInEDOC(ByVal objTransaction As clsTransaction)
+        ' A document saved with a file uploaded for it is checked in by the profile's person.
+        If Not String.Equals(PageTable.Name, gobjDatabase.SystemTable.cEDOC, StringComparison.OrdinalIgnoreCase) Then Exit Sub
+        For Each objMask As clsMaskObj In m_colMaskObjs.Values
+            If objMask.IsVisible AndAlso IsDocumentField(objMask.Field) AndAlso clsFileInfo.GetFileInfo(Application, Session.SessionID, objMask.Field.ID.ToString) IsNot Nothing Then
+                gobjDatabase.ExecuteByValues("UPDATE " & gobjDatabase.SQLWord(PageTable.Name) & " SET " & gobjDatabase.SQLWord(gobjDatabase.SystemField.cCHECKEDOUT) & " = 0, " & _
+                 gobjDatabase.SQLWord(gobjDatabase.SystemField.cCHECKEDINPERSONID) & " = " & gobjDatabase.ParameterName("p0") & " WHERE ID = " & gobjDatabase.ParameterName("p1"), _
+                 New Object() {If(Me.Profile.Person Is Nothing, Nothing, CType(Me.Profile.Person.ID, Object)), m_intSaveID}, objTransaction)
+                Exit Sub
+            End If
+        Next
     End Sub
 
 #End Region

@@ -1,10 +1,3 @@
-Imports System.Security.Cryptography
-Imports System.Text
-Imports System.Web.Services.Protocols
-Imports System.Xml
-Imports Microsoft.Web.Services2.Security
-Imports Microsoft.Web.Services2.Security.Tokens
-
 ' **************************************************************************
 '	Stand-in for WSE 2.0 (Microsoft.Web.Services2, not available): the
 '	security header of a SOAP message in this stand-in's own format, written

@@ -1,5 +1,3 @@
-Imports System.Web.Services.Protocols
-
 ' **************************************************************************
 '	Stand-in for WSE 2.0 (Microsoft.Web.Services2, not available): security
 '	tokens. A UsernameToken carries a user name; the password itself is not

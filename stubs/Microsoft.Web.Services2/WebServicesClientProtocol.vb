@@ -1,9 +1,3 @@
-Imports System.IO
-Imports System.Net
-Imports System.Text
-Imports System.Threading.Tasks
-Imports System.Xml
-
 ' **************************************************************************
 '	Stand-in for WSE 2.0 (Microsoft.Web.Services2, not available): the base
 '	of a client proxy whose requests carry the security header and the

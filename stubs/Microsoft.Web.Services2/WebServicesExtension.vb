@@ -1,8 +1,3 @@
-Imports System.IO
-Imports System.Web.Services.Protocols
-Imports System.Xml
-Imports Microsoft.Web.Services2.Security.Tokens
-
 ' **************************************************************************
 '	Stand-in for WSE 2.0 (Microsoft.Web.Services2, not available): the SOAP
 '	extension a web application registers (system.web/webServices/

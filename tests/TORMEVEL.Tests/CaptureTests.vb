@@ -1,8 +1,3 @@
-Imports System.Web.Services
-Imports System.Web.Services.Protocols
-Imports Microsoft.Web.Services2.Security
-Imports Microsoft.Web.Services2.Security.Tokens
-
 ' **************************************************************************
 '	CaptureTests : the RecCapture service as its configuration tool, agents
 '	and queue processor call it (signed, naming themselves), answered in
@@ -27,12 +22,7 @@ Public Class CaptureTests
 
     ''' <summary>A client signed by the admin that names itself strClient.</summary>
     Private Function Client(ByVal strClient As String) As CaptureClient
-        Dim objClient As New CaptureClient With {.Url = m_objHost.Url & "Capture.asmx"}
-        Dim objToken As New UsernameToken("admin", "tormevel")
-        objClient.RequestSoapContext.Security.Tokens.Add(objToken)
-        objClient.RequestSoapContext.Security.Elements.Add(New MessageSignature(objToken))
-        objClient.RequestSoapContext.Attachments.Add(New Microsoft.Web.Services2.Attachments.Attachment("text/plain", New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(strClient))))
-        Return objClient
+        Return m_objHost.AdminClient(Of CaptureClient)("Capture.asmx", strClient)
     End Function
 
     <Fact>

@@ -1,6 +1,3 @@
-Imports System.Web.Services
-Imports System.Web.Services.Protocols
-
 ' **************************************************************************
 '	RecordServiceTests : the DRM's heartbeat, the S1 client's saved reports
 '	and the boolean search service, called on the WSE stand-in's client

@@ -1,5 +1,3 @@
-Imports System.Web.Services.Protocols
-
 ' **************************************************************************
 '	ServiceHost : answers HTTP requests for TORMEVEL's web services on a free
 '	loopback port, in this process, through ASP.NET's own web service
@@ -112,6 +110,16 @@ Public Class ServiceHost
             End Try
         Next
     End Sub
+
+    ''' <summary>A client of the service at strPath, signed by the seeded admin, that names itself strClient.</summary>
+    Public Function AdminClient(Of T As {Microsoft.Web.Services2.WebServicesClientProtocol, New})(ByVal strPath As String, ByVal strClient As String) As T
+        Dim objClient As New T With {.Url = Url & strPath}
+        Dim objToken As New Microsoft.Web.Services2.Security.Tokens.UsernameToken("admin", "tormevel")
+        objClient.RequestSoapContext.Security.Tokens.Add(objToken)
+        objClient.RequestSoapContext.Security.Elements.Add(New Microsoft.Web.Services2.Security.MessageSignature(objToken))
+        objClient.RequestSoapContext.Attachments.Add(New Microsoft.Web.Services2.Attachments.Attachment("text/plain", New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(strClient))))
+        Return objClient
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         m_objListener.Close()

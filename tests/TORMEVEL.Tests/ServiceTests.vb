@@ -1,8 +1,3 @@
-Imports System.Web.Services
-Imports System.Web.Services.Protocols
-Imports Microsoft.Web.Services2.Security
-Imports Microsoft.Web.Services2.Security.Tokens
-
 ' **************************************************************************
 '	ServiceTests : SOAP calls made on the WSE stand-in's client protocol to
 '	the web services' common methods (ErrorReporter inherits them all),

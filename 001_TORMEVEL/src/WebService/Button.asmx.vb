@@ -28,10 +28,14 @@ Namespace WebService
 
 		''' BUTTON-SPECIFIC WEB SERVICE METHODS ''' 
 		Protected Overrides Function GetValidClients() As clsClientDictionary
-			Return Nothing
+			Dim colClients As New clsClientDictionary
+			colClients.Add(WebServiceClients.cBUTTON)
+			Return colClients
 		End Function
 
 		Protected Overrides Sub InitialiseMembers()
+			' The add-in's calls share the application's database, loaded once.
+			LoadApplicationObj()
 		End Sub
 
 		''' UPLOAD-SPECIFIC WEB SERVICE METHODS ''' 
@@ -45,12 +49,12 @@ Namespace WebService
 		ByVal dtFileCreated As Date, _
 		ByVal strOriginalPath As String, _
 		ByVal strApplicationVar As String) As Boolean
-			Return False
+			Return MyBase.SEND_FILE(strName, strType, intSize, arrBytes, intProfileID, dtFileCreated, strOriginalPath, strApplicationVar)
 		End Function
 
 		<WebMethod(enableSession:=True)> _
 		Public Overloads Overrides Function APPEND_TO_FILE(ByVal arrBytes() As Byte, ByVal intProfileID As Integer, ByVal strApplicationVar As String) As Boolean
-			Return False
+			Return MyBase.APPEND_TO_FILE(arrBytes, intProfileID, strApplicationVar)
 		End Function
 
 		<WebMethod(enableSession:=True)> _
@@ -66,7 +70,45 @@ Namespace WebService
 			ByVal strSessionVar As String, _
 			ByRef strErrMsg As String, _
 			ByVal strCreatedByApplication As String) As Integer
-			Return 0
+			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+			Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+			Dim objProfile As clsProfile = GetUserProfile_byID(intUserProfileID)
+			Dim objTable As clsTable = GetTable_byName(objDatabase.SystemTable.cEDOC)
+			Dim blnNew As Boolean = intEDOCID <= 0
+			If blnNew Then
+				' A new document: its external ID from the format unless told otherwise, its metadata
+				' from the record to clone.
+				If Not blnIgnoreAutoNumberFormat Then
+					If strExternalID = "" Then
+						strExternalID = NewExternalID(ExternalIDField())
+					ElseIf Not VALIDATE_EDOC_EXTERNALID(intTypeID, strExternalID, intUserProfileID, strErrMsg) Then
+						Return 0
+					End If
+				End If
+				If strCloneExternalID <> "" Then
+					Dim dtClone As DataTable = GetCloneMetadataProfile(intMDP, strCloneExternalID, objProfile)
+					If dtClone Is Nothing Then
+						strErrMsg = "There is no record " & strCloneExternalID & " to clone."
+						Return 0
+					End If
+					intMDP = CInt(dtClone.Rows(0)("ID"))
+					If intSecurityID <= 0 Then intSecurityID = intConvToInt(dtClone.Rows(0)("SecurityID"))
+				End If
+			Else
+				' A new version: only while no one else has the document checked out.
+				If IS_CHECKED_OUT(intEDOCID, intUserProfileID, strErrMsg) Then Return 0
+			End If
+			intEDOCID = MyBase.SAVE_UPLOADED_FILE(intEDOCID, strExternalID, intTypeID, intMDP, strCloneExternalID, intSecurityID, intUserProfileID, blnIgnoreAutoNumberFormat, _
+			 strSessionVar, strErrMsg, strCreatedByApplication)
+			If intEDOCID = 0 Then Return 0
+			' Filed under its metadata profile and checked in by the saving profile's person.
+			objDatabase.ExecuteByValues("UPDATE " & objDatabase.SQLWord(objTable.Name) & " SET " & objDatabase.SQLWord(objDatabase.SystemField.cMETADATAPROFILEID) & " = COALESCE(" & _
+			 objDatabase.ParameterName("p0") & ", " & objDatabase.SQLWord(objDatabase.SystemField.cMETADATAPROFILEID) & "), " & objDatabase.SQLWord(objDatabase.SystemField.cCHECKEDOUT) & _
+			 " = 0, " & objDatabase.SQLWord(objDatabase.SystemField.cCHECKEDINPERSONID) & " = " & objDatabase.ParameterName("p1") & " WHERE ID = " & objDatabase.ParameterName("p2"), _
+			 New Object() {If(intMDP > 0, CType(intMDP, Object), Nothing), PersonID(objProfile), intEDOCID}, Nothing)
+			Dim eMethod As clsDBConstants.Methods = If(blnNew, clsDBConstants.Methods.cADD, clsDBConstants.Methods.cMODIFY)
+			If IsAudited(objTable, eMethod) Then CreateAuditTrailRecord(objTable, objProfile, eMethod, intEDOCID, GET_EDOC_EXTERNALID(intEDOCID), Nothing, strCreatedByApplication)
+			Return intEDOCID
 		End Function
 
 		<WebMethod(enableSession:=True)> _
@@ -74,14 +116,40 @@ Namespace WebService
 		ByVal strFileName As String, _
 		ByVal intProfileID As Integer, _
 		ByRef strCheckedOutMsg As String) As DataSet
-			Return Nothing
+			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+			' The documents of that file name the profile may see; the message when one is checked out.
+			Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+			Dim objProfile As clsProfile = GetUserProfile_byID(intProfileID)
+			Dim dtDocuments As DataTable = objDatabase.GetDataTableByValues("SELECT ID, ExternalID, FileName, SecurityID, TypeID, " & objDatabase.SQLWord(objDatabase.SystemField.cMETADATAPROFILEID) & _
+			 ", " & objDatabase.SQLWord(objDatabase.SystemField.cCHECKEDOUT) & ", " & objDatabase.SQLWord(objDatabase.SystemField.cLASTCHECKOUTPERSONID) & ", " & _
+			 objDatabase.SQLWord(objDatabase.SystemField.cLASTCHECKOUTTIME) & " FROM " & objDatabase.SQLWord(objDatabase.SystemTable.cEDOC) & " WHERE FileName = " & objDatabase.ParameterName("p0"), _
+			 New Object() {strFileName})
+			For Each objRow As DataRow In dtDocuments.Select()
+				If intConvToInt(objRow("SecurityID")) > 0 AndAlso Not objProfile.HasAccess(CInt(objRow("SecurityID"))) Then
+					dtDocuments.Rows.Remove(objRow)
+				ElseIf strCheckedOutMsg = "" Then
+					strCheckedOutMsg = CheckedOutMessage(objRow, objProfile)
+				End If
+			Next
+			dtDocuments.TableName = objDatabase.SystemTable.cEDOC
+			Dim objDS As New DataSet
+			objDS.Tables.Add(dtDocuments)
+			Return objDS
 		End Function
 
 		<WebMethod(enableSession:=True)> _
 		Public Function CHECKOUT( _
 		ByVal intEDOCID As Integer, _
 		ByVal intProfileID As Integer) As String
-			Return Nothing
+			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+			' Empty when the profile's person now holds the document; else who holds it.
+			Dim strMessage As String = ""
+			If IS_CHECKED_OUT(intEDOCID, intProfileID, strMessage) Then Return strMessage
+			Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+			objDatabase.ExecuteByValues("UPDATE " & objDatabase.SQLWord(objDatabase.SystemTable.cEDOC) & " SET " & objDatabase.SQLWord(objDatabase.SystemField.cCHECKEDOUT) & " = 1, " & _
+			 objDatabase.SQLWord(objDatabase.SystemField.cLASTCHECKOUTPERSONID) & " = " & objDatabase.ParameterName("p0") & ", " & objDatabase.SQLWord(objDatabase.SystemField.cLASTCHECKOUTTIME) & _
+			 " = " & objDatabase.ParameterName("p1") & " WHERE ID = " & objDatabase.ParameterName("p2"), New Object() {PersonID(GetUserProfile_byID(intProfileID)), Now, intEDOCID}, Nothing)
+			Return ""
 		End Function
 
 		<WebMethod(enableSession:=True)> _
@@ -89,13 +157,19 @@ Namespace WebService
 		ByVal intEDOCID As Integer, _
 		ByVal intProfileID As Integer, _
 		ByRef strCheckedOutMsg As String) As Boolean
-			Return False
+			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+			' Checked out by another person than the profile's.
+			Dim objDR As DataRow = ObjectDBCommands.FirstRow(GetDatabaseObject().GetItem(GetDatabaseObject().SystemTable.cEDOC, intEDOCID))
+			If objDR Is Nothing Then Return False
+			strCheckedOutMsg = CheckedOutMessage(objDR, GetUserProfile_byID(intProfileID))
+			Return strCheckedOutMsg <> ""
 		End Function
 
 		<WebMethod(enableSession:=True)> _
 		Public Function GET_EDOC_EXTERNALID( _
 		ByVal intEDOCID As Integer) As String
-			Return Nothing
+			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+			Return CStr(IfNull(GetFieldValue(GetDatabaseObject().SystemTable.cEDOC, GetDatabaseObject().SystemField.cEXTERNALID, intEDOCID), ""))
 		End Function
 
 		<WebMethod(enableSession:=True)> _
@@ -104,7 +178,17 @@ Namespace WebService
 		ByVal strExternalID As String, _
 		ByVal intUserProfileID As Integer, _
 		ByRef strError As String) As Boolean
-			Return False
+			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+			' The value is checked against the auto-number format of the documents' external ID.
+			Dim objField As clsField = ExternalIDField()
+			If objField Is Nothing OrElse objField.AutoNumberFormat Is Nothing Then Return True
+			Dim objMask As New clsMaskObj With {.Field = objField, .Caption = objField.Name, .FormatCaption = objField.AutoNumberFormat.Format, .Value = strExternalID, .SequenceMask = strExternalID}
+			objField.AutoNumberFormat.Validate(Application, objMask, Nothing, Nothing)
+			If TypeOf objMask.ValueAutoNumberError Is clsValueAutoNumberError Then
+				strError = CType(objMask.ValueAutoNumberError, clsValueAutoNumberError).ErrorText
+				Return False
+			End If
+			Return True
 		End Function
 
 		<WebMethod(enableSession:=True)> _
@@ -113,6 +197,9 @@ Namespace WebService
 		ByVal strCloneExternalID As String, _
 		ByVal intUserProfileID As Integer, _
 		ByRef strError As String) As Boolean
+			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+			If GetCloneMetadataProfile(intMDPID, strCloneExternalID, GetUserProfile_byID(intUserProfileID)) IsNot Nothing Then Return True
+			strError = "There is no record " & strCloneExternalID & " to clone."
 			Return False
 		End Function
 
@@ -120,7 +207,9 @@ Namespace WebService
 		Public Function GET_MDPID( _
 		ByVal intEDOCID As Integer, _
 		ByVal intProfileID As Integer) As Integer
-			Return 0
+			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+			Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+			Return intConvToInt(GetFieldValue(objDatabase.SystemTable.cEDOC, objDatabase.SystemField.cMETADATAPROFILEID, intEDOCID))
 		End Function
 
 		<WebMethod(enableSession:=True)> _
@@ -129,16 +218,60 @@ Namespace WebService
 			ByVal strLicenseFile As String, _
 			ByVal strCreatedBy As String, _
 			ByRef strWarningMessage As String) As DataSet
-			Return Nothing
+			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+			' The installation, then a seat of the add-in's licence, then the log on; the profile.
+			Dim objProfile As clsProfile = GetUserProfile()
+			If Not CheckProperInstallation(objProfile, strAppVar, strLicenseFile, strWarningMessage) Then Return Nothing
+			If Not CheckLicense(objProfile, strAppVar, strCreatedBy, strWarningMessage) Then Return Nothing
+			If Not CreateLoginRecord(objProfile, strCreatedBy, strWarningMessage) Then Return Nothing
+			Dim objDS As New DataSet
+			objDS.Tables.Add(GetDatabaseObject().GetItem(GetDatabaseObject().SystemTable.cUSERPROFILE, objProfile.ID))
+			Return objDS
 		End Function
 
 		<WebMethod(enableSession:=True)> _
 		Public Sub DELETE_LICENSE(ByVal intProfileID As [String], ByVal strAppVar As String, ByVal strCreatedBy As String)
+			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+			' The session's seat is freed; the log off is audited.
+			Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(strAppVar), clsLicenceInfo)
+			If objLicenceInfo IsNot Nothing AndAlso objLicenceInfo.Licences.Contains(Session.SessionID) Then objLicenceInfo.Licences.Remove(Session.SessionID)
+			Dim objProfile As clsProfile = GetUserProfile_byID(CInt(intProfileID))
+			If objProfile IsNot Nothing AndAlso IsAudited(Nothing, clsDBConstants.Methods.cDELETE) Then clsAuditTrail.CreateAuditTrailRecord(objProfile, clsAuditTrail.enumAuditType.LOGOFF, strCreatedBy)
 		End Sub
 
 		<WebMethod(enableSession:=True)> _
 		Public Function REFRESH_LICENSE() As Integer
-			Return 0
+			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
+			' The session's seat of the add-in's licence acts again; Expired when it holds none.
+			Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(clsSystemLicenceInfo.cBUTTON), clsLicenceInfo)
+			If objLicenceInfo Is Nothing OrElse Not objLicenceInfo.Licences.Contains(Session.SessionID) Then Return Capture.enumLicenseStatus.Expired
+			objLicenceInfo.Licences(Session.SessionID).LastAction = DateTime.Now
+			Return Capture.enumLicenseStatus.Current
+		End Function
+
+		''' <summary>The documents' external ID field, as the record mask names it.</summary>
+		Private Function ExternalIDField() As clsField
+			Return GetTable_byName(GetDatabaseObject().SystemTable.cEDOC).Fields("ExternalID")
+		End Function
+
+		''' <summary>The next value of the field's auto-number format; empty when it has none.</summary>
+		Private Function NewExternalID(ByVal objField As clsField) As String
+			If objField Is Nothing OrElse objField.AutoNumberFormat Is Nothing Then Return ""
+			Dim objFormat As clsAutoNumberFormat = objField.AutoNumberFormat
+			Dim objMask As New clsMaskObj With {.Field = objField, .SequenceMask = objFormat.CreateMask()}
+			objFormat.Generate(Application, objMask, GetTable_byName(GetDatabaseObject().SystemTable.cEDOC), Nothing, Nothing)
+			Return objMask.Value
+		End Function
+
+		''' <summary>Who holds the document, when that is another person than the profile's; else empty.</summary>
+		Private Function CheckedOutMessage(ByVal objRow As DataRow, ByVal objProfile As clsProfile) As String
+			If Not CBool(IfNull(objRow("CheckedOut"), False)) OrElse intConvToInt(objRow("LastCheckOutPersonID")) = PersonID(objProfile) Then Return ""
+			Dim objPerson As clsPerson = clsPerson.GetItem(intConvToInt(objRow("LastCheckOutPersonID")), GetDatabaseObject())
+			Return "The document is checked out by " & If(objPerson Is Nothing, "another user", objPerson.Name) & " since " & CDate(objRow("LastCheckOutTime")).ToString("g") & "."
+		End Function
+
+		Private Shared Function PersonID(ByVal objProfile As clsProfile) As Integer
+			Return If(objProfile Is Nothing OrElse objProfile.Person Is Nothing, 0, objProfile.Person.ID)
 		End Function
 
 	End Class

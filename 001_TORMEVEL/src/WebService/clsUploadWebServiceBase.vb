@@ -74,6 +74,18 @@ Namespace WebService
             End Try
         End Function
 
+        ''' <summary>
+        ''' The metadata profile with that external ID, of the type of the metadata profile
+        ''' intMDPID, when the profile may see it (its ID and SecurityID); Nothing when there is none.
+        ''' </summary>
+        Protected Function GetCloneMetadataProfile(ByVal intMDPID As Integer, ByVal strCloneExternalID As String, ByVal objProfile As clsProfile) As DataTable
+            Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+            Dim dtRows As DataTable = objDatabase.GetDataTableByValues("SELECT ID, SecurityID FROM " & objDatabase.SQLWord(cnstrMetadataProfileTableName) & " WHERE ExternalID = " & _
+             objDatabase.ParameterName("p0") & " AND TypeID = " & objDatabase.ParameterName("p1"), New Object() {strCloneExternalID, GetTypeID(cnstrMetadataProfileTableName, intMDPID)})
+            If dtRows.Rows.Count = 0 OrElse (intConvToInt(dtRows.Rows(0)("SecurityID")) > 0 AndAlso Not objProfile.HasAccess(CInt(dtRows.Rows(0)("SecurityID")))) Then Return Nothing
+            Return dtRows
+        End Function
+
     End Class
 
 End Namespace

@@ -973,10 +973,15 @@ Namespace WebService
         ''' Verify details of client making the call
         '''</summary>
         Protected Function ValidateRequest() As Boolean
+            Return ValidateRequest(Strict)
+        End Function
+
+        ''' <summary>The check above, for services that read the strict setting themselves.</summary>
+        Protected Friend Shared Function ValidateRequest(ByVal blnStrict As Boolean) As Boolean
             ' A request signed by a known user passes; an unsigned one only when not strict.
             Dim objContext As SoapContext = RequestSoapContext.Current
             If objContext IsNot Nothing AndAlso IsMessageSigned(objContext) Then Return GetTokenUserName() <> ""
-            Return Not Strict
+            Return Not blnStrict
         End Function
 
         Protected Function ValidateClient() As Boolean
@@ -1001,7 +1006,7 @@ Namespace WebService
         ''' so if this returns an empty string, we have either a
         ''' bug or a hacker.
         ''' </remarks>
-        Protected Function GetTokenUserName() As String
+        Protected Friend Shared Function GetTokenUserName() As String
             Dim objContext As SoapContext = RequestSoapContext.Current
             If objContext Is Nothing Then Return ""
             Dim objToken As UsernameToken = GetBodySigningToken(objContext)
@@ -1035,7 +1040,7 @@ Namespace WebService
         ' .* if bitten by something funny, check the version numbers match those in web.config:
         ' assembly="Microsoft.Web.Services2, Version=2.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35" />
         '**************************************************************
-        Protected Function IsMessageSigned(ByVal objContext As SoapContext) As Boolean
+        Protected Friend Shared Function IsMessageSigned(ByVal objContext As SoapContext) As Boolean
             Return GetBodySigningToken(objContext) IsNot Nothing
         End Function
 
@@ -1043,7 +1048,7 @@ Namespace WebService
         ''' Step 3 of the sequence above. The signer is returned as a WSE 2.0 UsernameToken, not a
         ''' general security token.
         ''' </summary>
-        Protected Function GetBodySigningToken(ByVal objRequestContext As SoapContext) As UsernameToken
+        Protected Friend Shared Function GetBodySigningToken(ByVal objRequestContext As SoapContext) As UsernameToken
             For Each objSignature As MessageSignature In objRequestContext.Security.Elements.OfType(Of MessageSignature)()
                 If (objSignature.SignatureOptions And SignatureOptions.IncludeSoapBody) <> 0 AndAlso TypeOf objSignature.SigningToken Is UsernameToken Then
                     Return CType(objSignature.SigningToken, UsernameToken)
