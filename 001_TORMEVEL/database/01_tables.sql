@@ -22,7 +22,8 @@ CREATE TABLE UserProfile (
   IsDefault BIT NOT NULL DEFAULT 0,
   SecurityGroupID INT NULL,
   PersonID INT NULL,
-  NominatedSecurityID INT NULL
+  NominatedSecurityID INT NULL,
+  TacitLastSignIn DATETIME NULL
 );
 
 -- Values the application shows or reads by ID (clsSystemVariables).
@@ -404,7 +405,13 @@ CREATE TABLE K1Configuration (
   AdminEmail NVARCHAR(255) NULL,
   InstallDir NVARCHAR(255) NULL,
   ProductSerialNumber NVARCHAR(50) NULL,
-  HelpFile NVARCHAR(255) NULL
+  HelpFile NVARCHAR(255) NULL,
+  TacitRefreshInterval INT NULL,
+  SolicitCurrencyPeriodID INT NULL,
+  SolicitCurrencyPeriodUnit INT NULL,
+  TacitCurrencyPeriodID INT NULL,
+  TacitCurrencyPeriodUnit INT NULL,
+  TacitDefaultWeightingID INT NULL
 );
 
 -- The errors clients report (REPORT_ERROR of the web services).
@@ -626,3 +633,105 @@ CREATE TABLE CaptureQueue (
   [Offset] DOUBLE NULL,
   ContentType NVARCHAR(100) NULL
 );
+
+-- TACIT (TACIT.asmx): solicitations (questions put to people), the tacit items that answer
+-- them or stand alone, each person's queue of solicitations, the mail lists a solicitation goes
+-- to, and the weightings and currency periods of items.
+CREATE TABLE Period (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  Code NVARCHAR(10) NULL
+);
+
+CREATE TABLE Weighting (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL
+);
+
+CREATE TABLE Solicitation (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Subject NVARCHAR(255) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  Details TEXT NULL,
+  People NVARCHAR(1000) NULL,
+  Organizations NVARCHAR(1000) NULL,
+  Products NVARCHAR(1000) NULL,
+  Keywords NVARCHAR(1000) NULL,
+  WeightingID INT NULL,
+  CurrencyDate DATETIME NULL,
+  CreatedDate DATETIME NULL,
+  LastModifiedDate DATETIME NULL,
+  CreatorPersonID INT NULL,
+  IsDraft BIT NOT NULL DEFAULT 0
+);
+
+CREATE TABLE Tacit (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Subject NVARCHAR(255) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  Details TEXT NULL,
+  People NVARCHAR(1000) NULL,
+  Organizations NVARCHAR(1000) NULL,
+  Products NVARCHAR(1000) NULL,
+  Keywords NVARCHAR(1000) NULL,
+  WeightingID INT NULL,
+  CurrencyDate DATETIME NULL,
+  CreatedDate DATETIME NULL,
+  LastModifiedDate DATETIME NULL,
+  CreatorPersonID INT NULL,
+  SolicitationID INT NULL,
+  IsVisible BIT NOT NULL DEFAULT 1,
+  IsModified BIT NOT NULL DEFAULT 0
+);
+
+CREATE TABLE TkQueue (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Subject NVARCHAR(255) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL,
+  PersonID INT NULL,
+  SolicitationID INT NULL,
+  IsRead BIT NOT NULL DEFAULT 0,
+  IsVisible BIT NOT NULL DEFAULT 1,
+  Replied BIT NOT NULL DEFAULT 0,
+  LastModifiedDate DATETIME NULL
+);
+
+CREATE TABLE MailList (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  ExternalID NVARCHAR(50) NULL,
+  Name NVARCHAR(100) NULL,
+  SecurityID INT NULL,
+  TypeID INT NULL
+);
+
+CREATE TABLE LinkMailListPerson (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  MailListID INT NOT NULL,
+  PersonID INT NOT NULL
+);
+
+CREATE TABLE LinkSolicitationMailList (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  SolicitationID INT NOT NULL,
+  MailListID INT NOT NULL
+);
+
+-- The tacit items as the TACIT lists give them (TACIT.asmx's cCOL_TACIT_ column names).
+CREATE VIEW TacitItem AS
+  SELECT t.ID, t.Subject, t.Details, t.CreatorPersonID, p.Name AS Author, t.CreatedDate AS `Date`, t.ExternalID, t.Keywords,
+    t.Organizations, t.People, t.Products, w.ExternalID AS WeightingExternalID, t.LastModifiedDate, t.CurrencyDate, t.CreatedDate,
+    t.SecurityID, t.WeightingID, t.IsModified, t.SolicitationID, s.LastModifiedDate AS SolLastModified, t.IsVisible
+  FROM Tacit t LEFT JOIN Person p ON p.ID = t.CreatorPersonID LEFT JOIN Weighting w ON w.ID = t.WeightingID
+    LEFT JOIN Solicitation s ON s.ID = t.SolicitationID;

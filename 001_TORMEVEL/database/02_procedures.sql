@@ -146,4 +146,82 @@ BEGIN
   SELECT * FROM AutoNumberFormat ORDER BY ID;
 END //
 
+-- TACIT (TACIT.asmx). A person sees the solicitations queued for them and those they put;
+-- with UseDate only those still current at CurrentDate. (Parameters are named as the callers
+-- name them; columns are qualified, since a parameter hides a column of its name.)
+CREATE PROCEDURE SPTkSolicitations_GetList(IN PersonID INT, IN UseDate BIT, IN CurrentDate DATETIME)
+BEGIN
+  SELECT s.ID, s.Subject, s.Details, s.CreatorPersonID, p.Name AS Author,
+    (SELECT COUNT(*) FROM Tacit t WHERE t.SolicitationID = s.ID AND t.IsVisible = 1) AS Replies, s.CreatedDate AS `Date`,
+    s.IsDraft AS isDraft, s.ExternalID, s.Keywords, s.Organizations, s.People, s.Products, w.ExternalID AS WeightingExternalID,
+    s.LastModifiedDate, s.CurrencyDate, s.CreatedDate, s.SecurityID, s.WeightingID, q.ID AS QueueID, q.IsRead AS isRead
+  FROM Solicitation s LEFT JOIN Person p ON p.ID = s.CreatorPersonID LEFT JOIN Weighting w ON w.ID = s.WeightingID
+    LEFT JOIN TkQueue q ON q.SolicitationID = s.ID AND q.PersonID = PersonID
+  WHERE ((q.ID IS NOT NULL AND q.IsVisible = 1) OR s.CreatorPersonID = PersonID)
+    AND (UseDate = 0 OR s.CurrencyDate IS NULL OR s.CurrencyDate >= CurrentDate)
+  ORDER BY s.CreatedDate DESC, s.ID DESC;
+END //
+
+CREATE PROCEDURE SPTkSolicitation_Visible(IN QueueID INT, IN Visible BIT)
+BEGIN
+  UPDATE TkQueue q SET q.IsVisible = Visible, q.LastModifiedDate = NOW() WHERE q.ID = QueueID;
+END //
+
+CREATE PROCEDURE SPTkTacit_User_GetList(IN PersonID INT, IN UseDate BIT, IN CurrentDate DATETIME)
+BEGIN
+  SELECT i.* FROM TacitItem i WHERE i.IsVisible = 1 AND (UseDate = 0 OR i.CurrencyDate IS NULL OR i.CurrencyDate >= CurrentDate)
+  ORDER BY i.CreatedDate DESC, i.ID DESC;
+END //
+
+CREATE PROCEDURE SPTkTacit_Responses_GetList(IN SolicitationID INT, IN UseDate BIT, IN CurrentDate DATETIME)
+BEGIN
+  SELECT i.* FROM TacitItem i WHERE i.SolicitationID = SolicitationID AND i.IsVisible = 1
+    AND (UseDate = 0 OR i.CurrencyDate IS NULL OR i.CurrencyDate >= CurrentDate) ORDER BY i.CreatedDate, i.ID;
+END //
+
+-- The replies to every solicitation the person put.
+CREATE PROCEDURE SPTkUserSolicitations_Responses_GetList(IN PersonID INT, IN UseDate BIT, IN CurrentDate DATETIME)
+BEGIN
+  SELECT i.* FROM TacitItem i JOIN Solicitation s ON s.ID = i.SolicitationID
+  WHERE s.CreatorPersonID = PersonID AND i.IsVisible = 1 AND (UseDate = 0 OR i.CurrencyDate IS NULL OR i.CurrencyDate >= CurrentDate)
+  ORDER BY i.CreatedDate, i.ID;
+END //
+
+CREATE PROCEDURE SPTkTacit_Visible(IN TacitID INT, IN Visible BIT)
+BEGIN
+  UPDATE Tacit t SET t.IsVisible = Visible, t.LastModifiedDate = NOW() WHERE t.ID = TacitID;
+END //
+
+CREATE PROCEDURE SPTkQueue_User_GetList(IN SolicitationID INT)
+BEGIN
+  SELECT q.ID AS QueueID, q.PersonID, p.Name AS Author, q.Subject, q.IsRead AS isRead, q.Replied, q.IsVisible, q.SecurityID, q.ExternalID
+  FROM TkQueue q LEFT JOIN Person p ON p.ID = q.PersonID WHERE q.SolicitationID = SolicitationID ORDER BY q.ID;
+END //
+
+CREATE PROCEDURE SPTkQueue_Solicitation_Read(IN QueueID INT, IN IsRead BIT)
+BEGIN
+  UPDATE TkQueue q SET q.IsRead = IsRead, q.LastModifiedDate = NOW() WHERE q.ID = QueueID;
+END //
+
+-- A solicitation sent to a mail list: the link, and a queue item for each member not queued yet.
+CREATE PROCEDURE SPTkQueue_SolicitationMailList_Insert(IN SolicitationID INT, IN MailListID INT)
+BEGIN
+  INSERT INTO LinkSolicitationMailList (SolicitationID, MailListID) VALUES (SolicitationID, MailListID);
+  INSERT INTO TkQueue (Subject, SecurityID, PersonID, SolicitationID, LastModifiedDate)
+    SELECT s.Subject, s.SecurityID, l.PersonID, s.ID, NOW() FROM Solicitation s JOIN LinkMailListPerson l ON l.MailListID = MailListID
+    WHERE s.ID = SolicitationID AND NOT EXISTS (SELECT 1 FROM TkQueue q WHERE q.SolicitationID = s.ID AND q.PersonID = l.PersonID);
+END //
+
+-- A changed solicitation is news again to everyone it is queued for.
+CREATE PROCEDURE SPTkQueue_SolicitationMailList_Update(IN SolicitationID INT)
+BEGIN
+  UPDATE TkQueue q JOIN Solicitation s ON s.ID = q.SolicitationID SET q.Subject = s.Subject, q.IsRead = 0, q.LastModifiedDate = NOW()
+  WHERE q.SolicitationID = SolicitationID;
+END //
+
+CREATE PROCEDURE SPTkQueue_Replied_Update(IN SolicitationID INT, IN PersonID INT)
+BEGIN
+  UPDATE TkQueue q SET q.Replied = 1, q.LastModifiedDate = NOW() WHERE q.SolicitationID = SolicitationID AND q.PersonID = PersonID;
+END //
+
 DELIMITER ;

@@ -137,3 +137,12 @@ INSERT INTO AutoFill (ID, Name, FillType, AutoNumberFormatID, AutoFillValue) VAL
 INSERT INTO Field (ID, Name, TableID, DataType, Length, SortOrder, ForeignTableID, AutoFillID) VALUES
   (168, 'ExternalID', 6, 12, 50, 8, NULL, 5), (169, 'MetadataProfileID', 6, 8, 4, 9, 5, NULL), (170, 'CheckedOut', 6, 2, 1, 10, NULL, NULL);
 UPDATE `Table` SET Audit = 1 WHERE ID = 6;
+
+-- TACIT: currency periods, weightings, its settings and a mail list of the people asked.
+INSERT INTO Period (ID, Name, Code) VALUES (1, 'Days', 'd'), (2, 'Months', 'm');
+INSERT INTO Weighting (ID, ExternalID, Name) VALUES (1, 'NORMAL', 'Normal'), (2, 'HIGH', 'High');
+UPDATE K1Configuration SET TacitRefreshInterval = 5, SolicitCurrencyPeriodID = 1, SolicitCurrencyPeriodUnit = 14,
+  TacitCurrencyPeriodID = 2, TacitCurrencyPeriodUnit = 6, TacitDefaultWeightingID = 1;
+INSERT INTO Person (ID, Name, EmployeeNumber, IsActive) VALUES (2, 'Records Clerk', 'P-0002', 1);
+INSERT INTO MailList (ID, Name) VALUES (1, 'Records office');
+INSERT INTO LinkMailListPerson (MailListID, PersonID) VALUES (1, 1), (1, 2);

@@ -380,6 +380,10 @@ Public Class clsProfile
 		Dim objLink As clsLinkSecurityGroupTable
 		Dim strTableType As String
 
+		' As HasAccess: an administrator sees every record, other profiles those no security restricts.
+		If m_blnIsAdministrator Then Return ""
+		Return "SecurityID IS NULL"
+
 		For Each objLink In clsLinkSecurityGroupTable.GetList(m_objSecurityGroup, m_objDatabase)
 
 		Next

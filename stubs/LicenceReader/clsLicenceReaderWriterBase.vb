@@ -13,4 +13,11 @@ Public Class clsLicenceReaderWriterBase
         Return False
     End Function
 
+    ''' <summary>Would give the number of mailboxes the licence of strApplicationVariable allows; refuses.</summary>
+    Public Shared Function CheckLicenceMailboxes(ByVal strApplicationVariable As String, ByRef intNumberOfMailBoxes As Integer, ByRef strErrorMessage As String) As Boolean
+        intNumberOfMailBoxes = 0
+        strErrorMessage = cstrNO_LICENCE_READER
+        Return False
+    End Function
+
 End Class

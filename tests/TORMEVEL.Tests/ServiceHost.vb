@@ -47,6 +47,9 @@ Public Class ServiceHost
         Loop
     End Sub
 
+    ''' <summary>The session of the host's one client, as a client that keeps its session cookie has.</summary>
+    Private ReadOnly m_objSession As SessionState.IHttpSessionState = PageRequest.NewSession()
+
     ''' <summary>The body and SOAP action of the last request answered.</summary>
     Private m_arrLastBody() As Byte
     Private m_strLastAction As String
@@ -59,7 +62,7 @@ Public Class ServiceHost
         Dim objWorker As New PostedRequest(objListenerContext.Request.Url.AbsolutePath, objListenerContext.Request.Url.Query, objListenerContext.Request.HttpMethod, _
          objListenerContext.Request.Headers, objBody.ToArray())
         Dim objContext As New HttpContext(objWorker)
-        SessionState.SessionStateUtility.AddHttpSessionStateToContext(objContext, PageRequest.NewSession())
+        SessionState.SessionStateUtility.AddHttpSessionStateToContext(objContext, m_objSession)
         HttpContext.Current = objContext
         Try
             Dim objHandler As IHttpHandler = CType(GetType(WebServiceHandlerFactory).GetMethod("CoreGetHandler", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke( _

@@ -1029,6 +1029,40 @@ Namespace WebService
 
 #End Region
 
+#Region "Row helpers"
+
+        ''' <summary>A new row of the table with the values; its ID, or 0 with strErrorMessage.</summary>
+        Protected Function AddRow(ByVal strTable As String, ByRef strErrorMessage As String, ByVal ParamArray arrValues() As clsDBParameter) As Integer
+            Try
+                Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+                Dim colValues As New ArrayList
+                Dim strNames As String = String.Join(", ", arrValues.Select(Function(objValue) objDatabase.SQLWord(objValue.Name)))
+                Dim strParameters As String = String.Join(", ", arrValues.Select(Function(objValue) objDatabase.ParameterName("p" & colValues.Add(objValue.Value))))
+                objDatabase.ExecuteByValues("INSERT INTO " & objDatabase.SQLWord(strTable) & " (" & strNames & ") VALUES (" & strParameters & ")", colValues, Nothing)
+                Return objDatabase.ExecuteScalar("SELECT MAX(ID) FROM " & objDatabase.SQLWord(strTable))
+            Catch ex As Exception
+                strErrorMessage = ex.Message
+                Return 0
+            End Try
+        End Function
+
+        ''' <summary>Writes the values into the row with the ID; False, with strErrorMessage, when there is none.</summary>
+        Protected Function UpdateRow(ByVal strTable As String, ByVal intID As Integer, ByRef strErrorMessage As String, ByVal ParamArray arrValues() As clsDBParameter) As Boolean
+            Try
+                Dim objDatabase As clsDatabaseBase = GetDatabaseObject()
+                Dim colValues As New ArrayList
+                Dim strSets As String = String.Join(", ", arrValues.Select(Function(objValue) objDatabase.SQLWord(objValue.Name) & " = " & objDatabase.ParameterName("p" & colValues.Add(objValue.Value))))
+                If objDatabase.ExecuteByValues("UPDATE " & objDatabase.SQLWord(strTable) & " SET " & strSets & " WHERE ID = " & objDatabase.ParameterName("p" & colValues.Add(intID)), colValues, Nothing) > 0 Then Return True
+                strErrorMessage = "There is no row " & intID & " in " & strTable & "."
+                Return False
+            Catch ex As Exception
+                strErrorMessage = ex.Message
+                Return False
+            End Try
+        End Function
+
+#End Region
+
 #Region "Web Service Security Helper Methods"
 
         '--------------------------------------------------------------------
