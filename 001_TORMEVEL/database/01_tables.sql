@@ -735,3 +735,13 @@ CREATE VIEW TacitItem AS
     t.SecurityID, t.WeightingID, t.IsModified, t.SolicitationID, s.LastModifiedDate AS SolLastModified, t.IsVisible
   FROM Tacit t LEFT JOIN Person p ON p.ID = t.CreatorPersonID LEFT JOIN Weighting w ON w.ID = t.WeightingID
     LEFT JOIN Solicitation s ON s.ID = t.SolicitationID;
+
+-- What the database updater reads of a TORMEVEL database: the GLOBAL version of its data
+-- (version_value "V350" is 3.50) and the items view it probes a connection with.
+CREATE TABLE data_version (
+  version_name NVARCHAR(50) NOT NULL PRIMARY KEY,
+  description NVARCHAR(255) NULL,
+  version_value NVARCHAR(20) NULL
+);
+
+CREATE VIEW VW_ARITEMS AS SELECT ID AS TABLE_ID, CAST(ID AS CHAR) AS ITEM_ID FROM `Table`;

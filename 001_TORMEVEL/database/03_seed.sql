@@ -146,3 +146,6 @@ UPDATE K1Configuration SET TacitRefreshInterval = 5, SolicitCurrencyPeriodID = 1
 INSERT INTO Person (ID, Name, EmployeeNumber, IsActive) VALUES (2, 'Records Clerk', 'P-0002', 1);
 INSERT INTO MailList (ID, Name) VALUES (1, 'Records office');
 INSERT INTO LinkMailListPerson (MailListID, PersonID) VALUES (1, 1), (1, 2);
+
+-- The GLOBAL version the database updater reads.
+INSERT INTO data_version (version_name, description, version_value) VALUES ('GLOBAL', 'TORMEVEL', 'V350');

@@ -18,7 +18,7 @@ bash "$root/stubs/sqlserver/start.sh" $load
 dotnet build "$root/001_TORMEVEL/src/TORMEVEL.vbproj" -nologo -v q > "$dir/build.log" 2>&1 || { cat "$dir/build.log"; exit 1; }
 
 bash "$here/stop.sh" --web-only
-fastcgi-mono-server4 --applications=/:"$root/001_TORMEVEL/src" --socket=tcp:127.0.0.1:"$fastcgi" \
+fastcgi-mono-server4 --applications=/:"$root/001_TORMEVEL/src",/TORMEVEL:"$root/001_TORMEVEL/src" --socket=tcp:127.0.0.1:"$fastcgi" \
   > "$dir/fastcgi.log" 2>&1 &
 echo $! > "$dir/fastcgi.pid"
 sed -e "s|@DIR@|$dir|g" -e "s|@PORT@|$port|" -e "s|@FASTCGI@|$fastcgi|" -e "s|@ROOT@|$root/001_TORMEVEL/src|" \

@@ -34,6 +34,7 @@ Public Class clsProfile
 	Private m_blnDisplayTableList As Boolean
 	Private m_blnIsGEMAdmin As Boolean
 	Private m_blnIsCaptureAdmin As Boolean
+	Private m_blnIsRegisteredUserProfile As Boolean
 	Private m_colUserInfo As New Hashtable
 
 
@@ -61,6 +62,7 @@ Public Class clsProfile
 		m_blnDisplayTableList = blnConvToBoo(objDR("DisplayTableList"))
 		m_blnIsGEMAdmin = blnConvToBoo(objDR("IsGEMAdmin"))
 		m_blnIsCaptureAdmin = blnConvToBoo(objDR("IsCaptureAdmin"))
+		m_blnIsRegisteredUserProfile = Not blnConvToBoo(objDR("IsDefault"))
 		m_intSecurityGroupID = intConvToInt(objDR("SecurityGroupID"))
 		m_intPersonID = intConvToInt(objDR("PersonID"))
 		If m_intPersonID > 0 Then m_objPerson = clsPerson.GetItem(m_intPersonID, objDatabase)
@@ -164,6 +166,24 @@ Public Class clsProfile
 	Public ReadOnly Property DisplayTableList() As Boolean
 		Get
 			Return m_blnDisplayTableList
+		End Get
+	End Property
+
+	''' <summary>The tables of the profile's database, by name.</summary>
+	Public ReadOnly Property Tables() As clsTableDictionary
+		Get
+			If m_objDatabase.TableInfo Is Nothing Then
+				m_objDatabase.TableInfo = New clsTableInfo
+				frmLoadApplication.LoadTableInfo(m_objDatabase, m_objDatabase.TableInfo)
+			End If
+			Return m_objDatabase.TableInfo.Tables
+		End Get
+	End Property
+
+	''' <summary>A profile a user logs on with, not the default profile that stands for no one.</summary>
+	Public ReadOnly Property IsRegisteredUserProfile() As Boolean
+		Get
+			Return m_blnIsRegisteredUserProfile
 		End Get
 	End Property
 

@@ -15,6 +15,11 @@ End Enum
 Public Class clsTable
 	Inherits clsDBObjBase
 
+	''' <summary>The words an INSERT ... SELECT of a table's rows is built with.</summary>
+	Public Const cINSERT_INTO As String = "INSERT INTO"
+	Public Const cSELECT_FROM As String = "SELECT"
+
+
 #Region "Local Variables"
 	Private m_intCaptionID As Integer
 	Private m_objCaption As clsCaption

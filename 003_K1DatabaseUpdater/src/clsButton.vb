@@ -29,4 +29,15 @@ Public Class clsButton
 		End If
 
 	End Sub
+
+	''' <summary>The button's caption.</summary>
+	Public Property ButtonText() As String
+		Get
+			Return Text
+		End Get
+		Set(ByVal Value As String)
+			Text = Value
+		End Set
+	End Property
+
 End Class

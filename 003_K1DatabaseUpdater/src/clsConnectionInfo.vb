@@ -13,7 +13,78 @@ Public Class clsConnectionInfo
 	Public Enum enumConnectionType
 		SQLSERVER = 1
 		ORACLE = 2
+		' The names the connection step uses: no type chosen yet, SQL Server, Oracle.
+		enuUnknown = 0
+		enuSQL = SQLSERVER
+		enuOracle = ORACLE
 	End Enum
+
+	''' <summary>No connection yet: for reading the stored GLOBAL and K1 entries.</summary>
+	Public Sub New()
+	End Sub
+
+	''' <summary>
+	''' Parses a stored connection string ("Provider=...;Data Source=...;Initial Catalog=...;User
+	''' Id=...;Password=..."): an Oracle provider (OraOLEDB...) makes it Oracle, any other SQL Server.
+	''' </summary>
+	Public Sub New(ByVal strConnection As String)
+		Dim objBuilder As New System.Data.Common.DbConnectionStringBuilder
+		objBuilder.ConnectionString = strConnection
+		m_strConnectionString = strConnection
+		m_strServerProvider = ConnectionValue(objBuilder, "Provider")
+		m_eConnectionType = If(m_strServerProvider.StartsWith("Ora", StringComparison.OrdinalIgnoreCase), enumConnectionType.ORACLE, enumConnectionType.SQLSERVER)
+		m_strServer = ConnectionValue(objBuilder, "Data Source")
+		m_strDatabaseSource = If(m_eConnectionType = enumConnectionType.ORACLE, m_strServer, ConnectionValue(objBuilder, "Initial Catalog"))
+		m_strUserID = ConnectionValue(objBuilder, "User Id")
+		m_strPassword = ConnectionValue(objBuilder, "Password")
+	End Sub
+
+	Private m_strServer As String
+
+	Private Shared Function ConnectionValue(ByVal objBuilder As System.Data.Common.DbConnectionStringBuilder, ByVal strKey As String) As String
+		Dim objValue As Object = Nothing
+		If objBuilder.TryGetValue(strKey, objValue) Then Return CStr(objValue)
+		Return ""
+	End Function
+
+	Public ReadOnly Property Server() As String
+		Get
+			Return m_strServer
+		End Get
+	End Property
+
+	Public ReadOnly Property Database() As String
+		Get
+			Return m_strDatabaseSource
+		End Get
+	End Property
+
+	Public ReadOnly Property UserID() As String
+		Get
+			Return m_strUserID
+		End Get
+	End Property
+
+	Public ReadOnly Property Password() As String
+		Get
+			Return m_strPassword
+		End Get
+	End Property
+
+	''' <summary>The connection stored under the entry (GLOBAL or K1) in the updater's registry settings; False when there is none.</summary>
+	Public Function GetConnectionInfo(ByVal strEntry As String, ByRef strConnection As String) As Boolean
+		Dim strSetting As String = GetSetting(strEntry)
+		If strSetting = "" OrElse strSetting = "Error" Then Return False
+		strConnection = strSetting
+		Return True
+	End Function
+
+	''' <summary>The type of the connection stored under the entry, and the connection in strConnection.</summary>
+	Public Function GetConnectionType(ByVal strEntry As String, ByRef eConnectionType As enumConnectionType, ByRef strConnection As String) As Boolean
+		If Not GetConnectionInfo(strEntry, strConnection) Then Return False
+		eConnectionType = New clsConnectionInfo(strConnection).ConnectionType
+		Return True
+	End Function
 
 	Public Sub New(ByVal eConnectionType As enumConnectionType, ByVal strServerProvider As String, ByVal strDatabaseSource As String, ByVal strUserID As String, ByVal strPassword As String, ByVal blnChecked As Boolean)
 		' Set member variables

@@ -1,7 +1,12 @@
 Imports K1.clsProfile
 Imports DRMLibrary
 
-Public MustInherit Class clsDB
+''' <summary>
+''' The updater's database: TORMEVEL's database object for the connection, in one transaction. A
+''' clsDB made with New() builds and tests a connection first (the connection step); GetInstance
+''' gives the SQL Server or Oracle one for a connection.
+''' </summary>
+Public Class clsDB
 
 #Region "Class Level Variables"
 
@@ -9,7 +14,13 @@ Public MustInherit Class clsDB
 	Protected m_objK1DB As TORMEVEL.clsDatabaseBase
 	Protected m_objDRMDB As clsDRMDB
 	Protected m_objConnectionInfo As clsConnectionInfo
+	Protected m_objTransaction As TORMEVEL.clsTransaction
 
+	''' <summary>Where a connection is built from: a stored entry, or the [TEMP] database of temp.ini.</summary>
+	Public Enum enumDatabaseSources
+		[GLOBAL]
+		enuTemp
+	End Enum
 #End Region
 
 #Region "Properties"
@@ -45,10 +56,13 @@ Public MustInherit Class clsDB
 
 #Region "Constructors"
 
-	Public Sub New(ByVal objK1ConnectionInfo As clsConnectionInfo)
+	Public Sub New()
+	End Sub
 
+	Public Sub New(ByVal objK1ConnectionInfo As clsConnectionInfo)
 		' Initialize K1DB and connect to it
-		m_objK1DB = TORMEVEL.clsDatabaseBase.GetInstance(objK1ConnectionInfo.DatabaseSource, objK1ConnectionInfo.ConnectionString)
+		m_objConnectionInfo = objK1ConnectionInfo
+		m_objK1DB = TORMEVEL.clsDatabaseBase.GetInstance(CType(objK1ConnectionInfo.ConnectionType, TORMEVEL.clsDatabaseBase.enumDatabaseType), objK1ConnectionInfo.ConnectionString)
 
 		BeginTransaction()
 
@@ -68,13 +82,14 @@ Public MustInherit Class clsDB
 
 	Public Shadows Sub BeginTransaction()
 		' Start the transaction for K1
-		m_objK1DB.BeginTransaction()
+		m_objTransaction = m_objK1DB.BeginTransaction()
 
 	End Sub
 
 	Public Sub EndTransaction(ByVal blnCommit As Boolean)
 		' End the transaction for K1
-		m_objK1DB.EndTransaction(blnCommit)
+		m_objK1DB.EndTransaction(m_objTransaction, blnCommit)
+		m_objTransaction = Nothing
 
 	End Sub
 
@@ -91,7 +106,7 @@ Public MustInherit Class clsDB
 
 	Public Sub ReloadTableInfo()
 		' Force the table references to reload
-		m_objK1DB.LoadTableInfo()
+		TORMEVEL.frmLoadApplication.LoadTableInfo(m_objK1DB, m_objK1DB.TableInfo)
 	End Sub
 
 	' GetDataTableBySQL()
@@ -105,7 +120,7 @@ Public MustInherit Class clsDB
 
 		Try
 			' Execute the SELECT statement
-			m_objK1DB.Execute(strSQL, objDR)
+			objDR = m_objK1DB.GetDataTableBySQL(strSQL, m_objTransaction).CreateDataReader()
 
 			' Build a datatable from that reader
 			dtResults = New DataTable
@@ -142,7 +157,65 @@ Public MustInherit Class clsDB
 	End Function
 
 	Public Sub ExecuteSQL(ByVal strSQL As String)
-		m_objK1DB.Execute(strSQL)
+		m_objK1DB.ExecuteSQL(strSQL, m_objTransaction)
+	End Sub
+
+	''' <summary>The rows of a SELECT (GetDataTableBySQL under the name the connection step uses).</summary>
+	Public Function GetDataTable(ByVal strSQL As String) As DataTable
+		Return GetDataTableBySQL(strSQL)
+	End Function
+
+	''' <summary>
+	''' The .NET connection string of a stored connection (its OLE DB Provider and Persist Security
+	''' Info left out).
+	''' </summary>
+	Public Function BuildConNet(ByVal strConnection As String, ByVal eSource As enumDatabaseSources) As String
+		Dim objBuilder As New System.Data.Common.DbConnectionStringBuilder
+		objBuilder.ConnectionString = strConnection
+		objBuilder.Remove("Provider")
+		objBuilder.Remove("Persist Security Info")
+		Return objBuilder.ConnectionString
+	End Function
+
+	''' <summary>The .NET connection string of the [TEMP] database that the connection step wrote into temp.ini.</summary>
+	Public Function BuildConNet(ByVal eSource As enumDatabaseSources) As String
+		Dim strFile As String = IO.Path.Combine(CurDir(), "temp.ini")
+		If Not IO.File.Exists(strFile) Then Return ""
+		Dim strLine As String = IO.File.ReadAllLines(strFile).FirstOrDefault(Function(s) s.StartsWith(clsDatabase.eKey.SystemSpecificSetup.ToString & "="))
+		If strLine Is Nothing Then Return ""
+		Return BuildConNet(strLine.Substring(strLine.IndexOf("="c) + 1), eSource)
+	End Function
+
+	''' <summary>
+	''' Opens the connection of the type given and probes it; True when it answers. This clsDB then
+	''' works on that connection.
+	''' </summary>
+	Public Function TestConnection(ByVal strConnection As String, ByVal eConnectionType As clsConnectionInfo.enumConnectionType, ByVal blnSilentMode As Boolean) As Boolean
+		Try
+			Dim objDB As clsDB = GetInstance(New clsConnectionInfo(eConnectionType, "", strConnection))
+			objDB.TestConnection(strConnection)
+			m_objK1DB = objDB.K1DB
+			m_objConnectionInfo = objDB.ConnectionInfo
+			m_objTransaction = objDB.m_objTransaction
+			Return True
+		Catch ex As Exception
+			Return False
+		End Try
+	End Function
+
+	''' <summary>
+	''' The logins the new system tables are used with. This database's users log on through
+	''' TORMEVEL's own profiles, so there are no server logins to make.
+	''' </summary>
+	Public Sub EstablishDynamicLogins()
+	End Sub
+
+	''' <summary>Commits the work done and closes the connection.</summary>
+	Public Sub Dispose()
+		If m_objK1DB Is Nothing Then Exit Sub
+		If m_objTransaction IsNot Nothing Then EndTransaction(True)
+		m_objK1DB.Dispose()
+		m_objK1DB = Nothing
 	End Sub
 
 #End Region
@@ -150,8 +223,52 @@ Public MustInherit Class clsDB
 #Region "Public Function Procedures"
 
 	Public Function GetCurrentDBVersion() As Integer
-		Return m_objK1DB.GetCurrentDBVersion(m_objDRMDB)
+		Return m_objK1DB.GetDatabaseVersion(m_objTransaction)
 	End Function
+
+	''' <summary>The database's type, as the scripts and the silent mode name it.</summary>
+	Public ReadOnly Property DBType() As DBTypeEnum
+		Get
+			Return CType(GetDBType(), DBTypeEnum)
+		End Get
+	End Property
+
+	''' <summary>The database's type, as TORMEVEL names it.</summary>
+	Public ReadOnly Property Type() As TORMEVEL.clsDatabaseBase.enumDatabaseType
+		Get
+			Return GetDBType()
+		End Get
+	End Property
+
+	Public Sub ExecuteNonQuery(ByVal strSQL As String)
+		ExecuteSQL(strSQL)
+	End Sub
+
+	Public Function ExecuteSqlScalar(ByVal strSQL As String) As Object
+		Return m_objK1DB.ExecuteScalar(strSQL, m_objTransaction)
+	End Function
+
+	Public Function GetDataReader(ByVal strSQL As String) As IDataReader
+		Return GetDataTableBySQL(strSQL).CreateDataReader()
+	End Function
+
+	''' <summary>A command on the database's connection, in its transaction.</summary>
+	Public Function CreateCommand(ByVal strSQL As String) As IDbCommand
+		Dim objCommand As IDbCommand = m_objTransaction.Transaction.Connection.CreateCommand()
+		objCommand.Transaction = m_objTransaction.Transaction
+		objCommand.CommandText = strSQL
+		Return objCommand
+	End Function
+
+	''' <summary>The SQL that gives the ID of the table's newest row.</summary>
+	Public Function GetIdentityUpdateSQLStatement(ByVal strTableName As String) As String
+		Return "SELECT MAX(ID) FROM " & m_objK1DB.SQLWord(strTableName)
+	End Function
+
+	''' <summary>Runs a version's update script (Scripts/Version&lt;n&gt;/&lt;database type&gt;/strScriptName).</summary>
+	Public Sub RunUpdateScript(ByVal intVersion As Integer, ByVal strScriptName As String)
+		ExecuteSQL(clsScriptFromFile.ReadScriptFromFile(intVersion, strScriptName, Me))
+	End Sub
 
 	Public Function GetSecurityCode(ByVal objProfile As TORMEVEL.clsProfile) As Integer
 		Return m_objDRMDB.Provider.GetSecurityCode(objProfile.IsRegisteredUserProfile)
@@ -161,11 +278,22 @@ Public MustInherit Class clsDB
 
 #Region "Abstract"
 
-	Public MustOverride Sub TestConnection(ByVal strConnection As String)
-	Public MustOverride Function GetTableConflicts(ByVal arrTables As ArrayList) As DataTable
-	Public MustOverride Function GetSP_ParamName(ByVal strField As String) As String
-	Public MustOverride Sub RenameTable(ByVal strTable As String, ByRef strMessage As String)
-	Public MustOverride Sub RenameField(ByVal strTable As String, ByVal strField As String, ByRef strMessage As String)
+	' A clsDB made with New() has no database of its own type: GetInstance gives the ones that do these.
+	Public Overridable Sub TestConnection(ByVal strConnection As String)
+		Throw New NotSupportedException("TestConnection(String) needs the SQL Server or Oracle clsDB.")
+	End Sub
+	Public Overridable Function GetTableConflicts(ByVal arrTables As ArrayList) As DataTable
+		Throw New NotSupportedException("GetTableConflicts needs the SQL Server or Oracle clsDB.")
+	End Function
+	Public Overridable Function GetSP_ParamName(ByVal strField As String) As String
+		Throw New NotSupportedException("GetSP_ParamName needs the SQL Server or Oracle clsDB.")
+	End Function
+	Public Overridable Sub RenameTable(ByVal strTable As String, ByRef strMessage As String)
+		Throw New NotSupportedException("RenameTable needs the SQL Server or Oracle clsDB.")
+	End Sub
+	Public Overridable Sub RenameField(ByVal strTable As String, ByVal strField As String, ByRef strMessage As String)
+		Throw New NotSupportedException("RenameField needs the SQL Server or Oracle clsDB.")
+	End Sub
 
 #End Region
 

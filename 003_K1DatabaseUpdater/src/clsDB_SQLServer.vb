@@ -12,15 +12,15 @@ Public Class clsDB_SQLServer
 	End Sub
 
 	Public Overrides Sub TestConnection(ByVal strConnection As String)
-		Dim objConnection As OleDbConnection
-		Dim objReader As OleDbDataReader
+		Dim objConnection As SqlConnection
+		Dim objReader As SqlDataReader
 
 		Try
 			' Execute query
-			objConnection = New OleDbConnection(strConnection)
+			objConnection = New SqlConnection(strConnection)
 			objConnection.Open()
 			' Try establishing a connection
-			objReader = New OleDbCommand("SELECT TABLE_ID From VW_ARITEMS WHERE ITEM_ID = '1'", objConnection).ExecuteReader
+			objReader = New SqlCommand("SELECT TABLE_ID From VW_ARITEMS WHERE ITEM_ID = '1'", objConnection).ExecuteReader
 			objReader.Close()
 			objConnection.Close()
 
@@ -69,13 +69,13 @@ Public Class clsDB_SQLServer
 			' Execute the update script
 
 			' Disable all constraints
-			m_objK1DB.Execute("exec sp_MSforeachtable ""ALTER TABLE ? NOCHECK CONSTRAINT all""")
+			m_objK1DB.ExecuteSQL("exec sp_MSforeachtable ""ALTER TABLE ? NOCHECK CONSTRAINT all""")
 
 			strSQL = "sp_RENAME '" & strTable.Replace("'", "''") & "', 'OLD_" & strTable.Replace("'", "''") & "'"
-			m_objK1DB.Execute(strSQL)
+			m_objK1DB.ExecuteSQL(strSQL)
 
 			' Enable all constraints
-			m_objK1DB.Execute("exec sp_MSforeachtable ""ALTER TABLE ? CHECK CONSTRAINT all""")
+			m_objK1DB.ExecuteSQL("exec sp_MSforeachtable ""ALTER TABLE ? CHECK CONSTRAINT all""")
 		Catch objException As Exception
 			strMessage = objException.Message
 		End Try
@@ -87,7 +87,7 @@ Public Class clsDB_SQLServer
 		Try
 			' Execute the update script
 			strSQL = "sp_RENAME '" & strTable.Replace("'", "''") & "." & strField.Replace("'", "''") & "', 'OLD_" & strField.Replace("'", "''") & "', 'COLUMN'"
-			m_objK1DB.Execute(strSQL)
+			m_objK1DB.ExecuteSQL(strSQL)
 		Catch objException As Exception
 			strMessage = objException.Message
 		End Try

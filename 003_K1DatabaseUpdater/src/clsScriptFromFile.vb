@@ -15,7 +15,7 @@ Class clsScriptFromFile
 
         Dim strError As String = vbNullString
 
-        Dim strFilePath As String = App.Path
+        Dim strFilePath As String = AppPath()
 
         'Find the first instance of the scripts directory in the path/ if it is somewhere in the installed dir then reduce the path to this point.
         strFilePath = Left(strFilePath, Math.Max(InStr(strFilePath, m_strScriptPath) - 1, 0))
@@ -31,7 +31,7 @@ Class clsScriptFromFile
                 strFilePath &= m_strOracleFolder
             End If
 
-        ElseIf frmMain.DBType = DBTypeEnum.MSSQLServer Then              'Check if database is Oracle. Note: to test the backup script for SQL Server remove ,'ADVWorks' from the drop down list
+        ElseIf frmMain.DatabaseType = DBTypeEnum.MSSQLServer Then              'Check if database is Oracle. Note: to test the backup script for SQL Server remove ,'ADVWorks' from the drop down list
             strFilePath &= m_strSQLServerFolder
 
         Else                    'Else assume oracle. Insert anything in the alterdb.sql dropdown.
@@ -61,7 +61,7 @@ Class clsScriptFromFile
     End Function
 
 
-    Private Shared Function ReadScriptFromFile(ByVal strFilePath As String) As String
+    Friend Shared Function ReadScriptFromFile(ByVal strFilePath As String) As String
         Dim intArrayIndex As Int32
         Dim strError As String = vbNullString
         Dim objFileReader As System.IO.StreamReader

@@ -65,6 +65,59 @@ Public Class clsStep
         End Set
     End Property
 
+    ''' <summary>The step's control accepts what was entered: the wizard may go on.</summary>
+    Public Function ValidateStep() As Boolean
+        Return m_objControl.ValidateForm() AndAlso m_objControl.CompleteForm()
+    End Function
+
+    ''' <summary>The step is left backwards: its control forgets what it validated.</summary>
+    Public Function ValidatePrevStep() As Boolean
+        m_objControl.UnvalidateForm()
+        Return True
+    End Function
+
+    Public ReadOnly Property BtnNextVisible() As Boolean
+        Get
+            Return True
+        End Get
+    End Property
+
+    ''' <summary>Back shows on every step but the first.</summary>
+    Public ReadOnly Property BtnPrevVisible() As Boolean
+        Get
+            Return m_strPrevStep IsNot Nothing
+        End Get
+    End Property
+
+    Public ReadOnly Property BtnNextEnabled() As Boolean
+        Get
+            Return True
+        End Get
+    End Property
+
+    Public ReadOnly Property BtnPrevEnabled() As Boolean
+        Get
+            Return m_strPrevStep IsNot Nothing
+        End Get
+    End Property
+
+    Public ReadOnly Property BtnNextText() As String
+        Get
+            Return NextButtonText
+        End Get
+    End Property
+
+    ''' <summary>The first control of the step's tab order (the step's control when it has none).</summary>
+    Public ReadOnly Property FirstControl() As Control
+        Get
+            Dim objFirst As Control = m_objControl.GetNextControl(Nothing, True)
+            Do While objFirst IsNot Nothing AndAlso Not objFirst.CanSelect AndAlso objFirst.HasChildren
+                objFirst = objFirst.GetNextControl(Nothing, True)
+            Loop
+            Return If(objFirst, m_objControl)
+        End Get
+    End Property
+
     Public Overridable Overloads Sub Dispose() Implements IDisposable.Dispose
         ' Any error while releasing is ignored, so Dispose never throws.
         On Error GoTo ErrorHandler

@@ -89,6 +89,22 @@ ErrorHandler:
         MyBase.InnerHashtable.Add(key, value)
     End Sub
 
+    ''' <summary>The wizard's first step: none comes before it.</summary>
+    Public Function IsFirst(ByVal key As String) As Boolean
+        Return Item(key).PrevStep Is Nothing
+    End Function
+
+    ''' <summary>The key of the step after this one, which goes back to this one.</summary>
+    Public Function MoveNext(ByVal key As String) As String
+        Dim strNext As String = Item(key).NextStep
+        Item(strNext).PrevStep = key
+        Return strNext
+    End Function
+
+    Public Function MovePrev(ByVal key As String) As String
+        Return Item(key).PrevStep
+    End Function
+
     Public Overloads Function Contains(ByVal key As String) As Boolean
         Return MyBase.InnerHashtable.Contains(key)
     End Function

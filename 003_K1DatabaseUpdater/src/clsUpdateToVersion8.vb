@@ -79,7 +79,7 @@ Public Class clsUpdateToVersion8
         ' loop. An empty KGROUP makes the loop a no-op.
         For Each row As DataRow In dtRS.Rows
 
-            strDesc = GetLabel(Me.m_intBoxTypeID, clsLabels.clsLabelIndex.eGroup, row("ID").ToString)
+            strDesc = GetLabel(Me.m_intBoxTypeID, TORMEVEL.clsLabels.clsLabelIndex.eGroup, row("ID").ToString)
             ' Every group gets the same BOXID and DATACONTROL 1; only NAME varies. The ID is
             ' embedded unquoted, so it must be numeric.
             strSql = "UPDATE KGROUP SET KGROUP.BOXID = " & CStr(Me.m_intBoxTypeID) & ", KGROUP.DATACONTROL = 1 , KGROUP.NAME = '" & Replace(strDesc, "'", "''") & "' WHERE KGROUP.ID = " & CStr(row("ID"))

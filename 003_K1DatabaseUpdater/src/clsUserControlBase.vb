@@ -48,7 +48,13 @@ Public Class clsUserControlBase
 	End Sub
 
 	Public Overridable Function ValidateForm() As Boolean
+		' A step with nothing to enter is valid.
+		Return True
+	End Function
 
+	''' <summary>The step's own work once what was entered is valid (True when there is none); the wizard goes on when it succeeds.</summary>
+	Public Overridable Function CompleteForm() As Boolean
+		Return True
 	End Function
 
 	Public Overridable Sub UnvalidateForm()
@@ -56,7 +62,7 @@ Public Class clsUserControlBase
 	End Sub
 
 	Public Overridable Function SkipStep() As Boolean
-
+		Return False
 	End Function
 
 #End Region

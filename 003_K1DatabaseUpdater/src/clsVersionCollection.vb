@@ -62,6 +62,40 @@ Public Class clsVersionCollection
         MyBase.InnerList.Remove(value)
     End Sub
 
+    ''' <summary>The updates after the database's version, in version order.</summary>
+    Public Function GetUpdates(ByVal intDBVersion As Integer) As ArrayList
+        Dim colUpdates As New ArrayList
+        For Each objUpdate As clsUpdateToVersionBase In MyBase.InnerList
+            If objUpdate.DbVersion > intDBVersion Then colUpdates.Add(objUpdate)
+        Next
+        Return colUpdates
+    End Function
+
+    ''' <summary>The updates after the database's version that touch tables (and so may meet conflicts).</summary>
+    Public Function GetConflictingVersions(ByVal intDBVersion As Integer) As ArrayList
+        Dim colUpdates As New ArrayList
+        For Each objUpdate As clsVersionUpdate In GetUpdates(intDBVersion).OfType(Of clsVersionUpdate)()
+            If objUpdate.Updates.Count > 0 Then colUpdates.Add(objUpdate)
+        Next
+        Return colUpdates
+    End Function
+
+    ''' <summary>The position of the first update after the database's version.</summary>
+    Public Function GetConflictingIndex(ByVal intDBVersion As Integer) As Integer
+        For intLoop As Integer = 0 To Count - 1
+            If Item(intLoop).DbVersion > intDBVersion Then Return intLoop
+        Next
+        Return Count
+    End Function
+
+    ''' <summary>The new names of the conflicting tables of a version (old name to new name).</summary>
+    Public Function GetStrings(ByVal intVersion As Integer) As Hashtable
+        For Each objUpdate As clsVersionUpdate In MyBase.InnerList.OfType(Of clsVersionUpdate)()
+            If objUpdate.Version = intVersion Then Return objUpdate.Strings
+        Next
+        Return Nothing
+    End Function
+
     Public Overloads Sub CopyTo(ByVal array() As clsUpdateToVersionBase, ByVal index As Int32)
         MyBase.InnerList.CopyTo(array, index)
     End Sub

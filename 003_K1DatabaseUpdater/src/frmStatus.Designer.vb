@@ -42,21 +42,15 @@ Partial Class frmStatus
         '
         Me.apbProgress.Anchor = CType(((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Top) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.apbProgress.BarColor1 = System.Drawing.Color.White
-        Me.apbProgress.BarColor2 = System.Drawing.Color.Blue
-        Me.apbProgress.BarDirection = AnimatedProgressBar.AnimatedProgressBar.bdirection.LeftToRight
-        Me.apbProgress.BarType = AnimatedProgressBar.AnimatedProgressBar.bartype.Normal
-        Me.apbProgress.BrushStyle = System.Drawing.Drawing2D.LinearGradientMode.Vertical
-        Me.apbProgress.DefaultText = """Stop"" or ""Play"" me..."
-        Me.apbProgress.ForeColor = System.Drawing.Color.Black
+        Me.apbProgress.BackColor = System.Drawing.Color.White
+        Me.apbProgress.ForeColor = System.Drawing.Color.Blue
+        Me.apbProgress.Motion = AnimatedProgressBar.AnimatedProgressBar.enumdirectionType.LEFT_TO_RIGHT
+        Me.apbProgress.ShapeToDraw = AnimatedProgressBar.AnimatedProgressBar.enumElementStyle.SLIDER
         Me.apbProgress.Location = New System.Drawing.Point(8, 32)
-        Me.apbProgress.MaxValue = 100
         Me.apbProgress.Name = "apbProgress"
-        Me.apbProgress.ShowPercentages = True
         Me.apbProgress.Size = New System.Drawing.Size(408, 24)
         Me.apbProgress.TabIndex = 4
         Me.apbProgress.Text = Nothing
-        Me.apbProgress.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'frmStatus
         '

@@ -23,6 +23,34 @@ Public Class frmWizard
 
     End Sub
 
+    ''' <summary>The wizard started with the command line's arguments (what the silent mode did not take).</summary>
+    Public Sub New(ByVal strArguments As String)
+        Me.New(False)
+        frmMain = Me
+        Me.Text = g_strTitle
+    End Sub
+
+    ''' <summary>The steps in their order, each with its control.</summary>
+    Private Sub CreateSteps()
+        clsSteps.cWELCOME = "Welcome"
+        clsSteps.cURL = "Web service"
+        clsSteps.cCONNECTION = "Database"
+        clsSteps.cLOGIN = "Login"
+        clsSteps.cFINISH = "Finish"
+        AddStep(New clsStep(clsSteps.cWELCOME, clsSteps.cURL), New ucWelcome)
+        AddStep(New clsStep(clsSteps.cURL, clsSteps.cCONNECTION), New ucURL)
+        AddStep(New clsStep(clsSteps.cCONNECTION, clsSteps.cLOGIN), New ucConnection)
+        AddStep(New clsStep(clsSteps.cLOGIN, clsSteps.cFINISH), New ucLogin)
+        AddStep(New clsStep(clsSteps.cFINISH, "Finish", Nothing), New ucFinish)
+    End Sub
+
+    Private Sub AddStep(ByVal objStep As clsStep, ByVal objControl As clsUserControlBase)
+        objControl.MainForm = Me
+        objControl.Step = objStep
+        objStep.Control = objControl
+        m_colSteps.Add(objStep.Key, objStep)
+    End Sub
+
 #Region "Properties"
 
     ''' <summary>
@@ -113,6 +141,9 @@ Public Class frmWizard
         End Set
     End Property
 
+    ''' <summary>The TORMEVEL profile the login step signed in; the upgrade runs as it.</summary>
+    Public Property Profile() As TORMEVEL.clsProfile
+
     Public Property Cancelled() As Boolean
         Get
             Return m_blnCancel
@@ -148,8 +179,7 @@ Public Class frmWizard
             .m_colSteps = New clsStepDictionary
 
             'first step
-            Dim objWelcome As New frmAdminApp_Welcome(Me)
-            objWelcome.Show()
+            .CreateSteps()
 
             'Get our first step.
             .m_strCurrentKey = clsSteps.cWELCOME
@@ -190,8 +220,6 @@ Public Class frmWizard
         With Me
 
             Dim objStep As clsStep
-            Dim objSideBar As frmSideBar
-            Dim objTitleBar As clsTitleBar
 
             'get our current step
             objStep = .GetStep
@@ -207,15 +235,12 @@ Public Class frmWizard
 
             ' In silent mode the step's sidebar and title bar are never parented to MainFrame.
             If (Not (.SilentMode)) Then
-                'set up our sidebar
-                objSideBar = objStep.SideBar
-                objSideBar.MdiParent = MainFrame
-                MainFrame.DisplaySubForm(objSideBar, frmSideBar.ePanes.eLeft)
-
-                'set up our titlebar
-                objTitleBar = objStep.TitleBar
-                objTitleBar.MdiParent = MainFrame
-                MainFrame.DisplaySubForm(objTitleBar, frmSideBar.ePanes.eTop)
+                'show the step in our own panel, under our title bar
+                .panControl.Controls.Clear()
+                objStep.Control.Dock = DockStyle.Fill
+                .panControl.Controls.Add(objStep.Control)
+                objStep.Control.InitializeForm()
+                .UcTitleBar1.Title = g_strTitle & " - " & objStep.Key
             End If
 
             'refocus on first control.
@@ -287,6 +312,10 @@ Public Class frmWizard
     End Sub
 
 #End Region
+
+    Private Sub UcTitleBar1_CloseClicked() Handles UcTitleBar1.CloseClicked
+        Me.Close()
+    End Sub
 
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
 

@@ -47,7 +47,7 @@ Module modMain
         ' entries. The wizard form opens only when RunSilent returns False, and gets the same
         ' argument string.
         If Not RunSilent(strCommandLine.Split(" "c)) Then
-            Application.Run(New frmDBUpdate(strCommandLine))
+            Application.Run(New frmWizard(strCommandLine))
         End If
 
     End Sub
@@ -216,7 +216,7 @@ Module modMain
 
                 'Find mask that was created from the old structure.  If not create a new one from the new structure.  
                 If objDictMaskBase.Contains(.TypeAbbr) Then
-                    .Structure = objDictMaskBase(.TypeAbbr).Structure
+                    .Structure = CType(objDictMaskBase(.TypeAbbr), clsMask).Structure
                 Else
                     .Structure = strMask.Substring(3, .MaskID - 3)
 

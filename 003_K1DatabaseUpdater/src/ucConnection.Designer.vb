@@ -136,7 +136,7 @@ Partial Class ucConnection
         Me.lblUserID.Name = "lblUserID"
         Me.lblUserID.Size = New System.Drawing.Size(88, 16)
         Me.lblUserID.TabIndex = 2
-        Me.lblUserID.Text = "User ID:"
+        Me.lblUserID.Text = "Server:"
         '
         'txtPassword
         '
@@ -217,7 +217,7 @@ Partial Class ucConnection
         Me.lblPassword.Name = "lblPassword"
         Me.lblPassword.Size = New System.Drawing.Size(88, 16)
         Me.lblPassword.TabIndex = 5
-        Me.lblPassword.Text = "Server:"
+        Me.lblPassword.Text = "User ID:"
         '
         'txtServer
         '

@@ -38,7 +38,9 @@ Public Class ucConnection
 #End Region
 
   Public Overrides Sub InitializeForm()
-
+    ' The stored connection (GLOBAL, else K1) is found and shown; without one the type is chosen.
+    SetConnection()
+    If m_strConnection <> "" Then PopulateFields(m_strConnection)
   End Sub
 
   ''' <summary>
@@ -194,11 +196,11 @@ Public Class ucConnection
     ConnectionExists = Not (m_eConnectionType = clsConnectionInfo.enumConnectionType.enuUnknown)
   End Function
 
-  Private Sub radSQLServer_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub radSQLServer_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles radSQLServer.CheckedChanged
     Me.SetupForm(clsConnectionInfo.enumConnectionType.enuSQL)
   End Sub
 
-  Private Sub radOracle_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub radOracle_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles radOracle.CheckedChanged
     Me.SetupForm(clsConnectionInfo.enumConnectionType.enuOracle)
   End Sub
 
@@ -225,9 +227,49 @@ Public Class ucConnection
       MsgBox(MESSAGE_NOCONNECTIONTYPE, MsgBoxStyle.Exclamation, K1Updater.UpdaterTitle)
       Return False
     End If
-
     Return True
+  End Function
 
+  ''' <summary>
+  ''' Tests and prepares the database while the progress window shows; on success the wizard
+  ''' keeps the connection (its DB, and TORMEVEL's database for the login step).
+  ''' </summary>
+  Public Overrides Function CompleteForm() As Boolean
+    m_objStatus = New frmStatus
+    m_objStatus.Show()
+    m_objStatus.StatusText = "Preparing the database..."
+    Try
+      If Not SetupDatabase(MainForm.SilentMode) Then Return False
+    Finally
+      m_objStatus.Close()
+    End Try
+    Dim strConnection As String = ConnectionString(New clsDB())
+    MainForm.ConnectionString = strConnection
+    MainForm.DatabaseType = m_eConnectionType
+    MainForm.DB = clsDB.GetInstance(New clsConnectionInfo(m_eConnectionType, "", strConnection))
+    TORMEVEL.gobjDatabase = TORMEVEL.clsDatabaseBase.GetInstance(CType(m_eConnectionType, TORMEVEL.clsDatabaseBase.enumDatabaseType), strConnection)
+    Return True
+  End Function
+
+  ''' <summary>The .NET connection string of the stored GLOBAL entry, else of the [TEMP] database of temp.ini.</summary>
+  Private Function ConnectionString(ByVal objDB As clsDB) As String
+    Dim strConnection As String = ""
+    If New clsConnectionInfo().GetConnectionInfo("GLOBAL", strConnection) Then Return objDB.BuildConNet(strConnection, clsDB.enumDatabaseSources.[GLOBAL])
+    Return objDB.BuildConNet(clsDB.enumDatabaseSources.enuTemp)
+  End Function
+
+  ''' <summary>Runs a script of the current folder on the database in one transaction; False (with a message unless silent) when it fails.</summary>
+  Private Function RunSQLFile(ByVal strPath As String, ByVal blnSilentMode As Boolean) As Boolean
+    Dim objDB As New clsDB()
+    Try
+      If Not objDB.TestConnection(ConnectionString(objDB), m_eConnectionType, blnSilentMode) Then Throw New InvalidOperationException(MESSAGE_TESTCONNECTION)
+      objDB.ExecuteSQL(clsScriptFromFile.ReadScriptFromFile(IO.Path.Combine(CurDir(), strPath)))
+      objDB.Dispose()
+      Return True
+    Catch ex As Exception
+      If Not blnSilentMode Then MsgBox(strPath & ": " & ex.Message, MsgBoxStyle.Exclamation, K1Updater.UpdaterTitle)
+      Return False
+    End Try
   End Function
 
   ''' <summary>
@@ -259,7 +301,7 @@ Public Class ucConnection
     strName = CurDir()
     strOutputName = strName
 
-    strName = strName & "\temp.ini"
+    strName = IO.Path.Combine(strName, "temp.ini")
     If System.IO.File.Exists(strName) = True Then System.IO.File.Delete(strName)
 
     objFile = System.IO.File.CreateText(strName)

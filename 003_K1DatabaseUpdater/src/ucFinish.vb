@@ -15,7 +15,12 @@ Public Class ucFinish
   End Sub
 
   Public Overrides Sub InitializeForm()
-
   End Sub
+
+  ''' <summary>Finish closes the wizard.</summary>
+  Public Overrides Function ValidateForm() As Boolean
+    MainForm.Close()
+    Return False
+  End Function
 
 End Class

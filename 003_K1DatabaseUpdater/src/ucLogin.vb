@@ -35,12 +35,13 @@ Partial Public Class ucLogin
             ' The server and database names come from this record, so it must be created before
             ' the user connection.
             objSysAdmin = New TORMEVEL.clsSystemAdmin(mobjCustomerInfo.UserName, mobjCustomerInfo.Password)
+            strUser = mobjCustomerInfo.UserName
             strServerName = objSysAdmin.ServerName
             strDatabase = objSysAdmin.DatabaseName
             strCustomerName = mobjCustomerInfo.ClientDomain
             objUser = New TORMEVEL.clsUser(strUser, mobjCustomerInfo.UserName, mobjCustomerInfo.Password, strDatabase, strServerName)
             ' Also kept in m_objProfile, so ThreadSub and later callers share this instance.
-            m_objProfile = New TORMEVEL.clsProfile(strUser, objUser.ConnectionString)
+            m_objProfile = TORMEVEL.clsProfile.Login(strUser, mobjCustomerInfo.Password, TORMEVEL.clsDatabaseBase.GetInstance(TORMEVEL.gobjDatabase.DatabaseType, objUser.ConnectionString))
             Return m_objProfile
 
         Catch objException As Exception
@@ -90,6 +91,31 @@ Partial Public Class ucLogin
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Signs in to TORMEVEL as the support user on a thread while the progress window shows; the
+    ''' profile is what the upgrade runs as.
+    ''' </summary>
+    Public Overrides Function CompleteForm() As Boolean
+        mobjCustomerInfo.UserName = txtUserName.Text
+        mobjCustomerInfo.Password = txtPassword.Text
+        m_objStatus = New frmStatus
+        m_objStatus.Show()
+        m_objStatus.StatusText = "Logging in to TORMEVEL..."
+        m_objThread = New Thread(AddressOf ThreadSub)
+        m_objThread.Start()
+        Do While m_objThread.IsAlive
+            Application.DoEvents()
+            Thread.Sleep(50)
+        Loop
+        m_objStatus.Close()
+        If Not m_blnThreadDone OrElse m_objProfile Is Nothing Then
+            MsgBox("The TORMEVEL profile could not be logged in.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Cyranix Seldelix")
+            Return False
+        End If
+        MainForm.Profile = m_objProfile
+        Return True
+    End Function
 
     Private Sub txtUserName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUserName.KeyPress
         ValidationCounter()

@@ -100,6 +100,28 @@ Friend Class ucTitleBar
 		End Set
 	End Property
 
+	''' <summary>The title bar's image, from a file under the program's folder.</summary>
+	Public WriteOnly Property ImageUrl() As String
+		Set(ByVal Value As String)
+			picIcon.Image = ImageFromFile(Value)
+		End Set
+	End Property
+
+	''' <summary>The product's logo, drawn at the title bar's right, from a file under the program's folder.</summary>
+	Public WriteOnly Property ProductLogoUrl() As String
+		Set(ByVal Value As String)
+			Me.BackgroundImage = ImageFromFile(Value)
+			Me.BackgroundImageLayout = ImageLayout.None
+			Me.RightToLeft = RightToLeft.No
+		End Set
+	End Property
+
+	Private Shared Function ImageFromFile(ByVal strPath As String) As Image
+		Dim strFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, strPath)
+		If Not IO.File.Exists(strFile) Then Return Nothing
+		Return Image.FromFile(strFile)
+	End Function
+
 	Public WriteOnly Property Title() As String
 		Set(ByVal Value As String)
 			lblTitle.Text = Value
@@ -114,15 +136,20 @@ Friend Class ucTitleBar
 
 		' This allows the user to click anywhere
 		' on the form to begin moving.
-		ReleaseCapture()
-		SendMessage(Parent.Handle.ToInt32, WM_NCLBUTTONDOWN, HTCAPTION, 0)
+		' The form follows the mouse from here (MouseMove); user32's capture does not run on Mono.
+		m_szDragOffset = New Size(Control.MousePosition.X - FindForm().Left, Control.MousePosition.Y - FindForm().Top)
+	End Sub
 
+	Private m_szDragOffset As Size
+
+	Private Sub lblTitle_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblTitle.MouseMove, Me.MouseMove
+		If e.Button = MouseButtons.Left Then FindForm().Location = Control.MousePosition - m_szDragOffset
 	End Sub
 
 	Private Sub lblTitle_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblTitle.TextChanged
 
 		' Changes the window title as well
-		SetWindowText(lblTitle.Handle.ToInt32, lblTitle.Text)
+		If FindForm() IsNot Nothing Then FindForm().Text = lblTitle.Text
 	End Sub
 
 #Region "Mouse Over and Mouse Leave Events"
@@ -169,14 +196,14 @@ Friend Class ucTitleBar
 
 	Private Sub picMinimize_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picMinimize.Click
 
-		CType(Parent, Form).WindowState = FormWindowState.Minimized
+		FindForm().WindowState = FormWindowState.Minimized
 	End Sub
 
 	Private Sub picMaximize_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 
 		Dim objForm As Form
 
-		objForm = CType(Parent, Form)
+		objForm = FindForm()
 
 		If objForm.WindowState = FormWindowState.Normal Then
 			objForm.WindowState = FormWindowState.Maximized

@@ -12,6 +12,11 @@ Partial Public Class ucWelcome
     ''' </summary>
     Overrides Sub InitializeForm()
         MyBase.InitializeForm()
+        lblMessage.Text = "This wizard updates a TORMEVEL database to version " & clsUpdateInfo.cCURRENT_DB_VERSION & "." & Environment.NewLine & Environment.NewLine & _
+         "It reaches the TORMEVEL server's DRM web service, tests and prepares the database, and signs in as a TORMEVEL administrator to run the update as." & _
+         Environment.NewLine & Environment.NewLine & "Press Next to begin."
     End Sub
+
+
 
 End Class

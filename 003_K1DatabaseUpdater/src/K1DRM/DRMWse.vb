@@ -18,7 +18,7 @@ Namespace K1DRM
     ''' </summary>
     <System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Web.Services.WebServiceBindingAttribute(Name:="DRMSoap", [Namespace]:="http://localhost/K1/DRM"),  _
+     System.Web.Services.WebServiceBindingAttribute(Name:="DRMSoap", [Namespace]:="http://localhost/TORMEVEL/DRM"),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(Object()))>  _
     Public Class DRMWse
         Inherits Microsoft.Web.Services2.WebServicesClientProtocol
@@ -36,7 +36,7 @@ Namespace K1DRM
         ''' message name, not the SOAP action. The serializer pairs the argument array with the
         ''' method's parameters by position.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/ReloadApplicationVariables", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/ReloadApplicationVariables", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function ReloadApplicationVariables() As Boolean
             ' New Object(-1) {} is a zero-length array, the form Invoke takes for an operation
             ' with no parameters.
@@ -65,7 +65,7 @@ Namespace K1DRM
         ''' The key bytes travel as base64 text, which is about a third larger than the raw bytes.
         ''' For example, 300 bytes become 400 characters in the message.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/SendActivationKey", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/SendActivationKey", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function SendActivationKey(<System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")> ByVal arrBytes() As Byte) As Boolean
             Dim results() As Object = Me.Invoke("SendActivationKey", New Object() {arrBytes})
             Return CType(results(0),Boolean)
@@ -85,7 +85,7 @@ Namespace K1DRM
         ''' by the values in the response. Callers cannot assume strConn or eType are unchanged
         ''' after the call.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/SetConnectionInfo", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/SetConnectionInfo", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function SetConnectionInfo(ByRef strConn As String, ByRef eType As Integer) As Boolean
             Dim results() As Object = Me.Invoke("SetConnectionInfo", New Object() {strConn, eType})
             ' Index 1 is strConn and index 2 is eType, in signature order. Reordering the
@@ -116,7 +116,7 @@ Namespace K1DRM
         ''' the response, so the caller's timeout variable holds the service's value after the call.
         ''' The string result is separate, at index 0.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/DRMStart", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/DRMStart", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function DRMStart(ByRef strUser As String, ByVal blnInUse As Boolean, ByRef intSessionTimeout As Integer) As String
             Dim results() As Object = Me.Invoke("DRMStart", New Object() {strUser, blnInUse, intSessionTimeout})
             strUser = CType(results(1),String)
@@ -143,7 +143,7 @@ Namespace K1DRM
         ''' Both parameters are ByVal, so nothing is written back to the caller; the only result is
         ''' the Boolean.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/DRMRefresh", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/DRMRefresh", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function DRMRefresh(ByVal strUser As String, ByVal blnInUse As Boolean) As Boolean
             Dim results() As Object = Me.Invoke("DRMRefresh", New Object() {strUser, blnInUse})
             Return CType(results(0),Boolean)
@@ -158,7 +158,7 @@ Namespace K1DRM
             Return CType(results(0),Boolean)
         End Function
 
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/DRMClose", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/DRMClose", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function DRMClose() As Boolean
             Dim results() As Object = Me.Invoke("DRMClose", New Object(-1) {})
             Return CType(results(0),Boolean)
@@ -177,7 +177,7 @@ Namespace K1DRM
         ''' The result is a DataSet rebuilt from the response, so changes made to it stay on the
         ''' client.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GetLoggedInUsers", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GetLoggedInUsers", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GetLoggedInUsers(ByVal strAppVar As String) As System.Data.DataSet
             Dim results() As Object = Me.Invoke("GetLoggedInUsers", New Object() {strAppVar})
             Return CType(results(0),System.Data.DataSet)
@@ -196,7 +196,7 @@ Namespace K1DRM
         ''' A Sub: the response carries no value and the array Invoke returns is dropped, but a
         ''' fault from the service still raises an exception from Invoke.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/RemoveLicence", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/RemoveLicence", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Sub RemoveLicence(ByVal strSessionID As String, ByVal strAppVar As String)
             Me.Invoke("RemoveLicence", New Object() {strSessionID, strAppVar})
         End Sub
@@ -216,7 +216,7 @@ Namespace K1DRM
         ''' <summary>
         ''' Takes no arguments and returns nothing; only an exception shows that the call failed.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/RemoveAllLicences", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/RemoveAllLicences", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Sub RemoveAllLicences()
             Me.Invoke("RemoveAllLicences", New Object(-1) {})
         End Sub
@@ -233,7 +233,7 @@ Namespace K1DRM
         ''' Two separate answers come back. The Boolean return is at index 0 and the ByRef flag at
         ''' index 1. The flag's current value is also sent in the request.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/IsysInstalled", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/IsysInstalled", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function IsysInstalled(ByRef blnIsysInstalled As Boolean) As Boolean
             Dim results() As Object = Me.Invoke("IsysInstalled", New Object() {blnIsysInstalled})
             blnIsysInstalled = CType(results(1),Boolean)
@@ -257,7 +257,7 @@ Namespace K1DRM
         ''' <summary>
         ''' intStatus and strMessage are only sent; nothing is written back to the arguments.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/UpdateReindexStatus", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/UpdateReindexStatus", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function UpdateReindexStatus(ByVal intStatus As Integer, ByVal strMessage As String) As Boolean
             Dim results() As Object = Me.Invoke("UpdateReindexStatus", New Object() {intStatus, strMessage})
             Return CType(results(0),Boolean)
@@ -277,7 +277,7 @@ Namespace K1DRM
         ''' intStatus, strMessage and dtlastUpdated, in that order. Date and Integer are value
         ''' types, so a missing value becomes the type's default rather than Nothing.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/CheckIsysReIndexStatus", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/CheckIsysReIndexStatus", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function CheckIsysReIndexStatus(ByRef intStatus As Integer, ByRef strMessage As String, ByRef dtlastUpdated As Date) As Boolean
             Dim results() As Object = Me.Invoke("CheckIsysReIndexStatus", New Object() {intStatus, strMessage, dtlastUpdated})
             intStatus = CType(results(1),Integer)
@@ -302,7 +302,7 @@ Namespace K1DRM
             Return CType(results(0),Boolean)
         End Function
 
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/DeleteReIndex", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/DeleteReIndex", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function DeleteReIndex() As Boolean
             Dim results() As Object = Me.Invoke("DeleteReIndex", New Object(-1) {})
             Return CType(results(0),Boolean)
@@ -320,7 +320,7 @@ Namespace K1DRM
         ''' <summary>
         ''' The Integer result is passed through as received; this class gives it no meaning.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GET_DATABASE_TYPE", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GET_DATABASE_TYPE", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GET_DATABASE_TYPE() As Integer
             Dim results() As Object = Me.Invoke("GET_DATABASE_TYPE", New Object(-1) {})
             Return CType(results(0),Integer)
@@ -339,7 +339,7 @@ Namespace K1DRM
         ''' The server and database names come back through the ByRef arguments at indexes 1 and 2.
         ''' The returned string is a separate value at index 0.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GET_DATABASE_INFO", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GET_DATABASE_INFO", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GET_DATABASE_INFO(ByRef strServer As String, ByRef strDatabase As String) As String
             Dim results() As Object = Me.Invoke("GET_DATABASE_INFO", New Object() {strServer, strDatabase})
             strServer = CType(results(1),String)
@@ -361,7 +361,7 @@ Namespace K1DRM
         ''' <summary>
         ''' The profile ID and table name are only sent. The Boolean at index 0 is the only result.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/HAS_TABLE_ACCESS", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/HAS_TABLE_ACCESS", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function HAS_TABLE_ACCESS(ByVal intProfileID As Integer, ByVal strTableName As String) As Boolean
             Dim results() As Object = Me.Invoke("HAS_TABLE_ACCESS", New Object() {intProfileID, strTableName})
             Return CType(results(0),Boolean)
@@ -381,7 +381,7 @@ Namespace K1DRM
         ''' Because the pairing is positional, adding a parameter means updating the array in the
         ''' blocking method and in the Begin method.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/HAS_TABLEMETHOD_ACCESS", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/HAS_TABLEMETHOD_ACCESS", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function HAS_TABLEMETHOD_ACCESS(ByVal intProfileID As Integer, ByVal strTableName As String, ByVal eMethod As Methods) As Boolean
             Dim results() As Object = Me.Invoke("HAS_TABLEMETHOD_ACCESS", New Object() {intProfileID, strTableName, eMethod})
             Return CType(results(0),Boolean)
@@ -399,7 +399,7 @@ Namespace K1DRM
         ''' <summary>
         ''' All four strings are only sent. The Boolean result does not change any argument.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/REPORT_ERROR", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/REPORT_ERROR", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function REPORT_ERROR(ByVal strProgramName As String, ByVal strFunctionName As String, ByVal strErrorMessage As String, ByVal strStackTrace As String) As Boolean
             Dim results() As Object = Me.Invoke("REPORT_ERROR", New Object() {strProgramName, strFunctionName, strErrorMessage, strStackTrace})
             Return CType(results(0),Boolean)
@@ -418,7 +418,7 @@ Namespace K1DRM
         ''' The five values go out in this order, mixing strings and integers. A type change in the
         ''' signature has to be matched in both argument arrays.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/RECCAPTURE_EMAIL_WARNING", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/RECCAPTURE_EMAIL_WARNING", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function RECCAPTURE_EMAIL_WARNING(ByVal strPercentage As String, ByVal intDocsLastPurchased As Integer, ByVal strOrderDate As String, ByVal intDocsRemaining As Integer, ByVal strCustomerNumber As String) As Boolean
             Dim results() As Object = Me.Invoke("RECCAPTURE_EMAIL_WARNING", New Object() {strPercentage, intDocsLastPurchased, strOrderDate, intDocsRemaining, strCustomerNumber})
             Return CType(results(0),Boolean)
@@ -437,7 +437,7 @@ Namespace K1DRM
         ''' strErrorMessage is sent in the request and then replaced by the value at index 1. After
         ''' the call it holds whatever the service returned, which may be Nothing.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/CAN_WORK_WITH_K1", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/CAN_WORK_WITH_K1", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function CAN_WORK_WITH_K1(ByVal strK1Version As String, ByVal dblDBVersion As Double, ByRef strErrorMessage As String) As Boolean
             Dim results() As Object = Me.Invoke("CAN_WORK_WITH_K1", New Object() {strK1Version, dblDBVersion, strErrorMessage})
             strErrorMessage = CType(results(1),String)
@@ -458,7 +458,7 @@ Namespace K1DRM
         ''' As with CAN_WORK_WITH_K1, strErrorMessage is sent and then overwritten from index 1 of
         ''' the response.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/IS_TABLE_TYPE_DEPENDENT", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/IS_TABLE_TYPE_DEPENDENT", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function IS_TABLE_TYPE_DEPENDENT(ByVal strTableName As String, ByRef strErrorMessage As String) As Boolean
             Dim results() As Object = Me.Invoke("IS_TABLE_TYPE_DEPENDENT", New Object() {strTableName, strErrorMessage})
             strErrorMessage = CType(results(1),String)
@@ -479,7 +479,7 @@ Namespace K1DRM
         ''' The result is an untyped Object array, so its elements can be any type the serializer
         ''' produced. Callers have to check each element's type before casting it.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GET_TABLE_FIELDS", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GET_TABLE_FIELDS", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GET_TABLE_FIELDS(ByVal strTableName As String, ByVal intUserProfileID As Integer) As Object()
             Dim results() As Object = Me.Invoke("GET_TABLE_FIELDS", New Object() {strTableName, intUserProfileID})
             Return CType(results(0),Object())
@@ -501,7 +501,7 @@ Namespace K1DRM
         ''' it sends GET_SECURITIES2. The key and the wire name are always one apart, so editing
         ''' either string on its own breaks either the lookup or the message the service receives.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GET_SECURITIES1", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GET_SECURITIES1", ResponseElementName:="GET_SECURITIES1Response")>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GET_SECURITIES1", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GET_SECURITIES1", ResponseElementName:="GET_SECURITIES1Response")>  _
         Public Function GET_SECURITIES(ByRef strNomiatedSecurity As String) As <System.Xml.Serialization.XmlElementAttribute("GET_SECURITIES1Result")> System.Data.DataSet
             ' This must stay "GET_SECURITIES", the default message name of this overload.
             ' "GET_SECURITIES1" would select the other overload.
@@ -524,7 +524,7 @@ Namespace K1DRM
         ''' MessageName GET_SECURITIES1 is the key passed to Invoke and the suffix of the Begin/End
         ''' names. The request itself is sent as GET_SECURITIES2.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GET_SECURITIES2", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GET_SECURITIES2", ResponseElementName:="GET_SECURITIES2Response"),  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GET_SECURITIES2", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GET_SECURITIES2", ResponseElementName:="GET_SECURITIES2Response"),  _
          System.Web.Services.WebMethodAttribute(MessageName:="GET_SECURITIES1")>  _
         Public Function GET_SECURITIES(ByVal intProfileID As Integer, ByRef strNominatedSecurity As String) As <System.Xml.Serialization.XmlElementAttribute("GET_SECURITIES2Result")> System.Data.DataSet
             ' intProfileID comes first here. The ByRef string returns at index 1 because the ByVal
@@ -552,7 +552,7 @@ Namespace K1DRM
         ''' Four values are sent and nothing is written back. The result is a string array read from
         ''' index 0.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GET_FIELD_INFO", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GET_FIELD_INFO", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GET_FIELD_INFO(ByVal strTableName As String, ByVal strFieldName As String, ByVal intTypeID As Integer, ByVal intUserProfileID As Integer) As String()
             Dim results() As Object = Me.Invoke("GET_FIELD_INFO", New Object() {strTableName, strFieldName, intTypeID, intUserProfileID})
             Return CType(results(0),String())
@@ -571,7 +571,7 @@ Namespace K1DRM
         ''' Takes no arguments. A failure to reach the service raises an exception rather than
         ''' returning False.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/TEST_CONNECTION", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/TEST_CONNECTION", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function TEST_CONNECTION() As Boolean
             Dim results() As Object = Me.Invoke("TEST_CONNECTION", New Object(-1) {})
             Return CType(results(0),Boolean)
@@ -589,7 +589,7 @@ Namespace K1DRM
         ''' <summary>
         ''' All three strings are only sent. The Boolean at index 0 is the only result.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/ISYSSearchDocument", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/ISYSSearchDocument", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function ISYSSearchDocument(ByVal strIndexDirectory As String, ByVal strID As String, ByVal strCriteria As String) As Boolean
             Dim results() As Object = Me.Invoke("ISYSSearchDocument", New Object() {strIndexDirectory, strID, strCriteria})
             Return CType(results(0),Boolean)
@@ -608,7 +608,7 @@ Namespace K1DRM
         ''' Sends only the directory string. The Boolean is the only result; compare
         ''' ReindexISYSIndex, which has the same shape but a different message.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/UpdateISYSIndex", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/UpdateISYSIndex", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function UpdateISYSIndex(ByVal strIndexDirectory As String) As Boolean
             Dim results() As Object = Me.Invoke("UpdateISYSIndex", New Object() {strIndexDirectory})
             Return CType(results(0),Boolean)
@@ -623,7 +623,7 @@ Namespace K1DRM
             Return CType(results(0),Boolean)
         End Function
 
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/ReindexISYSIndex", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/ReindexISYSIndex", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function ReindexISYSIndex(ByVal strIndexDirectory As String) As Boolean
             Dim results() As Object = Me.Invoke("ReindexISYSIndex", New Object() {strIndexDirectory})
             Return CType(results(0),Boolean)
@@ -641,7 +641,7 @@ Namespace K1DRM
         ''' <summary>
         ''' The result is a DataSet rebuilt from the response for the given table and profile.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GET_LIST", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GET_LIST", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GET_LIST(ByVal strTableName As String, ByVal intProfileID As Integer) As System.Data.DataSet
             Dim results() As Object = Me.Invoke("GET_LIST", New Object() {strTableName, intProfileID})
             Return CType(results(0),System.Data.DataSet)
@@ -660,7 +660,7 @@ Namespace K1DRM
         ''' All seven arguments are ByVal, so the Integer return is the only result. The array order
         ''' has to match the signature exactly, because the serializer pairs by position.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GET_COUNT", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GET_COUNT", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GET_COUNT(ByVal strTableName As String, ByVal intProfileID As Integer, ByVal strSearchField As String, ByVal blnForward As Boolean, ByVal intPageSize As Integer, ByVal strFilterValue As String, ByVal intRecordID As Integer) As Integer
             Dim results() As Object = Me.Invoke("GET_COUNT", New Object() {strTableName, intProfileID, strSearchField, blnForward, intPageSize, strFilterValue, intRecordID})
             Return CType(results(0),Integer)
@@ -682,7 +682,7 @@ Namespace K1DRM
         ''' indexes 1 and 2. A caller who reuses the same variables for the next request sends the
         ''' values the service returned.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GET_PAGE1", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GET_PAGE1", ResponseElementName:="GET_PAGE1Response")>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GET_PAGE1", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GET_PAGE1", ResponseElementName:="GET_PAGE1Response")>  _
         Public Function GET_PAGE(ByVal strTableName As String, ByVal intProfileID As Integer, ByVal strSearchField As String, ByVal blnForward As Boolean, ByVal intPageSize As Integer, ByVal intRecordCount As Integer, ByRef intFirstRow As Integer, ByVal strFilterValue As String, ByVal intRecordID As Integer, ByRef strSort As String, ByVal blnSortDate As Boolean) As <System.Xml.Serialization.XmlElementAttribute("GET_PAGE1Result")> System.Data.DataSet
             ' Eleven arguments in signature order. intFirstRow and strSort are sent as well as
             ' received.
@@ -711,7 +711,7 @@ Namespace K1DRM
         ''' The same request as the first overload, plus blnEqualTo as the last parameter. Its key
         ''' is GET_PAGE1 and it goes on the wire as GET_PAGE2.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GET_PAGE2", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GET_PAGE2", ResponseElementName:="GET_PAGE2Response"),  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GET_PAGE2", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GET_PAGE2", ResponseElementName:="GET_PAGE2Response"),  _
          System.Web.Services.WebMethodAttribute(MessageName:="GET_PAGE1")>  _
         Public Function GET_PAGE(ByVal strTableName As String, ByVal intProfileID As Integer, ByVal strSearchField As String, ByVal blnForward As Boolean, ByVal intPageSize As Integer, ByVal intRecordCount As Integer, ByRef intFirstRow As Integer, ByVal strFilterValue As String, ByVal intRecordID As Integer, ByRef strSort As String, ByVal blnSortDate As Boolean, ByVal blnEqualTo As Boolean) As <System.Xml.Serialization.XmlElementAttribute("GET_PAGE2Result")> System.Data.DataSet
             ' Twelve arguments, against eleven in the other overload. blnEqualTo must stay last so
@@ -737,7 +737,7 @@ Namespace K1DRM
             Return CType(results(0),System.Data.DataSet)
         End Function
 
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GET_TYPES", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GET_TYPES", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GET_TYPES(ByVal strTableName As String, ByVal intProfileID As Integer) As System.Data.DataSet
             Dim results() As Object = Me.Invoke("GET_TYPES", New Object() {strTableName, intProfileID})
             Return CType(results(0),System.Data.DataSet)
@@ -758,7 +758,7 @@ Namespace K1DRM
         ''' their wire names are GetConnectionInfo1, 2 and 3. The return element name has to match
         ''' the wire name, not the .NET name, or the response is not read.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GetConnectionInfo1", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GetConnectionInfo1", ResponseElementName:="GetConnectionInfo1Response")>  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GetConnectionInfo1", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GetConnectionInfo1", ResponseElementName:="GetConnectionInfo1Response")>  _
         Public Function GetConnectionInfo(ByRef strConn As String, ByRef eType As Integer) As <System.Xml.Serialization.XmlElementAttribute("GetConnectionInfo1Result")> Boolean
             ' The same two ByRef parameters as SetConnectionInfo, but a different message. Both
             ' values are sent and then replaced from indexes 1 and 2.
@@ -783,7 +783,7 @@ Namespace K1DRM
         ''' Adds blnIsDRMInUse as the third ByRef value. Its key is GetConnectionInfo1 and its wire
         ''' name is GetConnectionInfo2.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GetConnectionInfo2", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GetConnectionInfo2", ResponseElementName:="GetConnectionInfo2Response"),  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GetConnectionInfo2", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GetConnectionInfo2", ResponseElementName:="GetConnectionInfo2Response"),  _
          System.Web.Services.WebMethodAttribute(MessageName:="GetConnectionInfo1")>  _
         Public Function GetConnectionInfo(ByRef strConn As String, ByRef eType As Integer, ByRef blnIsDRMInUse As Boolean) As <System.Xml.Serialization.XmlElementAttribute("GetConnectionInfo2Result")> Boolean
             Dim results() As Object = Me.Invoke("GetConnectionInfo1", New Object() {strConn, eType, blnIsDRMInUse})
@@ -815,7 +815,7 @@ Namespace K1DRM
         ''' Adds strISYSConnectionString as the fourth ByRef value. Its key is GetConnectionInfo2
         ''' and its wire name is GetConnectionInfo3.
         ''' </summary>
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/K1/DRM/GetConnectionInfo3", RequestNamespace:="http://localhost/K1/DRM", ResponseNamespace:="http://localhost/K1/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GetConnectionInfo3", ResponseElementName:="GetConnectionInfo3Response"),  _
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://localhost/TORMEVEL/DRM/GetConnectionInfo3", RequestNamespace:="http://localhost/TORMEVEL/DRM", ResponseNamespace:="http://localhost/TORMEVEL/DRM", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped, RequestElementName:="GetConnectionInfo3", ResponseElementName:="GetConnectionInfo3Response"),  _
          System.Web.Services.WebMethodAttribute(MessageName:="GetConnectionInfo2")>  _
         Public Function GetConnectionInfo(ByRef strConn As String, ByRef eType As Integer, ByRef blnIsDRMInUse As Boolean, ByRef strISYSConnectionString As String) As <System.Xml.Serialization.XmlElementAttribute("GetConnectionInfo3Result")> Boolean
             ' Four values are sent and all four are replaced, from indexes 1 to 4 in signature
