@@ -8,24 +8,99 @@ Public Class WizardTests
 
     Private ReadOnly m_objStandIn As StandInFixture
     Private ReadOnly m_strFolder As String = CurDir()
+    Private ReadOnly m_objGlobal As Object
 
     Public Sub New(ByVal objStandIn As StandInFixture)
         m_objStandIn = objStandIn
         ' The stored GLOBAL connection the connection step finds, and the folder of its scripts.
         Using objKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\K1BusinessSolutions\TORMEVEL")
+            m_objGlobal = objKey.GetValue("GLOBAL")
             objKey.SetValue("GLOBAL", "Provider=SQLOLEDB;" & objStandIn.ConnectionString)
         End Using
         ChDir(IO.Path.Combine(objStandIn.Root, "003_K1DatabaseUpdater"))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\K1BusinessSolutions\TORMEVEL", False)
+        ' The user's own setting comes back.
+        Using objKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\K1BusinessSolutions\TORMEVEL")
+            If m_objGlobal Is Nothing Then objKey.DeleteValue("GLOBAL", False) Else objKey.SetValue("GLOBAL", m_objGlobal)
+        End Using
         ChDir(m_strFolder)
     End Sub
 
     Private Shared Function Field(Of T)(ByVal objOwner As Object, ByVal strName As String) As T
         Return CType(objOwner.GetType().GetField(strName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(objOwner), T)
     End Function
+
+    ''' <summary>Closes each message box the wizard shows (as its user would) and counts them.</summary>
+    Private Function DismissMessages() As Func(Of Integer)
+        Dim intCount As Integer
+        Dim objTimer As New Timer With {.Interval = 200}
+        AddHandler objTimer.Tick, Sub()
+                                      For Each objForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                          If objForm.GetType().Name = "MessageBoxForm" Then
+                                              intCount += 1
+                                              objForm.Close()
+                                          End If
+                                      Next
+                                  End Sub
+        objTimer.Start()
+        Return Function() intCount
+    End Function
+
+    <Fact>
+    Public Sub NextAndBackWalkTheStepsAndAStepThatRefusesKeepsTheWizard()
+        Dim objMessages As Func(Of Integer) = DismissMessages()
+        Using objWizard As New frmWizard("")
+            objWizard.Show()
+            Dim btnNext As Button = Field(Of Button)(objWizard, "_btnNext")
+            btnNext.PerformClick()
+            Assert.Equal(frmWizard.clsSteps.cURL, Field(Of String)(objWizard, "m_strCurrentKey"))
+            ' An empty address is refused with a message and the wizard stays.
+            btnNext.PerformClick()
+            Assert.Equal(frmWizard.clsSteps.cURL, Field(Of String)(objWizard, "m_strCurrentKey"))
+            Assert.Equal(1, objMessages())
+            Field(Of Button)(objWizard, "_btnPrev").PerformClick()
+            Assert.Equal(frmWizard.clsSteps.cWELCOME, Field(Of String)(objWizard, "m_strCurrentKey"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionIsParsedBuiltAndTested()
+        Dim objConnection As New clsConnectionInfo("Provider=SQLOLEDB;" & m_objStandIn.ConnectionString)
+        Assert.Equal(clsConnectionInfo.enumConnectionType.enuSQL, objConnection.ConnectionType)
+        Assert.Equal("TORMEVEL", objConnection.Database)
+        Assert.Equal(clsConnectionInfo.enumConnectionType.enuOracle, New clsConnectionInfo("Provider=OraOLEDB.Oracle;Data Source=ORCL;User Id=k1;Password=x").ConnectionType)
+        Dim objDB As New clsDB()
+        Dim strNet As String = objDB.BuildConNet("Provider=SQLOLEDB;" & m_objStandIn.ConnectionString, clsDB.enumDatabaseSources.[GLOBAL])
+        Assert.DoesNotContain("Provider", strNet)
+        Assert.True(objDB.TestConnection(strNet, clsConnectionInfo.enumConnectionType.enuSQL, True))
+        objDB.Dispose()
+        Assert.False(New clsDB().TestConnection(strNet.Replace("TormevelSa1", "wrong"), clsConnectionInfo.enumConnectionType.enuSQL, True))
+    End Sub
+
+    <Fact>
+    Public Sub SupportUserAndProfileSignIn()
+        gobjDatabase = clsDatabaseBase.GetInstance(clsDatabaseBase.enumDatabaseType.SQLServer, m_objStandIn.ConnectionString)
+        Assert.False(clsUser.IsValidSupportUser(Nothing, "admin", "wrong"))
+        Assert.True(clsUser.IsValidSupportUser(Nothing, "admin", "tormevel"))
+        mobjCustomerInfo.UserName = "admin"
+        mobjCustomerInfo.Password = "tormevel"
+        Dim objProfile As clsProfile = CType(GetType(ucLogin).GetMethod("LoginToK1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New ucLogin, Nothing), clsProfile)
+        Assert.True(objProfile.IsAdministrator)
+    End Sub
+
+    <Fact>
+    Public Sub UrlStepProxyReachesTheDRMService()
+        Using objHost As New ServiceHost(GetType(DRM))
+            Dim objDRMWS As K1DRM.DRMWse = Nothing
+            ucURL.CreateWebServiceObject(objDRMWS, objHost.Url & "DRM.asmx")
+            Dim strConnection As String = ""
+            Dim intType As Integer
+            Assert.True(objDRMWS.GetConnectionInfo(strConnection, intType))
+            Assert.Equal(CInt(clsDatabaseBase.enumDatabaseType.SQLServer), intType)
+        End Using
+    End Sub
 
     <Fact>
     Public Sub ConnectionStepFindsTestsAndPreparesTheDatabase()
