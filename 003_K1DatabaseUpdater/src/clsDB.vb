@@ -226,12 +226,40 @@ Public Class clsDB
 		Return m_objK1DB.GetDatabaseVersion(m_objTransaction)
 	End Function
 
-	''' <summary>The database's type, as the scripts and the silent mode name it.</summary>
-	Public ReadOnly Property DBType() As DBTypeEnum
+	''' <summary>The database's type, as the scripts and the silent mode name it (set before Connect).</summary>
+	Public Property DBType() As DBTypeEnum
 		Get
+			If m_objK1DB Is Nothing Then Return m_eDBType
 			Return CType(GetDBType(), DBTypeEnum)
 		End Get
+		Set(ByVal Value As DBTypeEnum)
+			m_eDBType = Value
+		End Set
 	End Property
+
+	Private m_eDBType As DBTypeEnum
+
+	''' <summary>The database's name (SQL Server) or TNS name (Oracle), set before Connect.</summary>
+	Public Property Name As String
+	Public Property Username As String
+	Public Property Password As String
+
+	''' <summary>The connection string of the settings above (the silent mode's).</summary>
+	Protected Overridable Function BuildConnectionString() As String
+		Throw New NotSupportedException("A connection is built by the SQL Server or Oracle clsDB.")
+	End Function
+
+	''' <summary>Opens the database of the settings above, in a transaction.</summary>
+	Public Sub Connect()
+		m_objConnectionInfo = New clsConnectionInfo(CType(m_eDBType, clsConnectionInfo.enumConnectionType), Name, BuildConnectionString())
+		m_objK1DB = TORMEVEL.clsDatabaseBase.GetInstance(CType(m_eDBType, TORMEVEL.clsDatabaseBase.enumDatabaseType), m_objConnectionInfo.ConnectionString)
+		BeginTransaction()
+	End Sub
+
+	''' <summary>Records that the database has reached the version (in the update's transaction).</summary>
+	Public Sub SetCurrentDBVersion(ByVal intVersion As Integer)
+		m_objK1DB.ExecuteByValues("INSERT INTO DatabaseVersion (Version) VALUES (" & m_objK1DB.ParameterName("p0") & ")", New Object() {intVersion}, m_objTransaction)
+	End Sub
 
 	''' <summary>The database's type, as TORMEVEL names it.</summary>
 	Public ReadOnly Property Type() As TORMEVEL.clsDatabaseBase.enumDatabaseType

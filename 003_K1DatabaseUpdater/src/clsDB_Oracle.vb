@@ -4,6 +4,14 @@ Imports System.Collections
 Public Class clsDB_Oracle
 	Inherits clsDB
 
+	''' <summary>An Oracle database described by its settings (the silent mode's), opened by Connect.</summary>
+	Public Sub New()
+	End Sub
+
+	Protected Overrides Function BuildConnectionString() As String
+		Return "Data Source=" & Name & ";User Id=" & Username & ";Password=" & Password
+	End Function
+
 	Public Sub New(ByVal objK1ConnectionInfo As clsConnectionInfo)
 		' Initialize K1DB and connect to it
 		MyBase.New(objK1ConnectionInfo)

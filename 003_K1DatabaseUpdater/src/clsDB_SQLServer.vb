@@ -6,6 +6,24 @@ Imports System.Collections
 Public Class clsDB_SQLServer
 	Inherits clsDB
 
+	''' <summary>A SQL Server database described by its settings (the silent mode's), opened by Connect.</summary>
+	Public Sub New()
+	End Sub
+
+	Public Property Server As String
+	Public Property IntegratedSecurity As Boolean
+
+	Protected Overrides Function BuildConnectionString() As String
+		Dim objBuilder As New SqlConnectionStringBuilder With {.DataSource = Server, .InitialCatalog = Name}
+		If IntegratedSecurity Then
+			objBuilder.IntegratedSecurity = True
+		Else
+			objBuilder.UserID = Username
+			objBuilder.Password = Password
+		End If
+		Return objBuilder.ConnectionString
+	End Function
+
 	Public Sub New(ByVal objK1ConnectionInfo As clsConnectionInfo)
 		' Initialize K1DB and connect to it
 		MyBase.New(objK1ConnectionInfo)
@@ -51,6 +69,8 @@ Public Class clsDB_SQLServer
 			strTables = strTables & IIf(strTables Is Nothing, "'", ",'") & strTable.Replace("'", "''") & "'"
 		Next
 
+		' No table names: an empty list, which matches no table
+		If strTables Is Nothing Then strTables = "''"
 		' Execute the SP
 		Return GetDataTableBySQL("select table_name, conflict_type " & _
 								  "from all_dd_conflicts_vw " & _

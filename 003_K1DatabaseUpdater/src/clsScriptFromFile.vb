@@ -47,6 +47,7 @@ Class clsScriptFromFile
         strFilePath = ProperPath(strFilePath)
         strFilePath &= strFileName                          'Add filename to path
 
+        strFilePath = strFilePath.Replace("\"c, IO.Path.DirectorySeparatorChar)
         If Not System.IO.File.Exists(strFilePath) Then      'Check if the file exists in the given path
             strError = "Cannot find scripts file: '" & strFilePath & "'.  Please make sure that the file is in the same directory."
             K1MsgBox(strError, True)

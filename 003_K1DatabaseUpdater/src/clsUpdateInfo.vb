@@ -118,6 +118,7 @@ Public Class clsUpdateInfo
 				Continue For
 			End If
 			objVersion.UpdateTableNames(colStrings)
+			ResolveConflicts &= "DB Version " & objVersion.Version & ": " & String.Join(", ", colStrings.Keys.Cast(Of String)()) & " renamed." & Environment.NewLine
 		Next
 
 	End Function
@@ -138,6 +139,44 @@ Public Class clsUpdateInfo
 
 	End Function
 
+	''' <summary>
+	''' Brings the database from its version to the current one as the profile, in the clsDB's
+	''' transaction: the conflicts each version meets are resolved (after the user agrees, unless
+	''' silent), a UI update is announced, each version's work is done and its version recorded; all
+	''' is committed, or rolled back at the first failure. strMessage tells the outcome.
+	''' </summary>
+	Public Shared Function UpdateDatabase(ByVal objDB As clsDB, ByVal objProfile As TORMEVEL.clsProfile, ByVal blnSilentMode As Boolean, ByRef strMessage As String) As Boolean
+		Try
+			Dim intDBVersion As Integer = objDB.GetCurrentDBVersion()
+			Dim colVersions As clsVersionCollection = BuildUpdateCollection()
+			Dim colConflicts As Hashtable = GetConflicts(objDB, colVersions, intDBVersion, strMessage)
+			If colConflicts IsNot Nothing AndAlso (blnSilentMode OrElse K1MsgBox(strMessage, TORMEVEL.frmMessageBox.enumMessageBoxType.YesNo, cAPPNAME, Nothing) = TORMEVEL.frmMessageBox.enumMessageBoxResult.Yes) Then
+				ResolveConflicts(objDB, colVersions, colConflicts)
+			End If
+			For Each objUpdate As clsVersionUpdate In colVersions.GetUpdates(intDBVersion)
+				Dim strConflict As String = ""
+				If objUpdate.CheckVersionConflict(objDB, strConflict) Then
+					If Not blnSilentMode AndAlso K1MsgBox("DB Version " & objUpdate.Version & "  " & objUpdate.Name & ": " & strConflict & "  Process as a replacement?", _
+					 TORMEVEL.frmMessageBox.enumMessageBoxType.YesNo, cAPPNAME, Nothing) <> TORMEVEL.frmMessageBox.enumMessageBoxResult.Yes Then
+						Throw New OperationCanceledException("The update was cancelled at version " & objUpdate.Version & ".")
+					End If
+					objUpdate.ResolveVersionConflict(objDB)
+				End If
+			Next
+			If Not blnSilentMode AndAlso IsUIUpdate(objDB, colVersions, intDBVersion) Then
+				K1MsgBox("This update changes the user interface: its users must start it again once the update is complete.", TORMEVEL.frmMessageBox.enumMessageBoxType.OK, cAPPNAME, Nothing)
+			End If
+			RunUpdateScript(objDB, colVersions, intDBVersion, objProfile)
+			objDB.EndTransaction(True)
+			strMessage = "The database has been updated from version " & intDBVersion & " to version " & Math.Max(intDBVersion, cCURRENT_DB_VERSION) & "."
+			Return True
+		Catch ex As Exception
+			objDB.EndTransaction(False)
+			strMessage = "The database was not updated: " & ex.Message
+			Return False
+		End Try
+	End Function
+
 	Public Shared Sub RunUpdateScript(ByVal objDB As clsDB, ByVal colVersions As clsVersionCollection, ByVal intDBVersion As Integer, ByVal objProfile As TORMEVEL.clsProfile)
 		Dim arrVersion As ArrayList
 		Dim arrScripts As ArrayList
@@ -149,6 +188,9 @@ Public Class clsUpdateInfo
 		' For each one, build the DS, and run the generated SQL
 		For intCounter = 0 To arrVersion.Count - 1
 
+			' The version's own work, as its class does it
+			CType(arrVersion(intCounter), clsVersionUpdate).RunVersionUpdateScript(objDB, objProfile)
+
 			' Build the DS (this will call the DS builder passing the version on)
 			arrScripts = CType(arrVersion(intCounter), clsVersionUpdate).BuildAllStoredProcedures(objDB, False)
 
@@ -156,6 +198,9 @@ Public Class clsUpdateInfo
 			For Each strSQL As String In arrScripts
 				objDB.ExecuteSQL(strSQL)
 			Next
+
+			' The database has reached this version
+			objDB.SetCurrentDBVersion(CType(arrVersion(intCounter), clsVersionUpdate).Version)
 		Next
 
 	End Sub

@@ -18,6 +18,7 @@ Public Class clsUpdateToVersion2
     '  Returns the schema version that this database will be updated to
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function DbVersion() As Integer
+        Return 2
     End Function
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -27,6 +28,7 @@ Public Class clsUpdateToVersion2
     '  Update the database to version 2
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Sub RunVersionUpdateScript(ByVal objDB As clsDB, ByVal objProfile As TORMEVEL.clsProfile)
+        ' Its work is a stored procedure, built with the version's others (clsVersionUpdate.BuildAllStoredProcedures).
     End Sub
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -40,6 +42,7 @@ Public Class clsUpdateToVersion2
     '  true if conflict occurred.
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function CheckVersionConflict(ByVal objDB As clsDB, ByRef strMessage As String) As Boolean
+        Return False
     End Function
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -53,6 +56,7 @@ Public Class clsUpdateToVersion2
     '  empty string if ok
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function ResolveVersionConflict(ByVal objDB As clsDB) As String
+        Return Nothing
     End Function
 
 #End Region

@@ -18,6 +18,7 @@ Public Class clsUpdateToVersion3
     '  Returns the schema version that this database will be updated to
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function DbVersion() As Integer
+        Return 3
     End Function
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -27,6 +28,8 @@ Public Class clsUpdateToVersion3
     '  Update the database to version 3
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Sub RunVersionUpdateScript(ByVal objDB As clsDB, ByVal objProfile As TORMEVEL.clsProfile)
+        'add the quantity control of a file folder.
+        Me.RunTableUpdateScript(objDB, "TABLES_3001.sql")
     End Sub
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -40,6 +43,7 @@ Public Class clsUpdateToVersion3
     '  true if conflict occurred.
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function CheckVersionConflict(ByVal objDB As clsDB, ByRef strMessage As String) As Boolean
+        Return False
     End Function
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -53,6 +57,7 @@ Public Class clsUpdateToVersion3
     '  empty string if ok
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function ResolveVersionConflict(ByVal objDB As clsDB) As String
+        Return Nothing
     End Function
 
 #End Region

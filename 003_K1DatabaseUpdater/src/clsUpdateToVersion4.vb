@@ -18,6 +18,7 @@ Public Class clsUpdateToVersion4
     '  Returns the schema version that this database will be updated to
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function DbVersion() As Integer
+        Return 4
     End Function
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -27,6 +28,8 @@ Public Class clsUpdateToVersion4
     '  Update the database to version 4
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Sub RunVersionUpdateScript(ByVal objDB As clsDB, ByVal objProfile As TORMEVEL.clsProfile)
+        'restore the e-learning courses table.
+        Me.RunTableUpdateScript(objDB, "TABLES_4001.sql")
     End Sub
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -40,6 +43,7 @@ Public Class clsUpdateToVersion4
     '  true if conflict occurred.
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function CheckVersionConflict(ByVal objDB As clsDB, ByRef strMessage As String) As Boolean
+        Return False
     End Function
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -53,6 +57,7 @@ Public Class clsUpdateToVersion4
     '  empty string if ok
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function ResolveVersionConflict(ByVal objDB As clsDB) As String
+        Return Nothing
     End Function
 
 #End Region

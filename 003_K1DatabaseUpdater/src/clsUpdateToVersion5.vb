@@ -8,6 +8,8 @@ Imports fennedex = FennedexCom
 Public Class clsUpdateToVersion5
     Inherits clsUpdateToVersionBase
 
+    Private Const cCOURSEVERSIONS As String = "ELearningCourseVersion"
+
 
 #Region "Update to Version 5"
 
@@ -18,6 +20,7 @@ Public Class clsUpdateToVersion5
     '  Returns the schema version that this database will be updated to
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function DbVersion() As Integer
+        Return 5
     End Function
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -27,6 +30,8 @@ Public Class clsUpdateToVersion5
     '  Update the database to version 5
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Sub RunVersionUpdateScript(ByVal objDB As clsDB, ByVal objProfile As TORMEVEL.clsProfile)
+        'create the course versions table.
+        Me.RunTableUpdateScript(objDB, "TABLES_5001.sql")
     End Sub
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -40,6 +45,10 @@ Public Class clsUpdateToVersion5
     '  true if conflict occurred.
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function CheckVersionConflict(ByVal objDB As clsDB, ByRef strMessage As String) As Boolean
+        ' The course versions table is new: one already there stands in its way.
+        If objDB.GetTableConflicts(New ArrayList From {cCOURSEVERSIONS}).Rows.Count = 0 Then Return False
+        strMessage = cCOURSEVERSIONS & " already exists."
+        Return True
     End Function
 
     '////////////////////////////////////////////////////////////////////////////////
@@ -53,6 +62,10 @@ Public Class clsUpdateToVersion5
     '  empty string if ok
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Function ResolveVersionConflict(ByVal objDB As clsDB) As String
+        ' The table there is kept as OLD_<name>.
+        Dim strMessage As String = Nothing
+        objDB.RenameTable(cCOURSEVERSIONS, strMessage)
+        Return strMessage
     End Function
 
 #End Region

@@ -38,6 +38,8 @@ Public Class clsUpdateToVersion8
     Public Overrides Sub RunVersionUpdateScript(ByVal objDB As clsDB, ByVal objProfile As TORMEVEL.clsProfile)
 
         'update tables for the version 7a changes.
+        ' The groups get the metadata profile type of the boxes.
+        m_intBoxTypeID = CInt(objDB.ExecuteSqlScalar("SELECT ID FROM [Type] WHERE Name = 'Box'"))
         Me.RunVersion7aUpdateScript(objDB, objProfile)
 
         'update boxid.

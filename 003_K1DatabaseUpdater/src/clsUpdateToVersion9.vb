@@ -29,7 +29,7 @@ Public Class clsUpdateToVersion9
     '  Update the database to version 9
     '////////////////////////////////////////////////////////////////////////////////
     Public Overrides Sub RunVersionUpdateScript(ByVal objDB As clsDB, ByVal objProfile As TORMEVEL.clsProfile)
-
+        ' MU-105 changes nothing in the database: reaching version 9 is recorded.
     End Sub
 
 #End Region

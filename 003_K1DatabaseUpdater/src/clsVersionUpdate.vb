@@ -66,6 +66,22 @@ Public Class clsVersionUpdate
         If objVersion IsNot Nothing Then objVersion.RunVersionUpdateScript(objDB, objProfile)
     End Sub
 
+    Public Overrides Function CheckVersionConflict(ByVal objDB As clsDB, ByRef strMessage As String) As Boolean
+        Dim objVersion As clsUpdateToVersionBase = VersionClass
+        Return objVersion IsNot Nothing AndAlso objVersion.CheckVersionConflict(objDB, strMessage)
+    End Function
+
+    Public Overrides Function ResolveVersionConflict(ByVal objDB As clsDB) As String
+        Dim objVersion As clsUpdateToVersionBase = VersionClass
+        If objVersion Is Nothing Then Return Nothing
+        Return objVersion.ResolveVersionConflict(objDB)
+    End Function
+
+    Public Overrides Function UpdatingUI() As Boolean
+        Dim objVersion As clsUpdateToVersionBase = VersionClass
+        Return objVersion IsNot Nothing AndAlso objVersion.UpdatingUI()
+    End Function
+
     ''' <summary>The tables the update touches take their new names.</summary>
     Public Sub UpdateTableNames(ByVal colStrings As Hashtable)
         For intLoop As Integer = 0 To m_colUpdates.Count - 1
@@ -73,13 +89,19 @@ Public Class clsVersionUpdate
         Next
     End Sub
 
-    ''' <summary>The SQL of the version's scripts (Scripts/Version&lt;n&gt;/&lt;database type&gt;/*.sql), in name order.</summary>
+    ''' <summary>
+    ''' The SQL of the version's stored procedures (Scripts/Version&lt;n&gt;/&lt;database type&gt;/SP_*.sql, in
+    ''' name order); with blnDropOnly only the statements that drop them.
+    ''' </summary>
     Public Function BuildAllStoredProcedures(ByVal objDB As clsDB, ByVal blnDropOnly As Boolean) As ArrayList
         Dim colScripts As New ArrayList
-        Dim strFolder As String = IO.Path.Combine(AppPath(), "Scripts", "Version" & m_intVersion, If(objDB.DBType = DBTypeEnum.MSSQLServer, "SQLServer", "Oracle"))
+        ' Where clsScriptFromFile looks: the program's folder up to its Scripts folder, else the current one.
+        Dim strBase As String = AppPath()
+        strBase = If(strBase.IndexOf("Scripts") >= 0, strBase.Substring(0, strBase.IndexOf("Scripts")), "")
+        Dim strFolder As String = IO.Path.Combine(strBase, "Scripts", "Version" & m_intVersion, If(objDB.DBType = DBTypeEnum.MSSQLServer, "SQLServer", "Oracle"))
         If Not IO.Directory.Exists(strFolder) Then Return colScripts
-        For Each strFile As String In IO.Directory.GetFiles(strFolder, "*.sql").OrderBy(Function(s) s)
-            colScripts.Add(clsScriptFromFile.ReadScriptFromFile(strFile))
+        For Each strFile As String In IO.Directory.GetFiles(strFolder, "SP_*.sql").OrderBy(Function(s) s)
+            colScripts.Add(If(blnDropOnly, "DROP PROCEDURE IF EXISTS " & IO.Path.GetFileNameWithoutExtension(strFile), clsScriptFromFile.ReadScriptFromFile(strFile)))
         Next
         Return colScripts
     End Function

@@ -144,6 +144,23 @@ Public Class frmWizard
     ''' <summary>The TORMEVEL profile the login step signed in; the upgrade runs as it.</summary>
     Public Property Profile() As TORMEVEL.clsProfile
 
+    ''' <summary>What the update did (or why it did not), for the Finish step.</summary>
+    Public Property UpdateMessage() As String = ""
+
+    ''' <summary>Updates the database as the signed-in profile while the progress window shows; False with a message when it fails.</summary>
+    Public Function UpdateDatabase() As Boolean
+        Dim objStatus As New frmStatus
+        objStatus.Show()
+        objStatus.StatusText = "Updating the database..."
+        Try
+            m_blnUpdated = clsUpdateInfo.UpdateDatabase(m_objDB, Profile, SilentMode, UpdateMessage)
+        Finally
+            objStatus.Close()
+        End Try
+        If Not m_blnUpdated Then K1MsgBox(UpdateMessage, True)
+        Return m_blnUpdated
+    End Function
+
     Public Property Cancelled() As Boolean
         Get
             Return m_blnCancel

@@ -93,7 +93,7 @@ Module modMain
                 strServerName = strArg.Substring(10)               'Assign the server name excluding 'DB_SERVER='
 
             ElseIf strArg.Length > 11 AndAlso strArg.Substring(0, 12).ToUpper = "USE_INTEGSEC" Then
-                strEncrypt = strArg.Substring(12)
+                strEncrypt = strArg.Substring(13)
 
                 If CBool(strEncrypt) = True Then
                     blnUseIntegratedSecurity = True
@@ -125,7 +125,7 @@ Module modMain
                 strDBName = strArg.Substring(9)
 
             ElseIf strArg.Length > 14 AndAlso strArg.Substring(0, 15).ToUpper = "OUTPUTDIRECTORY" Then
-                strOutputDirectory = strArg.Substring(15)
+                strOutputDirectory = strArg.Substring(16)
 
             End If
 
@@ -133,32 +133,45 @@ Module modMain
 
         If strDBType = "MSSQLSERVER" Then
 
-            objDB = New clsSqlDB
+            objDB = New clsDB_SQLServer
             objDB.DBType = DBTypeEnum.MSSQLServer
 
             objDB.Name = strDBName
-            CType(objDB, clsSqlDB).Server = strServerName                            'Set the server to the given server.
+            CType(objDB, clsDB_SQLServer).Server = strServerName                            'Set the server to the given server.
 
             ' With integrated security the user name and password are left unset.
             If blnUseIntegratedSecurity Then           'Set security type based on selection in frmMain.
-                CType(objDB, clsSqlDB).IntegratedSecurity = True
+                CType(objDB, clsDB_SQLServer).IntegratedSecurity = True
             Else                                        'Otherwise assign username & password
-                CType(objDB, clsSqlDB).Username = strUsrName
-                CType(objDB, clsSqlDB).Password = strPwd
+                CType(objDB, clsDB_SQLServer).Username = strUsrName
+                CType(objDB, clsDB_SQLServer).Password = strPwd
             End If
 
         ElseIf strDBType = "ORACLE" Then
 
-            objDB = New clsOraDB
+            objDB = New clsDB_Oracle
             objDB.DBType = DBTypeEnum.Oracle
 
             ' For Oracle the DB_SERVER value becomes objDB.Name, and DATABASE is not used.
             objDB.Name = strServerName
-            CType(objDB, clsOraDB).Username = strUsrName             'Assign username and password
-            CType(objDB, clsOraDB).Password = strPwd
+            CType(objDB, clsDB_Oracle).Username = strUsrName             'Assign username and password
+            CType(objDB, clsDB_Oracle).Password = strPwd
         End If
+        If objDB Is Nothing Then Return False
 
-        Return False
+        ' The wizard's update, with no window; its outcome goes to the output directory.
+        Dim strMessage As String = ""
+        Dim blnUpdated As Boolean = False
+        Try
+            objDB.Connect()
+            TORMEVEL.gobjDatabase = objDB.K1DB
+            blnUpdated = clsUpdateInfo.UpdateDatabase(objDB, TORMEVEL.clsProfile.GetDefault(objDB.K1DB), True, strMessage)
+        Catch ex As Exception
+            strMessage = "The database was not updated: " & ex.Message
+        End Try
+        IO.File.WriteAllText(IO.Path.Combine(If(strOutputDirectory = "", CurDir(), strOutputDirectory), "DBUpdateResult.xml"), _
+         "<DBUpdate Updated=""" & blnUpdated.ToString & """>" & Security.SecurityElement.Escape(strMessage) & "</DBUpdate>" & Environment.NewLine)
+        Return True
 #Else
         Return False
 #End If
@@ -234,8 +247,7 @@ Module modMain
         'Added to fix path because wizard is run from TORMEVEL\Scripts\Version n folder
         Dim strAppPath As String
 
-        ' The returned path is always lower case.
-        strAppPath = System.AppDomain.CurrentDomain.BaseDirectory.ToLower()
+        strAppPath = System.AppDomain.CurrentDomain.BaseDirectory
 
         'If the app path includes bin at the end then chop the bin off
         If strAppPath.EndsWith("bin\") Or strAppPath.EndsWith("bin/") Then

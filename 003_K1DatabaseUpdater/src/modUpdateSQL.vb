@@ -7,9 +7,9 @@ Public Module modUpdateSQL
     End Function
 
     ''' <summary>
-    ''' The head of an INSERT INTO EDOC ... SELECT that copies a row of the table: the new row's
-    ''' identity and MIME type columns, then one mask per other field of the table, whose value
-    ''' SQL reads the field of the row ?n? (the source row's ID, put in by the caller).
+    ''' The head of an INSERT INTO EDOC ... SELECT that copies a row of the table: the MIME type
+    ''' columns, one mask per other field of the table, whose value SQL reads the field of the row
+    ''' ?n? (the source row's ID, put in by the caller), and the link the footer leaves empty.
     ''' </summary>
     Public Function GetAddHeaderSQL(ByVal colParams As Collection, ByVal objTable As TORMEVEL.clsTable, ByVal strInsertInto As String, ByVal strSelectFrom As String, ByVal strIdentity As String) As String
         Dim colColumns As New List(Of String)
@@ -23,7 +23,7 @@ Public Module modUpdateSQL
             colParams.Add(objMask.Param)
             colColumns.Add(objField.Name)
         Next
-        Return strInsertInto & " EDOC (MIME_TYPE, FILE_NAME" & String.Concat(colColumns.Select(Function(s) ", " & s)) & ") " & strSelectFrom
+        Return strInsertInto & " EDOC (MIME_TYPE, MIME" & String.Concat(colColumns.Select(Function(s) ", " & s)) & ", EDOC_ID) " & strSelectFrom
     End Function
 
     ''' <summary>The end of that INSERT: it closes the value list and gives the new row's ID.</summary>

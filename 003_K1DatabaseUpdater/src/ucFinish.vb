@@ -15,6 +15,8 @@ Public Class ucFinish
   End Sub
 
   Public Overrides Sub InitializeForm()
+    ' What the update did, with the version reached.
+    If MainForm.UpdateMessage <> "" Then lblMessage.Text = MainForm.UpdateMessage
   End Sub
 
   ''' <summary>Finish closes the wizard.</summary>

@@ -114,7 +114,7 @@ Partial Public Class ucLogin
             Return False
         End If
         MainForm.Profile = m_objProfile
-        Return True
+        Return MainForm.UpdateDatabase()
     End Function
 
     Private Sub txtUserName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUserName.KeyPress

@@ -168,6 +168,7 @@ Public Class clsTdsSession
     Private Sub ResetConnection()
         If m_lngTransaction <> 0 Then
             NonQuery("ROLLBACK")
+            NonQuery("SET autocommit = 1")
             m_lngTransaction = 0
         End If
         m_objWriter.WriteEnvChange(18, New Byte() {}, New Byte() {})
@@ -340,7 +341,7 @@ Public Class clsTdsSession
                     NonQuery(If(intRequest = 7, "COMMIT", "ROLLBACK"))
                     m_objWriter.WriteEnvChange(CByte(If(intRequest = 7, 9, 10)), New Byte() {}, BitConverter.GetBytes(m_lngTransaction))
                     m_lngTransaction = 0
-                    If blnBeginNew Then BeginTransaction()
+                    If blnBeginNew Then BeginTransaction() Else NonQuery("SET autocommit = 1")
                 End If
             Case 9 ' save
                 NonQuery("SAVEPOINT `" & Encoding.Unicode.GetString(objIn.ReadBytes(objIn.ReadByte() * 2)) & "`")
@@ -351,6 +352,9 @@ Public Class clsTdsSession
     End Sub
 
     Private Sub BeginTransaction()
+        ' A SQL Server transaction goes on past a change of a table; MariaDB commits at one, and
+        ' with autocommit off the statements after it stay in the transaction that follows.
+        NonQuery("SET autocommit = 0")
         NonQuery("START TRANSACTION")
         m_lngNextTransaction += 1
         m_lngTransaction = m_lngNextTransaction

@@ -8,6 +8,10 @@
 '	  DATALENGTH(x)                ->  OCTET_LENGTH(x)
 '	  DATEPART(part, x)            ->  EXTRACT(part FROM x)   (millisecond from microseconds)
 '	  LIKE '..[%]..[_]..[[]..'     ->  LIKE '..\%..\_..[..'   (T-SQL bracket escapes)
+'	  sp_RENAME 't', 'n'           ->  RENAME TABLE t TO n
+'	  sp_RENAME 't.c', 'n', 'COLUMN'  ->  ALTER TABLE t RENAME COLUMN c TO n
+'	  exec sp_MSforeachtable "ALTER TABLE ? NOCHECK|CHECK CONSTRAINT all"
+'	                               ->  SET FOREIGN_KEY_CHECKS = 0|1
 '	Text inside string literals is left as it is.
 ' **************************************************************************
 
@@ -20,7 +24,16 @@ Public Module modRewrite
     Private ReadOnly m_objDatePart As New Regex("\bDATEPART\s*\(\s*(year|month|day|hour|minute|second|millisecond)\s*,\s*([^()]+?)\s*\)", RegexOptions.IgnoreCase)
     Private ReadOnly m_objLikeLiteral As New Regex("(\bLIKE\s+)\x01(\d+)\x01", RegexOptions.IgnoreCase)
 
+    Private ReadOnly m_objRename As New Regex("^\s*(?:exec\s+)?sp_RENAME\s+'([^'.]+)(?:\.([^']+))?'\s*,\s*'([^']+)'(\s*,\s*'COLUMN')?\s*$", RegexOptions.IgnoreCase)
+    Private ReadOnly m_objForEachTable As New Regex("^\s*exec\s+sp_MSforeachtable\s+""ALTER TABLE \? (NOCHECK|CHECK) CONSTRAINT all""\s*$", RegexOptions.IgnoreCase)
+
     Public Function Rewrite(ByVal strSql As String) As String
+        ' Whole statements of their own first: a renaming, and the constraints of every table.
+        Dim objStatement As Match = m_objRename.Match(strSql)
+        If objStatement.Success AndAlso objStatement.Groups(2).Success Then Return "ALTER TABLE " & objStatement.Groups(1).Value & " RENAME COLUMN " & objStatement.Groups(2).Value & " TO " & objStatement.Groups(3).Value
+        If objStatement.Success Then Return "RENAME TABLE " & objStatement.Groups(1).Value & " TO " & objStatement.Groups(3).Value
+        objStatement = m_objForEachTable.Match(strSql)
+        If objStatement.Success Then Return "SET FOREIGN_KEY_CHECKS = " & If(objStatement.Groups(1).Value.Equals("NOCHECK", StringComparison.OrdinalIgnoreCase), "0", "1")
         ' Literals are set aside while the patterns run, so that nothing inside them changes.
         Dim colLiterals As New List(Of String)
         Dim strWork As String = m_objLiteral.Replace(strSql, Function(m)
