@@ -62,7 +62,8 @@ Public Class clsDB
 	Public Sub New(ByVal objK1ConnectionInfo As clsConnectionInfo)
 		' Initialize K1DB and connect to it
 		m_objConnectionInfo = objK1ConnectionInfo
-		m_objK1DB = TORMEVEL.clsDatabaseBase.GetInstance(CType(objK1ConnectionInfo.ConnectionType, TORMEVEL.clsDatabaseBase.enumDatabaseType), objK1ConnectionInfo.ConnectionString)
+		' TORMEVEL's own database object is there for SQL Server only; the Oracle clsDB opens its own connection.
+		If objK1ConnectionInfo.ConnectionType = clsConnectionInfo.enumConnectionType.SQLSERVER Then m_objK1DB = TORMEVEL.clsDatabaseBase.GetInstance(CType(objK1ConnectionInfo.ConnectionType, TORMEVEL.clsDatabaseBase.enumDatabaseType), objK1ConnectionInfo.ConnectionString)
 
 		BeginTransaction()
 
@@ -80,13 +81,13 @@ Public Class clsDB
 		End If
 	End Function
 
-	Public Shadows Sub BeginTransaction()
+	Public Overridable Sub BeginTransaction()
 		' Start the transaction for K1
 		m_objTransaction = m_objK1DB.BeginTransaction()
 
 	End Sub
 
-	Public Sub EndTransaction(ByVal blnCommit As Boolean)
+	Public Overridable Sub EndTransaction(ByVal blnCommit As Boolean)
 		' End the transaction for K1
 		m_objK1DB.EndTransaction(m_objTransaction, blnCommit)
 		m_objTransaction = Nothing
@@ -95,7 +96,7 @@ Public Class clsDB
 
 #Region "Public Sub Procedures"
 
-	Public Function GetDBType() As TORMEVEL.clsDatabaseBase.enumDatabaseType
+	Public Overridable Function GetDBType() As TORMEVEL.clsDatabaseBase.enumDatabaseType
 		Return m_objK1DB.DatabaseType
 	End Function
 
@@ -113,7 +114,7 @@ Public Class clsDB
 	'
 	' Run a SELECT statement against the database and return the results
 	' as a DataTable.
-	Public Function GetDataTableBySQL(ByVal strSQL As String) As DataTable
+	Public Overridable Function GetDataTableBySQL(ByVal strSQL As String) As DataTable
 		Dim objDR As IDataReader
 		Dim dtResults As DataTable
 		Dim objCol As DataColumn
@@ -156,13 +157,17 @@ Public Class clsDB
 		End Try
 	End Function
 
-	Public Sub ExecuteSQL(ByVal strSQL As String)
+	Public Overridable Sub ExecuteSQL(ByVal strSQL As String)
+		If m_objTested IsNot Nothing Then
+			m_objTested.ExecuteSQL(strSQL)
+			Return
+		End If
 		m_objK1DB.ExecuteSQL(strSQL, m_objTransaction)
 	End Sub
 
 	''' <summary>The rows of a SELECT (GetDataTableBySQL under the name the connection step uses).</summary>
 	Public Function GetDataTable(ByVal strSQL As String) As DataTable
-		Return GetDataTableBySQL(strSQL)
+		Return If(m_objTested, Me).GetDataTableBySQL(strSQL)
 	End Function
 
 	''' <summary>
@@ -194,9 +199,7 @@ Public Class clsDB
 		Try
 			Dim objDB As clsDB = GetInstance(New clsConnectionInfo(eConnectionType, "", strConnection))
 			objDB.TestConnection(strConnection)
-			m_objK1DB = objDB.K1DB
-			m_objConnectionInfo = objDB.ConnectionInfo
-			m_objTransaction = objDB.m_objTransaction
+			m_objTested = objDB
 			Return True
 		Catch ex As Exception
 			Return False
@@ -210,8 +213,12 @@ Public Class clsDB
 	Public Sub EstablishDynamicLogins()
 	End Sub
 
+	''' <summary>The database TestConnection opened, which this clsDB made with New() works on.</summary>
+	Private m_objTested As clsDB
+
 	''' <summary>Commits the work done and closes the connection.</summary>
-	Public Sub Dispose()
+	Public Overridable Sub Dispose()
+		If m_objTested IsNot Nothing Then m_objTested.Dispose()
 		If m_objK1DB Is Nothing Then Exit Sub
 		If m_objTransaction IsNot Nothing Then EndTransaction(True)
 		m_objK1DB.Dispose()

@@ -54,7 +54,9 @@ Public Class clsDB_Oracle
 	End Sub
 
 	Public Overrides Function GetTableConflicts(ByVal arrTables As System.Collections.ArrayList) As DataTable
-		Return Nothing
+		' The tables of the list that the conflicts view (CreateSysTables_Oracle.sql) names.
+		Dim strTables As String = String.Join(",", arrTables.Cast(Of String)().Where(Function(s) s IsNot Nothing).Select(Function(s) "'" & s.Replace("'", "''") & "'"))
+		Return GetDataTableBySQL("select table_name, conflict_type from all_dd_conflicts_vw where table_name in (" & If(strTables = "", "''", strTables) & ")")
 	End Function
 
 	Public Overrides Function GetSP_ParamName(ByVal strField As String) As String
@@ -62,11 +64,55 @@ Public Class clsDB_Oracle
 	End Function
 
 	Public Overrides Sub RenameTable(ByVal strTable As String, ByRef strMessage As String)
-
+		Try
+			ExecuteSQL("ALTER TABLE " & strTable & " RENAME TO OLD_" & strTable)
+		Catch objException As Exception
+			strMessage = objException.Message
+		End Try
 	End Sub
 
 	Public Overrides Sub RenameField(ByVal strTable As String, ByVal strField As String, ByRef strMessage As String)
+		Try
+			ExecuteSQL("ALTER TABLE " & strTable & " RENAME COLUMN " & strField & " TO OLD_" & strField)
+		Catch objException As Exception
+			strMessage = objException.Message
+		End Try
+	End Sub
 
+	' The database's own connection and transaction, through ODP.NET: TORMEVEL has no Oracle database object.
+	Private m_objOracle As OracleConnection
+	Private m_objOracleTransaction As OracleTransaction
+
+	Public Overrides Sub BeginTransaction()
+		m_objOracle = New OracleConnection(m_objConnectionInfo.ConnectionString)
+		m_objOracle.Open()
+		m_objOracleTransaction = m_objOracle.BeginTransaction()
+	End Sub
+
+	Public Overrides Sub EndTransaction(ByVal blnCommit As Boolean)
+		If blnCommit Then m_objOracleTransaction.Commit() Else m_objOracleTransaction.Rollback()
+		m_objOracleTransaction = Nothing
+	End Sub
+
+	Public Overrides Function GetDBType() As TORMEVEL.clsDatabaseBase.enumDatabaseType
+		Return TORMEVEL.clsDatabaseBase.enumDatabaseType.Oracle
+	End Function
+
+	Public Overrides Function GetDataTableBySQL(ByVal strSQL As String) As DataTable
+		Dim dtResults As New DataTable
+		dtResults.Load(New OracleCommand(strSQL, m_objOracle, m_objOracleTransaction).ExecuteReader())
+		Return dtResults
+	End Function
+
+	Public Overrides Sub ExecuteSQL(ByVal strSQL As String)
+		Call New OracleCommand(strSQL, m_objOracle, m_objOracleTransaction).ExecuteNonQuery()
+	End Sub
+
+	Public Overrides Sub Dispose()
+		If m_objOracle Is Nothing Then Exit Sub
+		If m_objOracleTransaction IsNot Nothing Then EndTransaction(True)
+		m_objOracle.Close()
+		m_objOracle = Nothing
 	End Sub
 
 End Class

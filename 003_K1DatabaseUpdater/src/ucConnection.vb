@@ -247,7 +247,13 @@ Public Class ucConnection
     MainForm.ConnectionString = strConnection
     MainForm.DatabaseType = m_eConnectionType
     MainForm.DB = clsDB.GetInstance(New clsConnectionInfo(m_eConnectionType, "", strConnection))
-    TORMEVEL.gobjDatabase = TORMEVEL.clsDatabaseBase.GetInstance(CType(m_eConnectionType, TORMEVEL.clsDatabaseBase.enumDatabaseType), strConnection)
+    Try
+      TORMEVEL.gobjDatabase = TORMEVEL.clsDatabaseBase.GetInstance(CType(m_eConnectionType, TORMEVEL.clsDatabaseBase.enumDatabaseType), strConnection)
+    Catch objException As NotSupportedException
+      ' TORMEVEL holds no Oracle database object: its profiles cannot be signed in to there.
+      MsgBox("The database has been prepared. " & objException.Message, MsgBoxStyle.Exclamation, K1Updater.UpdaterTitle)
+      Return False
+    End Try
     Return True
   End Function
 

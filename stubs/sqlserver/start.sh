@@ -8,6 +8,10 @@
 #   SQLSTANDIN_DATABASE  the database the connection string names (default TORMEVEL)
 #   SQLSTANDIN_USER      SQL login the connection string names (default sa)
 #   SQLSTANDIN_PASSWORD  its password (default TormevelSa1)
+# The same MariaDB holds the Oracle-mode database of the ODP.NET stand-in (stubs/Oracle.DataAccess):
+#   ORACLESTANDIN_DATABASE  its name, the TNS name a connection gives (default K1ORA)
+#   ORACLESTANDIN_USER      its Oracle user (default k1)
+#   ORACLESTANDIN_PASSWORD  its password (default K1Oracle1)
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 root=$(cd "$here/../.." && pwd)
@@ -16,6 +20,9 @@ port=${SQLSTANDIN_PORT:-1433}
 database=${SQLSTANDIN_DATABASE:-TORMEVEL}
 user=${SQLSTANDIN_USER:-sa}
 password=${SQLSTANDIN_PASSWORD:-TormevelSa1}
+ora_database=${ORACLESTANDIN_DATABASE:-K1ORA}
+ora_user=${ORACLESTANDIN_USER:-k1}
+ora_password=${ORACLESTANDIN_PASSWORD:-K1Oracle1}
 sock="$dir/mariadb.sock"
 mkdir -p "$dir"
 
@@ -33,15 +40,22 @@ if ! mariadb-admin --no-defaults --socket="$sock" -u root ping > /dev/null 2>&1;
 fi
 sql() { mariadb --no-defaults --socket="$sock" -u root "$@"; }
 if [ "${1:-}" = "--load" ]; then
-  sql -e "DROP DATABASE IF EXISTS \`$database\`"
+  sql -e "DROP DATABASE IF EXISTS \`$database\`; DROP DATABASE IF EXISTS \`$ora_database\`"
 fi
 sql -e "CREATE DATABASE IF NOT EXISTS \`$database\`;
   CREATE USER IF NOT EXISTS '$user'@'localhost' IDENTIFIED BY '$password';
-  GRANT ALL ON *.* TO '$user'@'localhost';"
+  GRANT ALL ON *.* TO '$user'@'localhost';
+  CREATE DATABASE IF NOT EXISTS \`$ora_database\`;
+  CREATE USER IF NOT EXISTS '$ora_user'@'localhost' IDENTIFIED BY '$ora_password';
+  GRANT ALL ON \`$ora_database\`.* TO '$ora_user'@'localhost';"
 if [ "${1:-}" = "--load" ]; then
   for f in "$root"/001_TORMEVEL/database/*.sql; do
     [ -e "$f" ] || continue
     sql "$database" < "$f"
+  done
+  for f in "$root"/001_TORMEVEL/database/oracle/*.sql; do
+    [ -e "$f" ] || continue
+    sql "$ora_database" < "$f"
   done
 fi
 

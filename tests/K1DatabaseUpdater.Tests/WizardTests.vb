@@ -103,6 +103,25 @@ Public Class WizardTests
     End Sub
 
     <Fact>
+    Public Sub OracleConnectionIsTestedAndItsDatabasePrepared()
+        ' The Oracle-mode database of the ODP.NET stand-in, on the stand-in's MariaDB.
+        Environment.SetEnvironmentVariable("ORACLESTANDIN_SOCKET", IO.Path.Combine(m_objStandIn.DataDirectory, "mariadb.sock"))
+        Const cORACLE As String = "Data Source=K1ORA;User Id=k1;Password=K1Oracle1"
+        Assert.False(New clsDB().TestConnection(cORACLE.Replace("K1Oracle1", "wrong"), clsConnectionInfo.enumConnectionType.enuOracle, True))
+        Using objKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\K1BusinessSolutions\TORMEVEL")
+            objKey.SetValue("GLOBAL", "Provider=OraOLEDB.Oracle;" & cORACLE)
+        End Using
+        Dim objStep As New ucConnection
+        objStep.InitializeForm()
+        Assert.Equal(clsConnectionInfo.enumConnectionType.enuOracle, Field(Of clsConnectionInfo.enumConnectionType)(objStep, "m_eConnectionType"))
+        Assert.True(objStep.SetupDatabase(True))
+        Dim objDB As New clsDB()
+        Assert.True(objDB.TestConnection(cORACLE, clsConnectionInfo.enumConnectionType.enuOracle, True))
+        Assert.Equal(1, objDB.GetDataTable("SELECT COUNT(*) FROM all_dd_conflicts_vw WHERE table_name = 'data_version'").Rows(0)(0))
+        objDB.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub ConnectionStepFindsTestsAndPreparesTheDatabase()
         Dim objStep As New ucConnection
         objStep.InitializeForm()
