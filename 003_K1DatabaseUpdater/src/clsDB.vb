@@ -229,7 +229,7 @@ Public Class clsDB
 
 #Region "Public Function Procedures"
 
-	Public Function GetCurrentDBVersion() As Integer
+	Public Overridable Function GetCurrentDBVersion() As Integer
 		Return m_objK1DB.GetDatabaseVersion(m_objTransaction)
 	End Function
 
@@ -259,12 +259,12 @@ Public Class clsDB
 	''' <summary>Opens the database of the settings above, in a transaction.</summary>
 	Public Sub Connect()
 		m_objConnectionInfo = New clsConnectionInfo(CType(m_eDBType, clsConnectionInfo.enumConnectionType), Name, BuildConnectionString())
-		m_objK1DB = TORMEVEL.clsDatabaseBase.GetInstance(CType(m_eDBType, TORMEVEL.clsDatabaseBase.enumDatabaseType), m_objConnectionInfo.ConnectionString)
+		If m_eDBType = DBTypeEnum.MSSQLServer Then m_objK1DB = TORMEVEL.clsDatabaseBase.GetInstance(CType(m_eDBType, TORMEVEL.clsDatabaseBase.enumDatabaseType), m_objConnectionInfo.ConnectionString)
 		BeginTransaction()
 	End Sub
 
 	''' <summary>Records that the database has reached the version (in the update's transaction).</summary>
-	Public Sub SetCurrentDBVersion(ByVal intVersion As Integer)
+	Public Overridable Sub SetCurrentDBVersion(ByVal intVersion As Integer)
 		m_objK1DB.ExecuteByValues("INSERT INTO DatabaseVersion (Version) VALUES (" & m_objK1DB.ParameterName("p0") & ")", New Object() {intVersion}, m_objTransaction)
 	End Sub
 
@@ -279,7 +279,7 @@ Public Class clsDB
 		ExecuteSQL(strSQL)
 	End Sub
 
-	Public Function ExecuteSqlScalar(ByVal strSQL As String) As Object
+	Public Overridable Function ExecuteSqlScalar(ByVal strSQL As String) As Object
 		Return m_objK1DB.ExecuteScalar(strSQL, m_objTransaction)
 	End Function
 
@@ -296,7 +296,7 @@ Public Class clsDB
 	End Function
 
 	''' <summary>The SQL that gives the ID of the table's newest row.</summary>
-	Public Function GetIdentityUpdateSQLStatement(ByVal strTableName As String) As String
+	Public Overridable Function GetIdentityUpdateSQLStatement(ByVal strTableName As String) As String
 		Return "SELECT MAX(ID) FROM " & m_objK1DB.SQLWord(strTableName)
 	End Function
 

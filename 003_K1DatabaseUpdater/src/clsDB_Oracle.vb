@@ -108,6 +108,24 @@ Public Class clsDB_Oracle
 		Call New OracleCommand(strSQL, m_objOracle, m_objOracleTransaction).ExecuteNonQuery()
 	End Sub
 
+	Public Overrides Function ExecuteSqlScalar(ByVal strSQL As String) As Object
+		Return New OracleCommand(strSQL, m_objOracle, m_objOracleTransaction).ExecuteScalar()
+	End Function
+
+	Public Overrides Function GetCurrentDBVersion() As Integer
+		Return CInt(ExecuteSqlScalar("SELECT MAX(Version) FROM DatabaseVersion"))
+	End Function
+
+	Public Overrides Sub SetCurrentDBVersion(ByVal intVersion As Integer)
+		Dim objCommand As New OracleCommand("INSERT INTO DatabaseVersion (Version) VALUES (" & GetSP_ParamName("Version") & ")", m_objOracle, m_objOracleTransaction)
+		objCommand.Parameters.Add(GetSP_ParamName("Version"), intVersion)
+		objCommand.ExecuteNonQuery()
+	End Sub
+
+	Public Overrides Function GetIdentityUpdateSQLStatement(ByVal strTableName As String) As String
+		Return "SELECT MAX(ID) FROM " & strTableName
+	End Function
+
 	Public Overrides Sub Dispose()
 		If m_objOracle Is Nothing Then Exit Sub
 		If m_objOracleTransaction IsNot Nothing Then EndTransaction(True)

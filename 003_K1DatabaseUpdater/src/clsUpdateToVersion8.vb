@@ -39,7 +39,7 @@ Public Class clsUpdateToVersion8
 
         'update tables for the version 7a changes.
         ' The groups get the metadata profile type of the boxes.
-        m_intBoxTypeID = CInt(objDB.ExecuteSqlScalar("SELECT ID FROM [Type] WHERE Name = 'Box'"))
+        m_intBoxTypeID = CInt(objDB.ExecuteSqlScalar("SELECT ID FROM Type WHERE Name = 'Box'"))
         Me.RunVersion7aUpdateScript(objDB, objProfile)
 
         'update boxid.

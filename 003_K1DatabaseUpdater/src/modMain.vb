@@ -164,8 +164,9 @@ Module modMain
         Dim blnUpdated As Boolean = False
         Try
             objDB.Connect()
+            ' On Oracle there is no TORMEVEL database object, and so no profile to update as.
             TORMEVEL.gobjDatabase = objDB.K1DB
-            blnUpdated = clsUpdateInfo.UpdateDatabase(objDB, TORMEVEL.clsProfile.GetDefault(objDB.K1DB), True, strMessage)
+            blnUpdated = clsUpdateInfo.UpdateDatabase(objDB, If(objDB.K1DB Is Nothing, Nothing, TORMEVEL.clsProfile.GetDefault(objDB.K1DB)), True, strMessage)
         Catch ex As Exception
             strMessage = "The database was not updated: " & ex.Message
         End Try

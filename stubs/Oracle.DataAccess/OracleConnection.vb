@@ -77,6 +77,15 @@ Public Class OracleCommand
         Return m_objRenameTable.Replace(strSQL, "RENAME TABLE $1 TO $2")
     End Function
 
+    ''' <summary>The command's bind values, named as the statement names them (@name).</summary>
+    Public ReadOnly Property Parameters As New OracleParameterCollection(Me)
+
+    Friend ReadOnly Property Command As MySqlCommand
+        Get
+            Return m_objCommand
+        End Get
+    End Property
+
     Public Function ExecuteReader() As IDataReader
         Return m_objCommand.ExecuteReader()
     End Function
@@ -88,5 +97,19 @@ Public Class OracleCommand
     Public Function ExecuteScalar() As Object
         Return m_objCommand.ExecuteScalar()
     End Function
+
+End Class
+
+Public Class OracleParameterCollection
+
+    Private ReadOnly m_objOwner As OracleCommand
+
+    Friend Sub New(ByVal objOwner As OracleCommand)
+        m_objOwner = objOwner
+    End Sub
+
+    Public Sub Add(ByVal strName As String, ByVal objValue As Object)
+        m_objOwner.Command.Parameters.AddWithValue(strName, objValue)
+    End Sub
 
 End Class

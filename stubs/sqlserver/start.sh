@@ -10,7 +10,7 @@
 #   SQLSTANDIN_PASSWORD  its password (default TormevelSa1)
 # The same MariaDB holds the Oracle-mode database of the ODP.NET stand-in (stubs/Oracle.DataAccess):
 #   ORACLESTANDIN_DATABASE  its name, the TNS name a connection gives (default K1ORA)
-#   ORACLESTANDIN_USER      its Oracle user (default k1)
+#   ORACLESTANDIN_USER      its Oracle user (default K1: Oracle keeps user names in capitals)
 #   ORACLESTANDIN_PASSWORD  its password (default K1Oracle1)
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
@@ -21,7 +21,7 @@ database=${SQLSTANDIN_DATABASE:-TORMEVEL}
 user=${SQLSTANDIN_USER:-sa}
 password=${SQLSTANDIN_PASSWORD:-TormevelSa1}
 ora_database=${ORACLESTANDIN_DATABASE:-K1ORA}
-ora_user=${ORACLESTANDIN_USER:-k1}
+ora_user=${ORACLESTANDIN_USER:-K1}
 ora_password=${ORACLESTANDIN_PASSWORD:-K1Oracle1}
 sock="$dir/mariadb.sock"
 mkdir -p "$dir"

@@ -106,6 +106,31 @@ Public Class UpgradeTests
         Assert.Equal(clsUpdateInfo.cCURRENT_DB_VERSION, CInt(Scalar("SELECT MAX(Version) FROM DatabaseVersion")))
     End Sub
 
+    <Fact>
+    Public Sub OracleDatabaseIsUpgradedThroughItsOwnConnection()
+        ' A version 6 database on the Oracle-mode database of the ODP.NET stand-in.
+        Environment.SetEnvironmentVariable("ORACLESTANDIN_SOCKET", IO.Path.Combine(m_objStandIn.DataDirectory, "mariadb.sock"))
+        Dim objOld As New clsDB()
+        Assert.True(objOld.TestConnection("Data Source=K1ORA;User Id=K1;Password=K1Oracle1", clsConnectionInfo.enumConnectionType.enuOracle, True))
+        For Each strSQL As String In {"DELETE FROM DatabaseVersion WHERE Version > 1", "INSERT INTO DatabaseVersion (Version) VALUES (6)", "DROP TABLE IF EXISTS KTASK, KGROUP",
+         "CREATE TABLE KGROUP (ID NUMBER(10) PRIMARY KEY, NAME VARCHAR2(100) NULL, BOXID NUMBER(10) NULL, DATACONTROL NUMBER(10) NULL)", "INSERT INTO KGROUP (ID, NAME) VALUES (1, 'Intake')",
+         "CREATE OR REPLACE VIEW all_dd_conflicts_vw AS SELECT TABLE_NAME AS table_name, 'an existing table' AS conflict_type FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE()"}
+            objOld.ExecuteSQL(strSQL)
+        Next
+        objOld.Dispose()
+
+        Dim objDB As New clsDB_Oracle With {.Name = "K1ORA", .Username = "K1", .Password = "K1Oracle1", .DBType = DBTypeEnum.Oracle}
+        objDB.Connect()
+        Dim strMessage As String = ""
+        Assert.True(clsUpdateInfo.UpdateDatabase(objDB, Nothing, True, strMessage), strMessage)
+        Dim objNew As New clsDB()
+        objNew.TestConnection("Data Source=K1ORA;User Id=K1;Password=K1Oracle1", clsConnectionInfo.enumConnectionType.enuOracle, True)
+        Assert.Equal(clsUpdateInfo.cCURRENT_DB_VERSION, CInt(objNew.GetDataTable("SELECT MAX(Version) FROM DatabaseVersion").Rows(0)(0)))
+        Assert.Equal("3 1 0", CStr(objNew.GetDataTable("SELECT BOXID || ' ' || DATACONTROL || ' ' || LEARNERCONFIRMATION FROM KGROUP").Rows(0)(0)))
+        Assert.Equal(0, CInt(objNew.GetDataTable("SELECT COUNT(*) FROM KTASK").Rows(0)(0)))
+        objNew.Dispose()
+    End Sub
+
     ''' <summary>The text as the DRM program hands it over, encrypted with its key (the format of DRMLibrary's stand-in).</summary>
     Private Shared Function Encrypt(ByVal strText As String) As String
         Using objAes As Security.Cryptography.Aes = Security.Cryptography.Aes.Create(), objHash As Security.Cryptography.SHA256 = Security.Cryptography.SHA256.Create()

@@ -106,7 +106,7 @@ Public Class WizardTests
     Public Sub OracleConnectionIsTestedAndItsDatabasePrepared()
         ' The Oracle-mode database of the ODP.NET stand-in, on the stand-in's MariaDB.
         Environment.SetEnvironmentVariable("ORACLESTANDIN_SOCKET", IO.Path.Combine(m_objStandIn.DataDirectory, "mariadb.sock"))
-        Const cORACLE As String = "Data Source=K1ORA;User Id=k1;Password=K1Oracle1"
+        Const cORACLE As String = "Data Source=K1ORA;User Id=K1;Password=K1Oracle1"
         Assert.False(New clsDB().TestConnection(cORACLE.Replace("K1Oracle1", "wrong"), clsConnectionInfo.enumConnectionType.enuOracle, True))
         Using objKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\K1BusinessSolutions\TORMEVEL")
             objKey.SetValue("GLOBAL", "Provider=OraOLEDB.Oracle;" & cORACLE)

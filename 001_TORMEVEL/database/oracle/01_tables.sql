@@ -1,5 +1,6 @@
 -- TORMEVEL's database on Oracle, as far as the database updater reads it: the schema version, the
--- GLOBAL version of its data and the items view its connection is probed with (loaded by
+-- GLOBAL version of its data, the items view its connection is probed with and the record types
+-- (version 8 gives the groups the box type) (loaded by
 -- stubs/sqlserver/start.sh --load into the Oracle-mode database of the ODP.NET stand-in).
 SET SESSION sql_mode = 'ORACLE';
 
@@ -23,3 +24,11 @@ CREATE TABLE data_version (
 INSERT INTO data_version (version_name, description, version_value) VALUES ('GLOBAL', 'TORMEVEL', 'V350');
 
 CREATE VIEW VW_ARITEMS AS SELECT ID AS TABLE_ID, CAST(ID AS VARCHAR2(10)) AS ITEM_ID FROM "Table";
+
+CREATE TABLE Type (
+  ID NUMBER(10) PRIMARY KEY,
+  Name VARCHAR2(100) NULL
+);
+INSERT INTO Type (ID, Name) VALUES (1, 'File Folder');
+INSERT INTO Type (ID, Name) VALUES (2, 'Document');
+INSERT INTO Type (ID, Name) VALUES (3, 'Box');
