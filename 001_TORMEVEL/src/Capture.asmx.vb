@@ -824,21 +824,15 @@ Public Class Capture
   Public Sub DELETE_LICENSE(ByVal intProfileID As String, ByVal strAppVar As String, ByVal strCreatedBy As String)
     If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
     ' The session's seat is freed and the configuration tool's lock released; the log off is audited.
-    Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(strAppVar), clsLicenceInfo)
-    If objLicenceInfo IsNot Nothing AndAlso objLicenceInfo.Licences.Contains(Session.SessionID) Then objLicenceInfo.Licences.Remove(Session.SessionID)
     ConfigToolClose(GetTokenUserName())
-    Dim objProfile As clsProfile = GetUserProfile_byID(CInt(intProfileID))
-    If objProfile IsNot Nothing AndAlso IsAudited(Nothing, clsDBConstants.Methods.cDELETE) Then clsAuditTrail.CreateAuditTrailRecord(objProfile, clsAuditTrail.enumAuditType.LOGOFF, strCreatedBy)
+    ReleaseSeat(strAppVar, CInt(intProfileID), strCreatedBy)
   End Sub
 
   <WebMethod(EnableSession:=True)> _
   Public Function REFRESH_LICENSE() As Integer
     If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
     ' The session's seat of the RecCapture licence acts again; Expired when it holds none.
-    Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(clsSystemLicenceInfo.cRECCAPTURE), clsLicenceInfo)
-    If objLicenceInfo Is Nothing OrElse Not objLicenceInfo.Licences.Contains(Session.SessionID) Then Return enumLicenseStatus.Expired
-    objLicenceInfo.Licences(Session.SessionID).LastAction = DateTime.Now
-    Return enumLicenseStatus.Current
+    Return If(RefreshSeat(clsSystemLicenceInfo.cRECCAPTURE), enumLicenseStatus.Current, enumLicenseStatus.Expired)
   End Function
 
   ''' <summary>
@@ -905,12 +899,7 @@ Public Class Capture
   End Function
 
   Private Sub UpdateConfigToolGlobalVar(ByVal objDRMStatus As clsDRMStatus, ByVal strUser As String, ByVal blnInUse As Boolean)
-    objDRMStatus.User = strUser
-    objDRMStatus.InUse = blnInUse
-    objDRMStatus.LastActivity = DateTime.Now
-    Application.Lock()
-    Application(cstr_CONFIGTOOL_STATUS) = objDRMStatus
-    Application.UnLock()
+    KeepClientStatus(cstr_CONFIGTOOL_STATUS, objDRMStatus, strUser, blnInUse)
   End Sub
 
   Private Sub DeleteRule(ByVal intID As Integer, ByVal objDatabaseBase As clsDatabaseBase, ByVal objTransaction As clsTransaction)

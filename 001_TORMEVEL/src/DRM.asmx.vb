@@ -195,12 +195,7 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
     '</summary> 
     Private Sub UpdateDRMGlobalVar(ByVal objDRMStatus As clsDRMStatus, ByVal strUser As String, ByVal blnInUse As Boolean)
 
-        objDRMStatus.User = strUser
-        objDRMStatus.InUse = blnInUse
-        objDRMStatus.LastActivity = DateTime.Now
-        Application.Lock()
-        Application(cGLOBAL_APP_STARTED) = objDRMStatus
-        Application.UnLock()
+        KeepClientStatus(cGLOBAL_APP_STARTED, objDRMStatus, strUser, blnInUse)
 
     End Sub
 

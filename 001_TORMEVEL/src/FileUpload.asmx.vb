@@ -81,9 +81,7 @@ Public Class FileUpload
     End Function
 
     Private Function validateRequest() As Boolean
-        Dim blnStrict As Boolean
-        Boolean.TryParse(System.Configuration.ConfigurationManager.AppSettings("strict"), blnStrict)
-        Return clsWebServiceBase.ValidateRequest(blnStrict)
+        Return clsWebServiceBase.ValidateRequest(clsWebServiceBase.ConfiguredStrict())
     End Function
     Private Function GetTokenUserName() As String
         Return clsWebServiceBase.GetTokenUserName()

@@ -61,12 +61,15 @@ Public Class clsDB
 
 	Public Sub New(ByVal objK1ConnectionInfo As clsConnectionInfo)
 		' Initialize K1DB and connect to it
+		Open(objK1ConnectionInfo)
+	End Sub
+
+	''' <summary>Opens the database of the connection, in a transaction.</summary>
+	Private Sub Open(ByVal objK1ConnectionInfo As clsConnectionInfo)
 		m_objConnectionInfo = objK1ConnectionInfo
 		' TORMEVEL's own database object is there for SQL Server only; the Oracle clsDB opens its own connection.
 		If objK1ConnectionInfo.ConnectionType = clsConnectionInfo.enumConnectionType.SQLSERVER Then m_objK1DB = TORMEVEL.clsDatabaseBase.GetInstance(CType(objK1ConnectionInfo.ConnectionType, TORMEVEL.clsDatabaseBase.enumDatabaseType), objK1ConnectionInfo.ConnectionString)
-
 		BeginTransaction()
-
 	End Sub
 
 #End Region
@@ -258,9 +261,7 @@ Public Class clsDB
 
 	''' <summary>Opens the database of the settings above, in a transaction.</summary>
 	Public Sub Connect()
-		m_objConnectionInfo = New clsConnectionInfo(CType(m_eDBType, clsConnectionInfo.enumConnectionType), Name, BuildConnectionString())
-		If m_eDBType = DBTypeEnum.MSSQLServer Then m_objK1DB = TORMEVEL.clsDatabaseBase.GetInstance(CType(m_eDBType, TORMEVEL.clsDatabaseBase.enumDatabaseType), m_objConnectionInfo.ConnectionString)
-		BeginTransaction()
+		Open(New clsConnectionInfo(CType(m_eDBType, clsConnectionInfo.enumConnectionType), Name, BuildConnectionString()))
 	End Sub
 
 	''' <summary>Records that the database has reached the version (in the update's transaction).</summary>

@@ -25,6 +25,8 @@ Public Class clsVersionUpdate
         Description = strDescription
         If colUpdates IsNot Nothing Then m_colUpdates.AddRange(colUpdates)
         Strings = colStrings
+        Dim objType As Type = GetType(clsVersionUpdate).Assembly.GetType("K1DatabaseUpdater.clsUpdateToVersion" & intVersion)
+        If objType IsNot Nothing Then m_objVersionClass = CType(Activator.CreateInstance(objType), clsUpdateToVersionBase)
     End Sub
 
     Public ReadOnly Property Version() As Integer
@@ -49,37 +51,27 @@ Public Class clsVersionUpdate
     Public Property Strings As Hashtable
 
     ''' <summary>The class of this version (clsUpdateToVersionN), when there is one.</summary>
-    Private ReadOnly Property VersionClass() As clsUpdateToVersionBase
-        Get
-            Dim objType As Type = GetType(clsVersionUpdate).Assembly.GetType("K1DatabaseUpdater.clsUpdateToVersion" & m_intVersion)
-            If objType Is Nothing Then Return Nothing
-            Return CType(Activator.CreateInstance(objType), clsUpdateToVersionBase)
-        End Get
-    End Property
+    Private ReadOnly m_objVersionClass As clsUpdateToVersionBase
 
     Public Overrides Function DbVersion() As Integer
         Return m_intVersion
     End Function
 
     Public Overrides Sub RunVersionUpdateScript(ByVal objDB As clsDB, ByVal objProfile As TORMEVEL.clsProfile)
-        Dim objVersion As clsUpdateToVersionBase = VersionClass
-        If objVersion IsNot Nothing Then objVersion.RunVersionUpdateScript(objDB, objProfile)
+        If m_objVersionClass IsNot Nothing Then m_objVersionClass.RunVersionUpdateScript(objDB, objProfile)
     End Sub
 
     Public Overrides Function CheckVersionConflict(ByVal objDB As clsDB, ByRef strMessage As String) As Boolean
-        Dim objVersion As clsUpdateToVersionBase = VersionClass
-        Return objVersion IsNot Nothing AndAlso objVersion.CheckVersionConflict(objDB, strMessage)
+        Return m_objVersionClass IsNot Nothing AndAlso m_objVersionClass.CheckVersionConflict(objDB, strMessage)
     End Function
 
     Public Overrides Function ResolveVersionConflict(ByVal objDB As clsDB) As String
-        Dim objVersion As clsUpdateToVersionBase = VersionClass
-        If objVersion Is Nothing Then Return Nothing
-        Return objVersion.ResolveVersionConflict(objDB)
+        If m_objVersionClass Is Nothing Then Return Nothing
+        Return m_objVersionClass.ResolveVersionConflict(objDB)
     End Function
 
     Public Overrides Function UpdatingUI() As Boolean
-        Dim objVersion As clsUpdateToVersionBase = VersionClass
-        Return objVersion IsNot Nothing AndAlso objVersion.UpdatingUI()
+        Return m_objVersionClass IsNot Nothing AndAlso m_objVersionClass.UpdatingUI()
     End Function
 
     ''' <summary>The tables the update touches take their new names.</summary>

@@ -233,20 +233,14 @@ Namespace WebService
 		Public Sub DELETE_LICENSE(ByVal intProfileID As [String], ByVal strAppVar As String, ByVal strCreatedBy As String)
 			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
 			' The session's seat is freed; the log off is audited.
-			Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(strAppVar), clsLicenceInfo)
-			If objLicenceInfo IsNot Nothing AndAlso objLicenceInfo.Licences.Contains(Session.SessionID) Then objLicenceInfo.Licences.Remove(Session.SessionID)
-			Dim objProfile As clsProfile = GetUserProfile_byID(CInt(intProfileID))
-			If objProfile IsNot Nothing AndAlso IsAudited(Nothing, clsDBConstants.Methods.cDELETE) Then clsAuditTrail.CreateAuditTrailRecord(objProfile, clsAuditTrail.enumAuditType.LOGOFF, strCreatedBy)
+			ReleaseSeat(strAppVar, CInt(intProfileID), strCreatedBy)
 		End Sub
 
 		<WebMethod(enableSession:=True)> _
 		Public Function REFRESH_LICENSE() As Integer
 			If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
 			' The session's seat of the add-in's licence acts again; Expired when it holds none.
-			Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(clsSystemLicenceInfo.cBUTTON), clsLicenceInfo)
-			If objLicenceInfo Is Nothing OrElse Not objLicenceInfo.Licences.Contains(Session.SessionID) Then Return Capture.enumLicenseStatus.Expired
-			objLicenceInfo.Licences(Session.SessionID).LastAction = DateTime.Now
-			Return Capture.enumLicenseStatus.Current
+			Return If(RefreshSeat(clsSystemLicenceInfo.cBUTTON), Capture.enumLicenseStatus.Current, Capture.enumLicenseStatus.Expired)
 		End Function
 
 		''' <summary>The documents' external ID field, as the record mask names it.</summary>

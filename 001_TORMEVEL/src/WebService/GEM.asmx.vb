@@ -272,7 +272,7 @@ Public Class GEM
             strMachine = strRunningMachine
             Return False
         End If
-        Application(strApplicationName) = New clsDRMStatus(strUser, True) With {.LastActivity = Now}
+        KeepClientStatus(strApplicationName, New clsDRMStatus(strUser, True), strUser, True)
         Application(strApplicationName & cMACHINE) = strMachine
         Return True
    End Function

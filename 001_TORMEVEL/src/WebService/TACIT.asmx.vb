@@ -117,24 +117,13 @@ Public Class TACIT
     <WebMethod(EnableSession:=True)> Public Function RefreshLicence(ByVal strAppVar As String) As Integer
         If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
         ' The session's seat acts again; Expired when it holds none.
-        Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(strAppVar), clsLicenceInfo)
-        If objLicenceInfo Is Nothing OrElse Not objLicenceInfo.Licences.Contains(Session.SessionID) Then Return Capture.enumLicenseStatus.Expired
-        objLicenceInfo.Licences(Session.SessionID).LastAction = DateTime.Now
-        Return Capture.enumLicenseStatus.Current
+        Return If(RefreshSeat(strAppVar), Capture.enumLicenseStatus.Current, Capture.enumLicenseStatus.Expired)
     End Function
 
     <WebMethod(EnableSession:=True)> Public Function RemoveLicence(ByVal intProfileID As Integer, ByVal strAppVar As String, ByVal strCreatedBy As String) As Integer
         If Not Validate() Then Throw New SoapException(cstrNOT_VALIDATED, SoapException.ClientFaultCode)
         ' The session's seat is freed and the log off audited; the number of seats freed.
-        Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(strAppVar), clsLicenceInfo)
-        Dim intRemoved As Integer = 0
-        If objLicenceInfo IsNot Nothing AndAlso objLicenceInfo.Licences.Contains(Session.SessionID) Then
-            objLicenceInfo.Licences.Remove(Session.SessionID)
-            intRemoved = 1
-        End If
-        Dim objProfile As clsProfile = GetUserProfile_byID(intProfileID)
-        If objProfile IsNot Nothing AndAlso IsAudited(Nothing, clsDBConstants.Methods.cDELETE) Then clsAuditTrail.CreateAuditTrailRecord(objProfile, clsAuditTrail.enumAuditType.LOGOFF, strCreatedBy)
-        Return intRemoved
+        Return If(ReleaseSeat(strAppVar, intProfileID, strCreatedBy), 1, 0)
     End Function
 
     <WebMethod(EnableSession:=True)> Public Function GetSolicitations(ByVal intProfileID As Integer, _

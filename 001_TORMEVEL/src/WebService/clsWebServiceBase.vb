@@ -62,7 +62,7 @@ Namespace WebService
 		''' </summary>
 		Public Sub New()
 			MyBase.New()
-			Boolean.TryParse(ConfigurationManager.AppSettings("strict"), m_blnStrict)
+			m_blnStrict = ConfiguredStrict()
 			Boolean.TryParse(ConfigurationManager.AppSettings("ConcurrentUsers"), m_blnUseConcurrentUsers)
 		End Sub
 
@@ -975,6 +975,41 @@ Namespace WebService
         Protected Function ValidateRequest() As Boolean
             Return ValidateRequest(Strict)
         End Function
+
+        ''' <summary>The strict setting of web.config's appSettings (False when it is not set).</summary>
+        Protected Friend Shared Function ConfiguredStrict() As Boolean
+            Dim blnStrict As Boolean
+            Boolean.TryParse(ConfigurationManager.AppSettings("strict"), blnStrict)
+            Return blnStrict
+        End Function
+
+        ''' <summary>The session's seat of the product's licence acts again; False when the session holds none.</summary>
+        Protected Function RefreshSeat(ByVal strAppVar As String) As Boolean
+            Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(strAppVar), clsLicenceInfo)
+            If objLicenceInfo Is Nothing OrElse Not objLicenceInfo.Licences.Contains(Session.SessionID) Then Return False
+            objLicenceInfo.Licences(Session.SessionID).LastAction = DateTime.Now
+            Return True
+        End Function
+
+        ''' <summary>The session's seat of the product's licence is freed and the profile's log off audited; whether there was a seat.</summary>
+        Protected Function ReleaseSeat(ByVal strAppVar As String, ByVal intProfileID As Integer, ByVal strCreatedBy As String) As Boolean
+            Dim objLicenceInfo As clsLicenceInfo = TryCast(Application(strAppVar), clsLicenceInfo)
+            Dim blnHeld As Boolean = objLicenceInfo IsNot Nothing AndAlso objLicenceInfo.Licences.Contains(Session.SessionID)
+            If blnHeld Then objLicenceInfo.Licences.Remove(Session.SessionID)
+            Dim objProfile As clsProfile = GetUserProfile_byID(intProfileID)
+            If objProfile IsNot Nothing AndAlso IsAudited(Nothing, clsDBConstants.Methods.cDELETE) Then clsAuditTrail.CreateAuditTrailRecord(objProfile, clsAuditTrail.enumAuditType.LOGOFF, strCreatedBy)
+            Return blnHeld
+        End Function
+
+        ''' <summary>A client program's status (its user, whether in use, its last activity now) kept under the Application entry.</summary>
+        Protected Sub KeepClientStatus(ByVal strKey As String, ByVal objStatus As clsDRMStatus, ByVal strUser As String, ByVal blnInUse As Boolean)
+            objStatus.User = strUser
+            objStatus.InUse = blnInUse
+            objStatus.LastActivity = DateTime.Now
+            Application.Lock()
+            Application(strKey) = objStatus
+            Application.UnLock()
+        End Sub
 
         ''' <summary>The check above, for services that read the strict setting themselves.</summary>
         Protected Friend Shared Function ValidateRequest(ByVal blnStrict As Boolean) As Boolean
