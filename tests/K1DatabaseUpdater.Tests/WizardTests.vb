@@ -92,6 +92,7 @@ Public Class WizardTests
 
     <Fact>
     Public Sub UrlStepProxyReachesTheDRMService()
+        gobjDatabase = clsDatabaseBase.GetInstance(clsDatabaseBase.enumDatabaseType.SQLServer, m_objStandIn.ConnectionString)
         Using objHost As New ServiceHost(GetType(DRM))
             Dim objDRMWS As K1DRM.DRMWse = Nothing
             ucURL.CreateWebServiceObject(objDRMWS, objHost.Url & "DRM.asmx")
