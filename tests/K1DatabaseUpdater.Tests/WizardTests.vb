@@ -12,6 +12,8 @@ Public Class WizardTests
 
     Public Sub New(ByVal objStandIn As StandInFixture)
         m_objStandIn = objStandIn
+        ' The web application's database, as the connection step leaves it.
+        gobjDatabase = clsDatabaseBase.GetInstance(clsDatabaseBase.enumDatabaseType.SQLServer, objStandIn.ConnectionString)
         ' The stored GLOBAL connection the connection step finds, and the folder of its scripts.
         Using objKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\K1BusinessSolutions\TORMEVEL")
             m_objGlobal = objKey.GetValue("GLOBAL")
@@ -81,7 +83,6 @@ Public Class WizardTests
 
     <Fact>
     Public Sub SupportUserAndProfileSignIn()
-        gobjDatabase = clsDatabaseBase.GetInstance(clsDatabaseBase.enumDatabaseType.SQLServer, m_objStandIn.ConnectionString)
         Assert.False(clsUser.IsValidSupportUser(Nothing, "admin", "wrong"))
         Assert.True(clsUser.IsValidSupportUser(Nothing, "admin", "tormevel"))
         mobjCustomerInfo.UserName = "admin"
@@ -92,7 +93,6 @@ Public Class WizardTests
 
     <Fact>
     Public Sub UrlStepProxyReachesTheDRMService()
-        gobjDatabase = clsDatabaseBase.GetInstance(clsDatabaseBase.enumDatabaseType.SQLServer, m_objStandIn.ConnectionString)
         Using objHost As New ServiceHost(GetType(DRM))
             Dim objDRMWS As K1DRM.DRMWse = Nothing
             ucURL.CreateWebServiceObject(objDRMWS, objHost.Url & "DRM.asmx")
