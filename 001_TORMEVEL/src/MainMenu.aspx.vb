@@ -287,7 +287,7 @@ Public Class MainMenu
         SortTransactionsInFile()
 
         m_objMessageInfo = New clsMessageInfo(arrTransactions.Count & " transactions uploaded.")
-        If m_arrErrorReport.Count > 0 Then PrintErrorReport("")
+        PrintErrorReport("")
         UpdateUIControls()
 
     End Sub
@@ -610,7 +610,7 @@ Public Class MainMenu
         For Each arrTransaction As String() In colTransactions
             Dim strOwner As String = arrTransaction(enumTransactionParts.cOwnerBarcode)
             Dim strItem As String = arrTransaction(enumTransactionParts.cItemBarcode)
-            Dim intLocationID, intMetadataProfileID As Integer
+            Dim intLocationID As Integer = 0, intMetadataProfileID As Integer = 0
             If strOwner = "" Then intLocationID = GetDefaultLocation()
             If intLocationID = 0 AndAlso Not MatchToLocation(strOwner, strItem, intLocationID) Then
                 ReportError(arrTransaction, "no location has the barcode " & strOwner & ".")
@@ -710,9 +710,16 @@ Public Class MainMenu
     ''' <summary>The count of a type's unprocessed transactions by its button, and the error report.</summary>
     Private Sub PrintErrorReport(ByVal strTransactionType As String)
 
+        Dim arrLabels() As Label = {lblAErrorMessage, lblBErrorMessage, lblCErrorMessage, lblDErrorMessage, lblEErrorMessage, lblFErrorMessage, lblGErrorMessage}
         If strTransactionType <> "" Then
-            Dim lblError As Label = New Label() {lblAErrorMessage, lblBErrorMessage, lblCErrorMessage, lblDErrorMessage, lblEErrorMessage, lblFErrorMessage, lblGErrorMessage}(Asc(strTransactionType) - Asc("A"))
-            lblError.Text = If(m_arrErrorReport.Count = 0, "", m_arrErrorReport.Count & " in the error report")
+            ' The type's transactions left waiting, without the census lines of the report.
+            Dim intCount As Integer = GetTransactionsByType(strTransactionType, GetTransactionsFromFile()).Count
+            arrLabels(Asc(strTransactionType) - Asc("A")).Text = If(intCount = 0, "", intCount & " in the error report")
+        Else
+            ' A new file: no count of the earlier one stays.
+            For Each lblError As Label In arrLabels
+                lblError.Text = ""
+            Next
         End If
         lblErrorMessage.Text = GetHTMLErrorReport()
 

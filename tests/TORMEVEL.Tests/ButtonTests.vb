@@ -73,6 +73,13 @@ Public Class ButtonTests
         Assert.False(objButton.VALIDATE_EDOC_EXTERNALID(0, "DOC-7", m_intAdmin, strError))
         Assert.Contains("DOC-[SEQUENCE]", strError)
         Assert.False(objButton.VALIDATE_CLONE_EXTERNALID(2, "F-NONE", m_intAdmin, strError))
+        ' A save refused for its clone source or for want of an upload takes no document number.
+        Dim strExternalID As String = ""
+        Assert.Equal(0, objButton.SAVE_UPLOADED_FILE(0, strExternalID, 0, 2, "F-NONE", 0, m_intAdmin, False, "refused-session", strError, "Word"))
+        Assert.Contains("F-NONE", strError)
+        Assert.Equal(0, objButton.SAVE_UPLOADED_FILE(0, strExternalID, 0, 2, "", 0, m_intAdmin, False, "refused-session", strError, "Word"))
+        Assert.Equal("No file has been uploaded.", strError)
+        Assert.Equal("", strExternalID)
         Assert.Contains("could not be validated", Assert.Throws(Of SoapException)(Function() m_objHost.AdminClient(Of ButtonClient)("Button.asmx", "gem").GET_EDOC_EXTERNALID(1)).Message)
 
         Dim strWarning As String = ""

@@ -76,15 +76,8 @@ Namespace WebService
 			Dim objTable As clsTable = GetTable_byName(objDatabase.SystemTable.cEDOC)
 			Dim blnNew As Boolean = intEDOCID <= 0
 			If blnNew Then
-				' A new document: its external ID from the format unless told otherwise, its metadata
-				' from the record to clone.
-				If Not blnIgnoreAutoNumberFormat Then
-					If strExternalID = "" Then
-						strExternalID = NewExternalID(ExternalIDField())
-					ElseIf Not VALIDATE_EDOC_EXTERNALID(intTypeID, strExternalID, intUserProfileID, strErrMsg) Then
-						Return 0
-					End If
-				End If
+				' A new document: its metadata from the record to clone, its external ID from the
+				' format unless told otherwise, numbered only once the save can go ahead.
 				If strCloneExternalID <> "" Then
 					Dim dtClone As DataTable = GetCloneMetadataProfile(intMDP, strCloneExternalID, objProfile)
 					If dtClone Is Nothing Then
@@ -93,6 +86,13 @@ Namespace WebService
 					End If
 					intMDP = CInt(dtClone.Rows(0)("ID"))
 					If intSecurityID <= 0 Then intSecurityID = intConvToInt(dtClone.Rows(0)("SecurityID"))
+				End If
+				If Not blnIgnoreAutoNumberFormat Then
+					If strExternalID = "" Then
+						If clsFileInfo.GetFileInfo(Application, strSessionVar, UploadFieldID(intUserProfileID)) IsNot Nothing Then strExternalID = NewExternalID(ExternalIDField())
+					ElseIf Not VALIDATE_EDOC_EXTERNALID(intTypeID, strExternalID, intUserProfileID, strErrMsg) Then
+						Return 0
+					End If
 				End If
 			Else
 				' A new version: only while no one else has the document checked out.
