@@ -133,8 +133,8 @@ Public Const cDT_LOGGEDINUSER_APPLICATION As String = "Application"
         ' file, the type in the application's settings.
         IO.File.WriteAllText(gSysDir & clsSystemFiles.cstrCONNECTION_FILE, New clsEncryption().EncryptBase64(strConn))
         Dim strType As String = CType(eType, clsDatabaseBase.enumDatabaseType).ToString
-        If Not String.Equals(ConfigurationManager.AppSettings(clsSystemSettings.cCONNECTIONTYPE), strType, StringComparison.OrdinalIgnoreCase) Then
-            Dim objConfiguration As System.Configuration.Configuration = System.Web.Configuration.WebConfigurationManager.OpenWebConfiguration("~")
+        Dim objConfiguration As System.Configuration.Configuration = System.Web.Configuration.WebConfigurationManager.OpenWebConfiguration("~")
+        If Not String.Equals(objConfiguration.AppSettings.Settings(clsSystemSettings.cCONNECTIONTYPE)?.Value, strType, StringComparison.OrdinalIgnoreCase) Then
             objConfiguration.AppSettings.Settings.Remove(clsSystemSettings.cCONNECTIONTYPE)
             objConfiguration.AppSettings.Settings.Add(clsSystemSettings.cCONNECTIONTYPE, strType)
             objConfiguration.Save()

@@ -219,9 +219,10 @@ End Sub
 	For Each objChildSearchNode In objNode.SelectNodes("AND")
 
       objChildSearch = CreateAdvancedSearch(objChildSearchNode, objTable)
-		' Each AND child needs a linkComponent or relatedComponent so that PrimaryField is
-		' set. That field's ID is the dictionary key, so sibling joins need distinct IDs.
-		CreateAdvancedSearch.SearchJoins.Add(objChildSearch.PrimaryField.ID.ToString, objChildSearch)
+		' An AND child with a linkComponent or relatedComponent is a join, keyed by its
+		' PrimaryField's ID, so sibling joins need distinct IDs; one without is a plain group of
+		' conditions (GetWhereFilter reads it) and joins nothing.
+		If objChildSearch.PrimaryField IsNot Nothing Then CreateAdvancedSearch.SearchJoins.Add(objChildSearch.PrimaryField.ID.ToString, objChildSearch)
 
 	Next
 

@@ -176,9 +176,6 @@ Public Class clsQuery
         objGroupRoot.AppendChild(objNode)
 
         AddTablesVariablesToXML()
-
-        m_strXML = objRoot.InnerXml
-        m_strGroupXML = objGroupRoot.InnerXml
     End Sub
 
 
@@ -444,17 +441,19 @@ Public Class clsQuery
         strTableRef = strTable
         If strTable IsNot Nothing Then m_colHashTable(strTable) = strTable
         m_blnHasVariables = False
+        ' The variables' group document starts at the base table's node.
+        CreateTableNode(objDoc, objDoc, "TABLE", strTable, Nothing, "")
 
         ' strTable is declared outside the loop. A variable without a table part therefore
         ' uses the table of the last three-part variable before it, or the base table.
         For Each strField As String In Me.Variables.Values
-            'break link strings into strTable and strField
+            'break link strings into strTable and strField (the variable's name before the =)
             Dim blnColonUsed As Boolean = strField.IndexOf(":") > 0
             Dim astrFields() As String
             If Not blnColonUsed Then
-                astrFields = clsGeneral.ConvertStringToArray(strField, ".")
+                astrFields = clsGeneral.ConvertStringToArray(strField.Replace("=", "."), ".")
             Else
-                astrFields = clsGeneral.ConvertStringToArray(strField, ":")
+                astrFields = clsGeneral.ConvertStringToArray(strField.Replace("=", ":"), ":")
             End If
             ' Element 0 is never used. Three parts give the table and field from elements 1
             ' and 2, two parts give the field from element 1, and any other count keeps the
@@ -494,13 +493,15 @@ Public Class clsQuery
                 Dim blnPageOffset As Boolean = (strField = "PAGEOFFSET")
                 If objField IsNot Nothing OrElse _
                     blnPageOffset = True Then
-                    CreateVariableNode(objDoc, objValueRoot, strField, m_objDB.TableInfo.Tables(strTable), objField)
+                    CreateVariableNode(objDoc, objDoc, strField, m_objDB.TableInfo.Tables(strTable), objField)
+                    m_blnHasVariables = True
                 Else
                     Throw (New Exception("Field " & strField & " is not a valid Field"))
                 End If
             End If
         Next
 
+        objValueRoot.AppendChild(objXMLDoc.ImportNode(objDoc.DocumentElement, True))
         m_strXML = objRoot.OuterXml
         m_strGroupXML = objGroupRoot.OuterXml
     End Sub

@@ -429,6 +429,9 @@ Public Class frmSearch
     Private Sub btnLoadSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadSearch.Click
         Dim dtSearch As DataTable = gobjDatabase.GetItem(gobjDatabase.SystemTable.cSAVEDSEARCH, CInt(cboSavedSearch.SelectedValue))
         SearchPageInfo.FilterData = frmMask.ReadSavedSearchXML(CStr(dtSearch.Rows(0)("SearchXML")), PageTable)
+        ' A boolean search (BoolSearch.asmx's SaveSearch) filters by its XML.
+        SearchPageInfo.BoolSearch = If(intConvToInt(dtSearch.Rows(0)("SearchType")) = frmMask.enumSavedSearchType.BOOLEAN, _
+         clsBooleanSearch.GetBooleanSearch(gobjDatabase, CStr(dtSearch.Rows(0)("SearchXML")), Nothing), Nothing)
         SearchPageInfo.FirstRow = 0
         Response.Redirect(SearchPageInfo.URL)
     End Sub

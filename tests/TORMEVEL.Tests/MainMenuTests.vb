@@ -119,24 +119,24 @@ Public Class MainMenuTests
 
     <Fact>
     Public Sub EachLocationMoveTakesItsOwnLocationAndOnlyWhatWaitsIsCounted()
-        m_objDatabase.ExecuteSQL("INSERT INTO Location (ID, Name, Barcode) VALUES (80, 'Vault', 'T-L80'), (81, 'Annex', 'T-L81')")
+        m_objDatabase.ExecuteSQL("INSERT INTO Location (ID, Name, Barcode) VALUES (86, 'Vault', 'T-L86'), (87, 'Annex', 'T-L87')")
         m_objDatabase.ExecuteSQL("INSERT INTO MetadataProfile (ID, Name, TypeID, Barcode, LocationID) VALUES (80, 'Folder 80', 1, 'T-F80', NULL), " & _
-         "(81, 'Folder 81', 1, 'T-F81', NULL), (82, 'Folder 82', 1, 'T-F82', NULL), (83, 'Folder 83', 1, 'T-F83', 81)")
-        Click("btnUpload_Click", "B,07/01/2026 09:00,T-L80,T-F80" & vbCrLf & "B,07/01/2026 09:01,T-L81,T-F81" & vbCrLf & "B,07/01/2026 09:02,T-LNONE,T-F82")
+         "(81, 'Folder 81', 1, 'T-F81', NULL), (82, 'Folder 82', 1, 'T-F82', NULL), (83, 'Folder 83', 1, 'T-F83', 87)")
+        Click("btnUpload_Click", "B,07/01/2026 09:00,T-L86,T-F80" & vbCrLf & "B,07/01/2026 09:01,T-L87,T-F81" & vbCrLf & "B,07/01/2026 09:02,T-LNONE,T-F82")
 
         ' The census line (T-F83 not scanned at the annex) is reported, but only the unknown location waits.
         Dim objPage As MainMenu = OpenMenu()
         CType(GetControl(objPage, "chkFileCensusByLocation"), WebControls.CheckBox).Checked = True
         PageRequest.Run(objPage, "btnB_Click", Nothing, EventArgs.Empty)
-        Assert.Equal(80, CInt(Row("MetadataProfile", 80)("LocationID")))
-        Assert.Equal(81, CInt(Row("MetadataProfile", 81)("LocationID")))
+        Assert.Equal(86, CInt(Row("MetadataProfile", 80)("LocationID")))
+        Assert.Equal(87, CInt(Row("MetadataProfile", 81)("LocationID")))
         Assert.True(IsDBNull(Row("MetadataProfile", 82)("LocationID")))
         Assert.Contains("no location has the barcode T-LNONE", Text(objPage, "lblErrorMessage"))
         Assert.Contains("T-F83 Folder 83 is recorded there", Text(objPage, "lblErrorMessage"))
         Assert.Equal("1 in the error report", Text(objPage, "lblBErrorMessage"))
 
         ' A clean upload leaves nothing of the earlier report (the labels keep their text between requests).
-        objPage = OpenMenu("B,08/01/2026 09:00,T-L80,T-F82")
+        objPage = OpenMenu("B,08/01/2026 09:00,T-L86,T-F82")
         CType(GetControl(objPage, "lblErrorMessage"), WebControls.Label).Text = "old report"
         CType(GetControl(objPage, "lblBErrorMessage"), WebControls.Label).Text = "1 in the error report"
         PageRequest.Run(objPage, "btnUpload_Click", Nothing, EventArgs.Empty)

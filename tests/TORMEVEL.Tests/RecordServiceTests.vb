@@ -53,6 +53,27 @@ Public Class RecordServiceTests
     End Sub
 
     <Fact>
+    Public Sub ConnectionTypeChangedAndChangedBackIsTheFirstAgain()
+        Dim strWebConfig As String = IO.Path.Combine(CStr(AppDomain.CurrentDomain.GetData(".appPath")), "web.config")
+        Dim strSaved As String = IO.File.ReadAllText(strWebConfig)
+        Dim strConnectionFile As String = gSysDir & clsSystemFiles.cstrCONNECTION_FILE
+        Dim blnConnectionFile As Boolean = IO.File.Exists(strConnectionFile)
+        Try
+            Dim objDRM As DRMClient = Client(Of DRMClient)("DRM")
+            Dim strConn As String = "Data Source=127.0.0.1,1433;Initial Catalog=TORMEVEL;User ID=sa;Password=TormevelSa1"
+            Assert.True(objDRM.SetConnectionInfo(strConn, CInt(clsDatabaseBase.enumDatabaseType.Oracle)))
+            Assert.True(objDRM.SetConnectionInfo(strConn, CInt(clsDatabaseBase.enumDatabaseType.SQLServer)))
+            Dim objConfig As New Xml.XmlDocument
+            objConfig.Load(strWebConfig)
+            Assert.Equal("SQLServer", CType(objConfig.SelectSingleNode("//appSettings/add[@key='ConnectionType']/@value"), Xml.XmlAttribute).Value)
+            Assert.Equal(strConn, New clsEncryption().DecryptBase64(IO.File.ReadAllText(strConnectionFile)))
+        Finally
+            IO.File.WriteAllText(strWebConfig, strSaved)
+            If Not blnConnectionFile Then IO.File.Delete(strConnectionFile)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ReportIsSavedListedReadBackAndUpdated()
         Dim objReport As ReportClient = Client(Of ReportClient)("Report")
         Dim intAdmin As Integer = CInt(m_objDatabase.GetDataTableBySQL("SELECT ID FROM UserProfile WHERE UserName = 'admin'").Rows(0)(0))
@@ -88,9 +109,13 @@ Public Class RecordServiceTests
         Assert.True(objSearch.CheckSyntax("Name = Archive AND Code = AR", strException, strXML, blnHasVariables, "Location", intAdmin))
         Assert.Contains("Location", strXML)
         Assert.False(blnHasVariables)
-        ' A term ending at a comma is a variable, checked against the table's fields.
-        Assert.False(objSearch.CheckSyntax("Nope = 1, Code = AR", strException, strXML, blnHasVariables, "Location", intAdmin))
-        Assert.Equal("Field NOPE=1 is not a valid Field", strException)
+        ' A term ending at a comma is a variable (its name, then the table's field), checked against the table's fields.
+        Assert.True(objSearch.CheckSyntax("place = Location.Name, Code = AR", strException, strXML, blnHasVariables, "Location", intAdmin), strException)
+        Assert.True(blnHasVariables)
+        Assert.Contains("<VARIABLES><TABLE TABLE=""Location"" TABLEREF=""""><Name FIELD=""Name"" TYPE=""NVarChar"" /></TABLE></VARIABLES>", strXML)
+        Assert.Equal({"PLACE=Location.Name"}, objSearch.LoadVariables("place = Location.Name, Code = AR", strException, "Location", intAdmin))
+        Assert.False(objSearch.CheckSyntax("place = Nope, Code = AR", strException, strXML, blnHasVariables, "Location", intAdmin))
+        Assert.Equal("Field Nope is not a valid Field", strException)
 
         Dim intID As Integer = 0
         Const cSEARCH As String = "<SEARCH><SEARCH id=""133"" operator=""0"">'AR'</SEARCH></SEARCH>"
@@ -161,6 +186,11 @@ Public Class DRMClient
         Return CBool(Invoke("DRMClose", New Object() {})(0))
     End Function
 
+    <SoapDocumentMethod(cNAMESPACE & "/SetConnectionInfo", RequestNamespace:=cNAMESPACE, ResponseNamespace:=cNAMESPACE)>
+    Public Function SetConnectionInfo(ByVal strConn As String, ByVal eType As Integer) As Boolean
+        Return CBool(Invoke("SetConnectionInfo", New Object() {strConn, eType})(0))
+    End Function
+
     <SoapDocumentMethod(cNAMESPACE & "/GetConnectionInfo2", RequestNamespace:=cNAMESPACE, ResponseNamespace:=cNAMESPACE)>
     Public Function GetConnectionInfo2(ByRef strConn As String, ByRef eType As Integer, ByRef blnIsDRMInUse As Boolean) As Boolean
         Dim arrResults() As Object = Invoke("GetConnectionInfo2", New Object() {strConn, eType, blnIsDRMInUse})
@@ -217,6 +247,13 @@ Public Class BoolSearchClient
         strXML = CStr(arrResults(2))
         blnHasVariables = CBool(arrResults(3))
         Return CBool(arrResults(0))
+    End Function
+
+    <SoapDocumentMethod(cNAMESPACE & "/LoadVariables", RequestNamespace:=cNAMESPACE, ResponseNamespace:=cNAMESPACE)>
+    Public Function LoadVariables(ByVal strQuery As String, ByRef strException As String, ByVal strBaseTable As String, ByVal intProfileID As Integer) As Object()
+        Dim arrResults() As Object = Invoke("LoadVariables", New Object() {strQuery, strException, strBaseTable, intProfileID})
+        strException = CStr(arrResults(1))
+        Return CType(arrResults(0), Object())
     End Function
 
     <SoapDocumentMethod(cNAMESPACE & "/SaveSearch", RequestNamespace:=cNAMESPACE, ResponseNamespace:=cNAMESPACE)>

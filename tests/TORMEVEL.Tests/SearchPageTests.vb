@@ -23,6 +23,54 @@ Public Class SearchPageTests
         Return objPage
     End Function
 
+    ''' <summary>The search page of the table for the profile (a new search when objSession holds none), its filters and columns made.</summary>
+    Private Function OpenSearch(ByRef objSession As SessionState.IHttpSessionState, ByVal strTable As String, ByVal objProfile As clsProfile) As frmSearch
+        Dim objPage As frmSearch = OpenPage(objSession)
+        objSession(gcsSESSION_PROFILE) = objProfile
+        If objSession(gcsSESSION_PAGEINFOS) Is Nothing Then objSession(gcsSESSION_PAGEINFOS) = New clsPageInfoCollection From {New clsSearchPageInfo(clsSystemUIForms.cSEARCH, _
+         strTable, "", New Hashtable, Nothing, Nothing, Nothing, New clsMaskObjDictionary, clsSearchPageInfo.enumSearchType.Normal, Nothing, "", Nothing)}
+        For Each strControl As String In New String() {"tblFilter", "tblMethods"}
+            SetControl(objPage, strControl, New WebControls.Table)
+            objPage.Controls.Add(CType(GetControl(objPage, strControl), WebControls.Table))
+        Next
+        For Each strControl As String In New String() {"btnFind", "btnPrevPage", "btnNextPage"}
+            SetControl(objPage, strControl, New K1Controls.ImageButton)
+        Next
+        SetControl(objPage, "dgResults", New WebControls.DataGrid With {.AutoGenerateColumns = False})
+        SetControl(objPage, "lblPage", New WebControls.Label)
+        SetControl(objPage, "cboSavedSearch", New WebControls.DropDownList)
+        PageRequest.Run(objPage, "PageBase_Load", New Object() {Nothing})
+        PageRequest.Run(objPage, "CreateFilterFields")
+        PageRequest.Run(objPage, "CreateColumns")
+        Return objPage
+    End Function
+
+    Private Function ListedIDs(ByVal objPage As frmSearch) As String()
+        Return (From objItem As WebControls.DataGridItem In CType(GetControl(objPage, "dgResults"), WebControls.DataGrid).Items Select objItem.Cells(1).Text).ToArray
+    End Function
+
+    <Fact>
+    Public Sub SavedBooleanSearchListsTheRowsItsXMLSelects()
+        ' Groups named exactly AND and OR: the code (field 133) is not BQ9, and it is BQ1 or the name (132) is Bool Q2.
+        m_objDatabase.ExecuteSQL("INSERT INTO Location (ID, Name, Code) VALUES (73, 'Bool Q1', 'BQ1'), (74, 'Bool Q2', 'BQ2'), (75, 'Other Q2', 'BQ2')")
+        m_objDatabase.ExecuteByValues("INSERT INTO SavedSearch (Name, TableID, ProfileID, SearchType, SearchXML) VALUES ('Q search', @p0, 1, @p1, @p2)", New Object() { _
+         CInt(m_objDatabase.ExecuteScalar("SELECT ID FROM `Table` WHERE Name = 'Location'")), CInt(frmMask.enumSavedSearchType.BOOLEAN), "<SEARCH><AND><SEARCH id=""133"" operator=""4"">'BQ9'</SEARCH>" & _
+         "<OR><SEARCH id=""133"" operator=""0"">'BQ1'</SEARCH><SEARCH id=""132"" operator=""0"">'Bool Q2'</SEARCH></OR></AND></SEARCH>"}, Nothing)
+        Dim objSession As SessionState.IHttpSessionState = Nothing
+        Try
+            Dim objPage As frmSearch = OpenSearch(objSession, "Location", clsProfile.Login("admin", "tormevel", m_objDatabase))
+            Dim cboSavedSearch As WebControls.DropDownList = CType(GetControl(objPage, "cboSavedSearch"), WebControls.DropDownList)
+            cboSavedSearch.Items.Add(CStr(m_objDatabase.ExecuteScalar("SELECT MAX(ID) FROM SavedSearch WHERE Name = 'Q search'")))
+            Assert.Equal("/frmSearch.aspx", PageRequest.Run(objPage, "btnLoadSearch_Click", Nothing, EventArgs.Empty))
+
+            objPage = OpenSearch(objSession, "Location", clsProfile.Login("admin", "tormevel", m_objDatabase))
+            PageRequest.Run(objPage, "btnFind_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({"73", "74"}, ListedIDs(objPage))
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
     <Fact>
     Public Sub HistoryGoesToASearchAndAMaskAndBackToTheStartPage()
         Dim objSession As SessionState.IHttpSessionState = Nothing
@@ -76,23 +124,8 @@ Public Class SearchPageTests
         m_objDatabase.ExecuteSQL("INSERT INTO UserProfile (Name, UserName, Password, FirstName, LastName, Language) VALUES ('Searcher', 'searcher', 'pw', 'Sam', 'Searcher', 1)")
 
         Dim objSession As SessionState.IHttpSessionState = Nothing
-        Dim objPage As frmSearch = OpenPage(objSession)
         Try
-            objSession(gcsSESSION_PROFILE) = clsProfile.Login("searcher", "pw", m_objDatabase)
-            objSession(gcsSESSION_PAGEINFOS) = New clsPageInfoCollection From {New clsSearchPageInfo(clsSystemUIForms.cSEARCH, "SearchSample", "", New Hashtable, _
-             Nothing, Nothing, Nothing, New clsMaskObjDictionary, clsSearchPageInfo.enumSearchType.Normal, Nothing, "", Nothing)}
-            For Each strControl As String In New String() {"tblFilter", "tblMethods"}
-                SetControl(objPage, strControl, New WebControls.Table)
-                objPage.Controls.Add(CType(GetControl(objPage, strControl), WebControls.Table))
-            Next
-            For Each strControl As String In New String() {"btnFind", "btnPrevPage", "btnNextPage"}
-                SetControl(objPage, strControl, New K1Controls.ImageButton)
-            Next
-            SetControl(objPage, "dgResults", New WebControls.DataGrid With {.AutoGenerateColumns = False})
-            SetControl(objPage, "lblPage", New WebControls.Label)
-            PageRequest.Run(objPage, "PageBase_Load", New Object() {Nothing})
-            PageRequest.Run(objPage, "CreateFilterFields")
-            PageRequest.Run(objPage, "CreateColumns")
+            Dim objPage As frmSearch = OpenSearch(objSession, "SearchSample", clsProfile.Login("searcher", "pw", m_objDatabase))
 
             ' The 17 records it may see: a page of ten, then the other seven.
             PageRequest.Run(objPage, "btnFind_Click", Nothing, EventArgs.Empty)
@@ -101,13 +134,13 @@ Public Class SearchPageTests
             Assert.Equal(10, dgResults.Items.Count)
             Assert.Equal("14", dgResults.Items(9).Cells(1).Text)
             PageRequest.Run(objPage, "btnNextPage_Click", Nothing, EventArgs.Empty)
-            Assert.Equal({"16", "17", "19", "20", "22", "23", "25"}, (From objItem As WebControls.DataGridItem In dgResults.Items Select objItem.Cells(1).Text).ToArray)
+            Assert.Equal({"16", "17", "19", "20", "22", "23", "25"}, ListedIDs(objPage))
             Assert.Equal("Records 11 to 17 of 17.", CType(GetControl(objPage, "lblPage"), WebControls.Label).Text)
 
             ' The Name filter matches the start of the field.
             CType(CType(GetControl(objPage, "tblFilter"), WebControls.Table).FindControl("txtFilter_Name"), WebControls.TextBox).Text = "Even 1"
             PageRequest.Run(objPage, "btnFind_Click", Nothing, EventArgs.Empty)
-            Assert.Equal({"10", "14", "16"}, (From objItem As WebControls.DataGridItem In dgResults.Items Select objItem.Cells(1).Text).ToArray)
+            Assert.Equal({"10", "14", "16"}, ListedIDs(objPage))
         Finally
             HttpContext.Current = Nothing
         End Try
