@@ -172,6 +172,8 @@ Public Class clsUpdateInfo
 			Return True
 		Catch ex As Exception
 			objDB.EndTransaction(False)
+			' A next try (the wizard's Next again) runs in a transaction of its own.
+			objDB.BeginTransaction()
 			strMessage = "The database was not updated: " & ex.Message
 			Return False
 		End Try

@@ -147,16 +147,18 @@ Public Class frmWizard
     ''' <summary>What the update did (or why it did not), for the Finish step.</summary>
     Public Property UpdateMessage() As String = ""
 
-    ''' <summary>Updates the database as the signed-in profile while the progress window shows; False with a message when it fails.</summary>
+    ''' <summary>Updates the database as the signed-in profile on a thread while the progress window animates; False with a message when it fails.</summary>
     Public Function UpdateDatabase() As Boolean
         Dim objStatus As New frmStatus
         objStatus.Show()
         objStatus.StatusText = "Updating the database..."
-        Try
-            m_blnUpdated = clsUpdateInfo.UpdateDatabase(m_objDB, Profile, SilentMode, UpdateMessage)
-        Finally
-            objStatus.Close()
-        End Try
+        Dim objThread As New Threading.Thread(Sub() m_blnUpdated = clsUpdateInfo.UpdateDatabase(m_objDB, Profile, SilentMode, UpdateMessage))
+        objThread.Start()
+        Do While objThread.IsAlive
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        objStatus.Close()
         If Not m_blnUpdated Then K1MsgBox(UpdateMessage, True)
         Return m_blnUpdated
     End Function

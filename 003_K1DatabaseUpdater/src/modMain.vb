@@ -164,6 +164,8 @@ Module modMain
         Dim blnUpdated As Boolean = False
         Try
             objDB.Connect()
+            ' The updater's system objects (the conflicts view), as the connection step prepares them.
+            objDB.ExecuteSQL(clsScriptFromFile.ReadScriptFromFile(IO.Path.Combine(CurDir(), "CreateSysTables_" & If(objDB.DBType = DBTypeEnum.Oracle, "Oracle", "SQL") & ".sql")))
             ' On Oracle there is no TORMEVEL database object, and so no profile to update as.
             TORMEVEL.gobjDatabase = objDB.K1DB
             blnUpdated = clsUpdateInfo.UpdateDatabase(objDB, If(objDB.K1DB Is Nothing, Nothing, TORMEVEL.clsProfile.GetDefault(objDB.K1DB)), True, strMessage)

@@ -171,8 +171,8 @@ Public Class ucConnection
         Else
           ' The third column of the first matching row holds the version text.
           strVersion = oTable.Rows(0).Item(2)
-          strVersion = strVersion.Replace("V", "")
         End If
+        strVersion = strVersion.Replace("V", "")
 
         ' Example: "V350" becomes 350 / 100 = 3.5. A missing row gives "V0", so 0. Non-numeric
         ' text falls into the Catch.
@@ -230,19 +230,32 @@ Public Class ucConnection
     Return True
   End Function
 
+  ''' <summary>m_blnThreadDone becomes True only after SetupDatabase has answered.</summary>
+  Private Sub ThreadSub()
+    Try
+      m_blnThreadDone = False
+      m_blnContinue = SetupDatabase(MainForm.SilentMode)
+      m_blnThreadDone = True
+    Catch objException As Exception
+    End Try
+  End Sub
+
   ''' <summary>
-  ''' Tests and prepares the database while the progress window shows; on success the wizard
-  ''' keeps the connection (its DB, and TORMEVEL's database for the login step).
+  ''' Tests and prepares the database on a thread while the progress window animates; on success
+  ''' the wizard keeps the connection (its DB, and TORMEVEL's database for the login step).
   ''' </summary>
   Public Overrides Function CompleteForm() As Boolean
     m_objStatus = New frmStatus
     m_objStatus.Show()
     m_objStatus.StatusText = "Preparing the database..."
-    Try
-      If Not SetupDatabase(MainForm.SilentMode) Then Return False
-    Finally
-      m_objStatus.Close()
-    End Try
+    m_objThread = New Threading.Thread(AddressOf ThreadSub)
+    m_objThread.Start()
+    Do While m_objThread.IsAlive
+      Application.DoEvents()
+      Threading.Thread.Sleep(50)
+    Loop
+    m_objStatus.Close()
+    If Not m_blnThreadDone OrElse Not m_blnContinue Then Return False
     Dim strConnection As String = ConnectionString(New clsDB())
     MainForm.ConnectionString = strConnection
     MainForm.DatabaseType = m_eConnectionType
@@ -299,10 +312,11 @@ Public Class ucConnection
     Dim objDatabase As clsDatabase
 
     If Not Me.ValidateForm = True Then Return False
-    If Me.TestConnection(False, False, blnSilentMode) = False Then
-      MsgBox(MESSAGE_TESTCONNECTION, MsgBoxStyle.Exclamation, K1Updater.UpdaterTitle)
-      Return False
-    End If
+    ' TestConnection says itself (unless silent) that the connection failed.
+    If Me.TestConnection(False, False, blnSilentMode) = False Then Return False
+
+    ' temp.ini records the connection just tested: the stored GLOBAL entry as it is now.
+    If New clsConnectionInfo().GetConnectionInfo("GLOBAL", strConnection) Then m_strConnection = strConnection
 
     strName = CurDir()
     strOutputName = strName

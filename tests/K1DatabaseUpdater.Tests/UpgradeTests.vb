@@ -48,8 +48,15 @@ Public Class UpgradeTests
     <Fact>
     Public Sub Version1DatabaseReachesTheCurrentVersionWithEachVersionsChange()
         MakeVersion1Database("lease2019.pdf")
-        Dim strMessage As String = ""
-        Assert.True(Upgrade(strMessage), strMessage)
+        ' Through the wizard (silent: no questions), its progress window animating meanwhile.
+        Dim objDB As New clsDB_SQLServer With {.Server = "127.0.0.1," & m_objStandIn.Port, .Name = "TORMEVEL", .Username = "sa", .Password = "TormevelSa1", .DBType = DBTypeEnum.MSSQLServer}
+        objDB.Connect()
+        Dim objTicks As Func(Of Integer) = WizardTests.CountStatusTicks()
+        Using objWizard As New frmWizard(True) With {.DB = objDB, .Profile = clsProfile.GetDefault(objDB.K1DB)}
+            Assert.True(objWizard.UpdateDatabase(), objWizard.UpdateMessage)
+        End Using
+        Dim intTicks As Integer = objTicks()
+        Assert.True(intTicks >= 5, intTicks & " ticks")
         Assert.Equal(clsUpdateInfo.cCURRENT_DB_VERSION, CInt(Scalar("SELECT MAX(Version) FROM DatabaseVersion")))
         m_objDatabase.ExecuteSQL("CALL SP_INSERT_ITEM4('Clerk Two', 'clerk2', 'pw')")
         Assert.Equal("Clerk Two", Scalar("SELECT p.Name FROM UserProfile u JOIN Person p ON p.ID = u.PersonID WHERE u.UserName = 'clerk2'"))
@@ -73,6 +80,23 @@ Public Class UpgradeTests
     End Sub
 
     <Fact>
+    Public Sub ConflictAnsweredNoThenTriedAgainUpdatesInATransactionOfItsOwn()
+        MakeVersion1Database("lease2019.pdf")
+        m_objDatabase.ExecuteSQL("CREATE TABLE ELearningCourseVersion (ID INT PRIMARY KEY, Note NVARCHAR(20))")
+        Dim objDB As New clsDB_SQLServer With {.Server = "127.0.0.1," & m_objStandIn.Port, .Name = "TORMEVEL", .Username = "sa", .Password = "TormevelSa1", .DBType = DBTypeEnum.MSSQLServer}
+        objDB.Connect()
+        ' The question closed without a Yes is a No: the update stops and is rolled back.
+        Dim objMessages As Func(Of Integer) = WizardTests.DismissMessages()
+        Dim strMessage As String = ""
+        Assert.False(clsUpdateInfo.UpdateDatabase(objDB, clsProfile.GetDefault(objDB.K1DB), False, strMessage))
+        Assert.Contains("cancelled at version 5", strMessage)
+        Assert.Equal(1, objMessages())
+        Assert.Equal(1, CInt(Scalar("SELECT MAX(Version) FROM DatabaseVersion")))
+        Assert.True(clsUpdateInfo.UpdateDatabase(objDB, clsProfile.GetDefault(objDB.K1DB), True, strMessage), strMessage)
+        Assert.Equal(clsUpdateInfo.cCURRENT_DB_VERSION, CInt(Scalar("SELECT MAX(Version) FROM DatabaseVersion")))
+    End Sub
+
+    <Fact>
     Public Sub FailingVersionLeavesNeitherItsWorkNorItsVersion()
         ' An archived file without a name stops the version 6 migration half way.
         MakeVersion1Database(Nothing)
@@ -87,6 +111,8 @@ Public Class UpgradeTests
     <Fact>
     Public Sub SilentCommandLineUpgradesWithoutTheWizard()
         MakeVersion1Database("lease2019.pdf")
+        ' As a database the connection step never prepared: the silent path makes its conflicts view itself.
+        m_objDatabase.ExecuteSQL("DROP VIEW all_dd_conflicts_vw")
         Using objKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\K1BusinessSolutions\TORMEVEL")
             objKey.SetValue("DRMKey", "drm-key")
         End Using

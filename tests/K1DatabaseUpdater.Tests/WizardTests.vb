@@ -34,8 +34,8 @@ Public Class WizardTests
         Return CType(objOwner.GetType().GetField(strName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(objOwner), T)
     End Function
 
-    ''' <summary>Closes each message box the wizard shows (as its user would) and counts them.</summary>
-    Private Function DismissMessages() As Func(Of Integer)
+    ''' <summary>Closes each message box the wizard shows (as its user would) and counts them, until the count is read.</summary>
+    Friend Shared Function DismissMessages() As Func(Of Integer)
         Dim intCount As Integer
         Dim objTimer As New Timer With {.Interval = 200}
         AddHandler objTimer.Tick, Sub()
@@ -47,7 +47,25 @@ Public Class WizardTests
                                       Next
                                   End Sub
         objTimer.Start()
-        Return Function() intCount
+        Return Function()
+                   objTimer.Stop()
+                   Return intCount
+               End Function
+    End Function
+
+    ''' <summary>
+    ''' Counts the times a timer of the window (as the progress bar's) could run while the progress
+    ''' window shows, until the count is read: only a window whose work runs on a thread lets it.
+    ''' </summary>
+    Friend Shared Function CountStatusTicks() As Func(Of Integer)
+        Dim intTicks As Integer
+        Dim objTimer As New Timer With {.Interval = 20}
+        AddHandler objTimer.Tick, Sub() If Application.OpenForms.Cast(Of Form)().Any(Function(objForm) objForm.GetType().Name = "frmStatus") Then intTicks += 1
+        objTimer.Start()
+        Return Function()
+                   objTimer.Stop()
+                   Return intTicks
+               End Function
     End Function
 
     <Fact>
@@ -120,6 +138,39 @@ Public Class WizardTests
         Assert.True(objDB.TestConnection(cORACLE, clsConnectionInfo.enumConnectionType.enuOracle, True))
         Assert.Equal(1, objDB.GetDataTable("SELECT COUNT(*) FROM all_dd_conflicts_vw WHERE table_name = 'data_version'").Rows(0)(0))
         objDB.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DatabaseWithoutItsGlobalRowIsPreparedWhileTheProgressWindowAnimates()
+        Dim objDatabase As clsDatabaseBase = clsDatabaseBase.GetInstance(clsDatabaseBase.enumDatabaseType.SQLServer, m_objStandIn.ConnectionString)
+        objDatabase.ExecuteSQL("DELETE FROM data_version WHERE version_name = 'GLOBAL'")
+        Dim objMessages As Func(Of Integer) = DismissMessages()
+        Dim objTicks As Func(Of Integer) = CountStatusTicks()
+        Using objWizard As New frmWizard("")
+            Dim objStep As New ucConnection With {.MainForm = objWizard}
+            objStep.InitializeForm()
+            Assert.True(objStep.CompleteForm())
+        End Using
+        Dim intTicks As Integer = objTicks()
+        Assert.Equal(0, objMessages())
+        Assert.Equal("V350", objDatabase.GetDataTableBySQL("SELECT version_value FROM data_version WHERE version_name = 'GLOBAL'").Rows(0)(0))
+        Assert.True(intTicks >= 5, intTicks & " ticks")
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionStepRecordsTheConnectionItTestsAndSaysOnceThatOneFails()
+        Dim objStep As New ucConnection
+        objStep.InitializeForm()
+        ' The stored connection changed after the step opened: temp.ini records the one tested.
+        Using objKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\K1BusinessSolutions\TORMEVEL")
+            objKey.SetValue("GLOBAL", "Provider=SQLOLEDB;" & m_objStandIn.ConnectionString & ";Connect Timeout=20")
+            Assert.True(objStep.SetupDatabase(True))
+            Assert.Contains("Connect Timeout=20", IO.File.ReadAllText(IO.Path.Combine(CurDir(), "temp.ini")))
+            objKey.SetValue("GLOBAL", "Provider=SQLOLEDB;" & m_objStandIn.ConnectionString.Replace("TormevelSa1", "wrong"))
+        End Using
+        Dim objMessages As Func(Of Integer) = DismissMessages()
+        Assert.False(objStep.SetupDatabase(False))
+        Assert.Equal(1, objMessages())
     End Sub
 
     <Fact>
