@@ -146,6 +146,17 @@ BEGIN
   SELECT * FROM AutoNumberFormat ORDER BY ID;
 END //
 
+-- The sequences of a multiple-sequence format (all of them for format 0), and one of them.
+CREATE PROCEDURE fnclsAutoNumberFormatMultipleSequence_Get(IN ID INT, IN Origin INT)
+BEGIN
+  SELECT * FROM AutoNumberFormatMultipleSequence s WHERE s.ID = ID;
+END //
+
+CREATE PROCEDURE fnclsAutoNumberFormatMultipleSequences_Get(IN AutoNumberFormatID INT, IN Origin INT)
+BEGIN
+  SELECT * FROM AutoNumberFormatMultipleSequence s WHERE AutoNumberFormatID = 0 OR s.AutoNumberFormatID = AutoNumberFormatID ORDER BY s.ID;
+END //
+
 -- TACIT (TACIT.asmx). A person sees the solicitations queued for them and those they put;
 -- with UseDate only those still current at CurrentDate. (Parameters are named as the callers
 -- name them; columns are qualified, since a parameter hides a column of its name.)

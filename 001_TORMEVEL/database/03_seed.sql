@@ -49,8 +49,8 @@ INSERT INTO `Table` (ID, Name) VALUES (3, 'Person'), (4, 'Location'), (5, 'Metad
 UPDATE `Table` SET UniqueIdentifier = CONCAT('TBL', ID);
 UPDATE Method SET UniqueIdentifier = CONCAT('MTH', ID);
 INSERT INTO `Type` (ID, Name, TableID) VALUES (1, 'File Folder', 5), (2, 'Document', 5), (3, 'Box', 5);
-INSERT INTO AutoNumberFormat (ID, Name, Format, SequentialNumberLength) VALUES
-  (1, 'Employee number', 'P-[SEQUENCE]', 4), (2, 'File number', 'F-[SEQUENCE]', 5);
+INSERT INTO AutoNumberFormat (ID, Name, Format, SequentialNumberLength, SequentialNumberLastValue) VALUES
+  (1, 'Employee number', 'P-[SEQUENCE]', 4, 2), (2, 'File number', 'F-[SEQUENCE]', 5, 0);
 INSERT INTO AutoFill (ID, Name, FillType, AutoNumberFormatID, AutoFillValue) VALUES
   (1, 'Employee number', 10, 1, NULL), (2, 'File number', 10, 2, NULL), (3, 'Today', 1, NULL, NULL), (4, 'Active', 11, NULL, 'True');
 INSERT INTO Field (ID, Name, TableID, DataType, Length, SortOrder, IsMandatory, IsEncrypted, AutoFillID) VALUES
@@ -137,6 +137,13 @@ INSERT INTO AutoFill (ID, Name, FillType, AutoNumberFormatID, AutoFillValue) VAL
 INSERT INTO Field (ID, Name, TableID, DataType, Length, SortOrder, ForeignTableID, AutoFillID) VALUES
   (168, 'ExternalID', 6, 12, 50, 8, NULL, 5), (169, 'MetadataProfileID', 6, 8, 4, 9, 5, NULL), (170, 'CheckedOut', 6, 2, 1, 10, NULL, NULL);
 UPDATE `Table` SET Audit = 1 WHERE ID = 6;
+
+-- A format with several sequences (the record mask asks which one numbers the record): the
+-- locations' codes, numbered in the head office's sequence or in the branch's.
+INSERT INTO AutoNumberFormat (ID, Name, Format, SequentialNumberLength, MultipleSequenceMask) VALUES (4, 'Location code', 'LOC-[SEQUENCE]', 3, 'LOC-000');
+INSERT INTO AutoNumberFormatMultipleSequence (ID, ExternalID, AutoNumberFormatID, MultipleSequenceLastValue) VALUES (1, 'Head office', 4, 0), (2, 'Branch', 4, 500);
+INSERT INTO AutoFill (ID, Name, FillType, AutoNumberFormatID, AutoFillValue) VALUES (6, 'Location code', 10, 4, NULL);
+UPDATE Field SET AutoFillID = 6 WHERE ID = 133;
 
 -- TACIT: currency periods, weightings, its settings and a mail list of the people asked.
 INSERT INTO Period (ID, Name, Code) VALUES (1, 'Days', 'd'), (2, 'Months', 'm');

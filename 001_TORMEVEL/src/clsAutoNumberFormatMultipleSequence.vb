@@ -56,7 +56,17 @@ Public Class clsAutoNumberFormatMultipleSequence
 
   Private Sub New(objDR As System.Data.DataRow, objDatabase As clsDatabaseBase)
     MyBase.New(objDR, objDatabase)
+    m_intAutoNumberFormatID = GetInt(objDR("AutoNumberFormatID"))
+    m_intMultipleSequenceLastValue = GetInt(objDR("MultipleSequenceLastValue"))
+    m_blnAutoCreated = CBool(objDR("AutoCreated"))
+  End Sub
 
+  ''' <summary>The common columns, then the format, the counter and the flag: what Generate keeps of a sequence.</summary>
+  Public Overrides Sub Save(ByVal objTransaction As clsTransaction)
+    MyBase.Save(objTransaction)
+    Me.Database.ExecuteByValues("UPDATE " & Me.Database.SQLWord(Me.TableName) & " SET AutoNumberFormatID = " & Me.Database.ParameterName("p0") & ", MultipleSequenceLastValue = " _
+     & Me.Database.ParameterName("p1") & ", AutoCreated = " & Me.Database.ParameterName("p2") & " WHERE ID = " & Me.Database.ParameterName("p3"), _
+     New Object() {m_intAutoNumberFormatID, m_intMultipleSequenceLastValue, m_blnAutoCreated, Me.ID}, objTransaction)
   End Sub
 
   Public Sub New(objDatabase As clsDatabaseBase, intID As Integer, strExternalID As String, intSecurityID As Integer, intTypeID As Integer)

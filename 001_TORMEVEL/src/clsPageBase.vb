@@ -438,8 +438,9 @@ Public Class clsPageBase
         End Get
     End Property
 
+    ''' <summary>Back to the previous page of the session's page history, as the pages' own Back.</summary>
     Public Sub PreviousPage()
-        If PrevPage <> "" Then Response.Redirect(PrevPage)
+        NavigateBack()
     End Sub
 
     ''' <summary>Goes back to the previous page with the parameters in its query string.</summary>

@@ -57,6 +57,11 @@ Public Class clsFormMain
 
 		Me.FormID = "frmMain"
 
+		' The session check comes first: a session without a signed-in profile goes to the login page.
+		Me.CheckSessionTimedout = True
+		Me.PageBase_Load()
+		If Me.Profile Is Nothing Then Return
+
 		' Administrators and tool admins see the log-off button relabeled as the admin link.
 		' The click handler below decides where it actually goes.
 		If Me.Profile.IsAdministrator = True _
@@ -66,10 +71,7 @@ Public Class clsFormMain
 			Me.btnLogoff.Text = "K1 Admin"
 		End If
 
-		' This runs on every load. The table list below is bound only on the first load, and
-		' postbacks do not rebind it here.
-		Me.PageBase_Load()
-
+		' The table list below is bound only on the first load, and postbacks do not rebind it here.
 		'only update the UI the first time a page is loaded.
 		'IMPORTANT: To avoid session data inconsistency, each page should inherit from clsPageBase() and
 		'our change the properties of each of its controls based on the properties of the relevant components

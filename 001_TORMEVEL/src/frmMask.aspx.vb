@@ -42,6 +42,8 @@ Public Class frmMask
         AddHandler btnBack.Click, AddressOf btnBack_Click1
         AddHandler btnNext.Click, AddressOf btnNext_Click
         AddHandler btnPrev.Click, AddressOf btnPrev_Click
+        AddHandler btnYesSelectSequence.Click, AddressOf btnYesSelectSequence_Click
+        AddHandler btnNoSelectSequence.Click, AddressOf btnNoSelectSequence_Click
         Me.CreateMessageBox(m_objMessageBox, phMessageBox)
 
         '* A record that another profile is modifying is not opened for Modify
@@ -969,13 +971,16 @@ Public Class frmMask
             If objFormat IsNot Nothing Then
                 objMask.Value = objMask.ControlValue1.Text.Trim
                 objMask.FormatCaption = objFormat.Format
+                Dim objSequence As clsAutoNumberFormatMultipleSequence = Nothing
                 If objMask.Value = "" AndAlso blnAdd Then
+                    If Not MultipleSequence(objMask, objFormat, objSequence) Then Return False
                     objMask.SequenceMask = objFormat.CreateMask()
-                    objFormat.Generate(Application, objMask, PageTable, Nothing, objTransaction)
+                    objFormat.Generate(Application, objMask, PageTable, objSequence, objTransaction)
                     objMask.ControlValue1.Text = objMask.Value
                 ElseIf objMask.Value <> "" AndAlso (blnAdd OrElse objMask.Value <> Convert.ToString(objRecord(objMask.Field.Name))) Then
+                    If Not MultipleSequence(objMask, objFormat, objSequence) Then Return False
                     objMask.SequenceMask = objMask.Value
-                    objFormat.Validate(Application, objMask, Nothing, objTransaction)
+                    objFormat.Validate(Application, objMask, objSequence, objTransaction)
                     If TypeOf objMask.ValueAutoNumberError Is clsValueAutoNumberError Then
                         ShowMessage(CType(objMask.ValueAutoNumberError, clsValueAutoNumberError).ErrorText)
                         Return False
@@ -1339,11 +1344,63 @@ Public Class frmMask
     ''' </summary>
     Private Sub btnYesSelectSequence_Click(ByVal sender As Object, ByVal e As EventArgs)
 
+        '* The sequence asked about numbers the field; the record is saved again with it
+        ViewState(m_cSEQUENCE & CStr(ViewState(m_cSEQUENCEFIELD))) = ViewState(m_cSEQUENCEASKED)
+        panWait.Style("display") = "none"
+        btnOK_Click1(sender, e)
 
     End Sub
 
     Private Sub btnNoSelectSequence_Click(ByVal sender As Object, ByVal e As EventArgs)
 
+        '* The next sequence of the field's format is asked about; after the last, nothing is saved
+        Dim objMask As clsMaskObj = m_colMaskObjs(CStr(ViewState(m_cSEQUENCEFIELD)))
+        Dim arrSequences As List(Of clsAutoNumberFormatMultipleSequence) = Sequences(objMask.AutoNumberFormat)
+        Dim intNext As Integer = arrSequences.FindIndex(Function(objSequence) objSequence.ID = CInt(ViewState(m_cSEQUENCEASKED))) + 1
+        If intNext < arrSequences.Count Then
+            AskSequence(objMask, arrSequences(intNext))
+        Else
+            panWait.Style("display") = "none"
+            ShowMessage("No sequence was chosen for " & objMask.Caption & ": the record was not saved.")
+        End If
+
+    End Sub
+
+    Private Const m_cSEQUENCE As String = "Sequence_"
+    Private Const m_cSEQUENCEFIELD As String = "SequenceField"
+    Private Const m_cSEQUENCEASKED As String = "SequenceAsked"
+
+    ''' <summary>The sequences of a multiple-sequence format, in the order they were made.</summary>
+    Private Function Sequences(ByVal objFormat As clsAutoNumberFormat) As List(Of clsAutoNumberFormatMultipleSequence)
+        Return clsAutoNumberFormatMultipleSequence.GetList(objFormat, gobjDatabase).Values.Cast(Of clsAutoNumberFormatMultipleSequence).OrderBy(Function(objSequence) objSequence.ID).ToList()
+    End Function
+
+    ''' <summary>
+    ''' The sequence a multiple-sequence format numbers the field in, as the user chose it with the
+    ''' sequence question (Nothing for another format); False while there is none: the question
+    ''' shows for the format's first sequence, or the message when the format has none.
+    ''' </summary>
+    Private Function MultipleSequence(ByVal objMask As clsMaskObj, ByVal objFormat As clsAutoNumberFormat, ByRef objSequence As clsAutoNumberFormatMultipleSequence) As Boolean
+
+        If Not objFormat.IsMultipleSequence() Then Return True
+        Dim arrSequences As List(Of clsAutoNumberFormatMultipleSequence) = Sequences(objFormat)
+        If arrSequences.Count = 0 Then
+            ShowMessage(Replace(Replace(clsAutoNumberFormat.clsErrorMessage.cNOMULTIPLESEQUENCES, "[FIELD]", objMask.Caption), "[FORMAT]", objFormat.Format))
+            Return False
+        End If
+        objSequence = arrSequences.Find(Function(objItem) objItem.ID = intConvToInt(ViewState(m_cSEQUENCE & objMask.Field.Name)))
+        If objSequence Is Nothing Then AskSequence(objMask, arrSequences(0))
+        Return objSequence IsNot Nothing
+
+    End Function
+
+    ''' <summary>Shows the sequence question: is the field to be numbered in this sequence?</summary>
+    Private Sub AskSequence(ByVal objMask As clsMaskObj, ByVal objSequence As clsAutoNumberFormatMultipleSequence)
+
+        ViewState(m_cSEQUENCEFIELD) = objMask.Field.Name
+        ViewState(m_cSEQUENCEASKED) = objSequence.ID
+        lblWaitMessage.Text = System.Web.HttpUtility.HtmlEncode("Number " & objMask.Caption & " in the sequence " & objSequence.ExternalID & " (last number " & objSequence.MultipleSequenceLastValue & ")?")
+        panWait.Style("display") = "block"
 
     End Sub
 

@@ -31,6 +31,17 @@ Public Class MainPageTests
     End Function
 
     <Fact>
+    Public Sub WithoutASignedInSessionItGoesToTheLoginPage()
+        Dim objPage As New clsFormMain
+        PageRequest.Open(objPage, "frmMain.aspx")
+        Try
+            Assert.Equal("/frmLogin.aspx", PageRequest.Run(objPage, "Page_Init", Nothing, EventArgs.Empty))
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ListsEachTableAsALinkToItsSearch()
         Dim objSession As SessionState.IHttpSessionState = Nothing
         Dim objPage As clsFormMain = OpenPage("admin", "tormevel", objSession)

@@ -57,6 +57,11 @@ Public Class MaskTests
             Dim intLast As Integer = m_objDatabase.ExecuteScalar("SELECT SequentialNumberLastValue FROM AutoNumberFormat WHERE ID = 1")
             Assert.True(Save(OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Add, 0, "Name", "Numbered", "EmployeeNumber", "")))
             Assert.Equal("P-" & (intLast + 1).ToString("0000"), Person("Numbered")("EmployeeNumber"))
+            ' Numbers no seeded person holds: each one once.
+            Assert.True(Save(OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Add, 0, "Name", "Numbered too", "EmployeeNumber", "")))
+            For Each strName As String In {"Numbered", "Numbered too"}
+                Assert.Equal(1, CInt(m_objDatabase.ExecuteScalar("SELECT COUNT(*) FROM Person WHERE EmployeeNumber = '" & CStr(Person(strName)("EmployeeNumber")) & "'")))
+            Next
             Dim intID As Integer = CInt(Person("Numbered")("ID"))
 
             ' Too short for P-[SEQUENCE]: refused, and the record keeps its number.
@@ -71,6 +76,38 @@ Public Class MaskTests
             Assert.False(Save(objPage))
             Assert.Equal("Name must be filled in.", objPage.PageInfo.MessageInfo.Message)
             Assert.Equal(0, m_objDatabase.ExecuteScalar("SELECT COUNT(*) FROM Person WHERE Extension = 3"))
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MultipleSequenceNumberIsGivenInTheSequenceChosenWithTheQuestion()
+        Dim objAdmin As clsProfile = clsProfile.Login("admin", "tormevel", m_objDatabase)
+        Try
+            Dim objPage As frmMask = OpenMask(objAdmin, "Location", clsMaskPageInfo.enumMaskType.Add, 0, "Name", "Sequenced", "Code", "")
+            SetControl(objPage, "panWait", New WebControls.Panel)
+            SetControl(objPage, "lblWaitMessage", New WebControls.Label)
+            Dim lblWaitMessage As WebControls.Label = CType(GetControl(objPage, "lblWaitMessage"), WebControls.Label)
+            ' The question for each sequence of the location codes' format in turn: No, then Yes saves.
+            Assert.False(Save(objPage))
+            Assert.Contains("in the sequence Head office", lblWaitMessage.Text)
+            PageRequest.Run(objPage, "btnNoSelectSequence_Click", Nothing, EventArgs.Empty)
+            Assert.Contains("in the sequence Branch", lblWaitMessage.Text)
+            objPage.Validate()
+            Assert.Equal("/frmSearch.aspx", PageRequest.Run(objPage, "btnYesSelectSequence_Click", Nothing, EventArgs.Empty))
+            Dim intLast As Integer = CInt(m_objDatabase.ExecuteScalar("SELECT MultipleSequenceLastValue FROM AutoNumberFormatMultipleSequence WHERE ExternalID = 'Branch'"))
+            Assert.Equal("LOC-" & intLast, m_objDatabase.GetDataTableBySQL("SELECT Code FROM Location WHERE Name = 'Sequenced'").Rows(0)(0))
+
+            ' No to every sequence saves nothing.
+            objPage = OpenMask(objAdmin, "Location", clsMaskPageInfo.enumMaskType.Add, 0, "Name", "Not sequenced", "Code", "")
+            SetControl(objPage, "panWait", New WebControls.Panel)
+            SetControl(objPage, "lblWaitMessage", New WebControls.Label)
+            Assert.False(Save(objPage))
+            PageRequest.Run(objPage, "btnNoSelectSequence_Click", Nothing, EventArgs.Empty)
+            PageRequest.Run(objPage, "btnNoSelectSequence_Click", Nothing, EventArgs.Empty)
+            Assert.Contains("not saved", objPage.PageInfo.MessageInfo.Message)
+            Assert.Equal(0, CInt(m_objDatabase.ExecuteScalar("SELECT COUNT(*) FROM Location WHERE Name = 'Not sequenced'")))
         Finally
             HttpContext.Current = Nothing
         End Try

@@ -97,6 +97,12 @@ Public Class SearchPageTests
             objPage.NavigateBack()
             Assert.Equal("/frmMain.aspx", objPage.Response.RedirectLocation)
             Assert.Null(objPage.PageInfo)
+
+            ' The top bar's back goes through the same history: from a search to the start page.
+            OpenPage(objSession).NavigateToSearchPage(clsSystemUIForms.cSEARCH, "SystemVariable", clsSearchPageInfo.enumSearchType.Normal)
+            objPage = OpenPage(objSession)
+            objPage.PreviousPage()
+            Assert.Equal("/frmMain.aspx", objPage.Response.RedirectLocation)
         Finally
             HttpContext.Current = Nothing
         End Try
