@@ -508,6 +508,8 @@ Public MustInherit Class clsDatabaseBase
 		If blnIsPaging Then
 			Return GetBooleanFilter(blnExceededIsysLimit, strField, If(blnEqual, clsQuery.enumValueOpType.GREATER_THAN_EQUAL, clsQuery.enumValueOpType.GREATER_THAN), objMask.Field, strValue, objIsys)
 		End If
+		' A yes/no field holds 1 or 0: True (as the search page shows it) or 1 matches the one, else the other.
+		If objMask.Field.DataType = SqlDbType.Bit Then Return strField & " = " & If(String.Equals(strValue, "True", StringComparison.OrdinalIgnoreCase) OrElse strValue = "1", "1", "0")
 		If Not blnEqual AndAlso Not strValue.EndsWith("*") Then strValue &= "*"
 		Return GetBooleanFilter(blnExceededIsysLimit, strField, clsQuery.enumValueOpType.EQUAL, objMask.Field, strValue, objIsys)
 	End Function

@@ -211,7 +211,7 @@ Public Class clsField
 		Get
 			Select Case m_eDataType
 				Case SqlDbType.Int, SqlDbType.BigInt, SqlDbType.SmallInt, SqlDbType.TinyInt, SqlDbType.Decimal, _
-				 SqlDbType.Float, SqlDbType.Real, SqlDbType.Money, SqlDbType.DateTime, SqlDbType.SmallDateTime
+				 SqlDbType.Float, SqlDbType.Real, SqlDbType.Money, SqlDbType.Date, SqlDbType.DateTime, SqlDbType.SmallDateTime
 					Return Not Me.IsIdentityField
 			End Select
 			Return False

@@ -868,12 +868,18 @@ Public Class frmMask
 
     End Sub
 
-    ''' <summary>The masks with a value, as search filters: dates written year-month-day as the database compares them.</summary>
+    ''' <summary>
+    ''' The masks with a value, as search filters: dates written year-month-day as the database
+    ''' compares them. A range of the search stays as it is where the mask has no "to" value (Save search).
+    ''' </summary>
     Private Function FilterMasks() As clsMaskObjDictionary
         FilterMasks = New clsMaskObjDictionary
+        Dim colSearch As clsMaskObjDictionary = MaskPageInfo.SearchPageInfo.FilterData
         For Each strKey As String In m_colMaskObjs.Keys
             Dim objMask As clsMaskObj = m_colMaskObjs(strKey)
-            If objMask.IsVisible AndAlso objMask.ControlValue1.Text.Trim <> "" Then
+            If objMask.ControlValue2 Is Nothing AndAlso colSearch IsNot Nothing AndAlso colSearch.Contains(strKey) AndAlso colSearch(strKey).IsRangeControl Then
+                FilterMasks.Add(strKey, colSearch(strKey))
+            ElseIf objMask.IsVisible AndAlso objMask.ControlValue1.Text.Trim <> "" Then
                 For Each objValue As clsMaskControlValue In New clsMaskControlValue() {objMask.ControlValue1, objMask.ControlValue2}
                     If objValue IsNot Nothing AndAlso objValue.Text <> "" AndAlso TypeOf GetMaskValue(objMask.Field.DataType, objValue.Text) Is Date Then
                         objValue.Text = CDate(GetMaskValue(objMask.Field.DataType, objValue.Text)).ToString("yyyy-MM-dd")

@@ -261,7 +261,9 @@ Public Class frmSearch
         e.Item.Cells(0).Text = "<input type=""checkbox"" name=""" & m_cSELECT & """ value=""" & intID & """" _
          & If(SearchPageInfo.SelectedIDs.ContainsKey(intID), " checked=""checked""", "") & " />"
         For intLoop As Integer = 1 To dgResults.Columns.Count - 1
-            e.Item.Cells(intLoop).Text = System.Web.HttpUtility.HtmlEncode(Convert.ToString(objDRV(CType(dgResults.Columns(intLoop), BoundColumn).DataField)))
+            ' A date as the mask shows it: day/month/year.
+            Dim objValue As Object = objDRV(CType(dgResults.Columns(intLoop), BoundColumn).DataField)
+            e.Item.Cells(intLoop).Text = System.Web.HttpUtility.HtmlEncode(If(TypeOf objValue Is Date, CDate(objValue).ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture), Convert.ToString(objValue)))
         Next
 
     End Sub

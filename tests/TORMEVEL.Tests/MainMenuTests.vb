@@ -119,17 +119,17 @@ Public Class MainMenuTests
 
     <Fact>
     Public Sub EachLocationMoveTakesItsOwnLocationAndOnlyWhatWaitsIsCounted()
-        m_objDatabase.ExecuteSQL("INSERT INTO Location (ID, Name, Barcode) VALUES (86, 'Vault', 'T-L86'), (87, 'Annex', 'T-L87')")
+        m_objDatabase.ExecuteSQL("INSERT INTO Location (ID, Name, Barcode) VALUES (186, 'Vault', 'T-L86'), (187, 'Annex', 'T-L87')")
         m_objDatabase.ExecuteSQL("INSERT INTO MetadataProfile (ID, Name, TypeID, Barcode, LocationID) VALUES (80, 'Folder 80', 1, 'T-F80', NULL), " & _
-         "(81, 'Folder 81', 1, 'T-F81', NULL), (82, 'Folder 82', 1, 'T-F82', NULL), (83, 'Folder 83', 1, 'T-F83', 87)")
+         "(81, 'Folder 81', 1, 'T-F81', NULL), (82, 'Folder 82', 1, 'T-F82', NULL), (83, 'Folder 83', 1, 'T-F83', 187)")
         Click("btnUpload_Click", "B,07/01/2026 09:00,T-L86,T-F80" & vbCrLf & "B,07/01/2026 09:01,T-L87,T-F81" & vbCrLf & "B,07/01/2026 09:02,T-LNONE,T-F82")
 
         ' The census line (T-F83 not scanned at the annex) is reported, but only the unknown location waits.
         Dim objPage As MainMenu = OpenMenu()
         CType(GetControl(objPage, "chkFileCensusByLocation"), WebControls.CheckBox).Checked = True
         PageRequest.Run(objPage, "btnB_Click", Nothing, EventArgs.Empty)
-        Assert.Equal(86, CInt(Row("MetadataProfile", 80)("LocationID")))
-        Assert.Equal(87, CInt(Row("MetadataProfile", 81)("LocationID")))
+        Assert.Equal(186, CInt(Row("MetadataProfile", 80)("LocationID")))
+        Assert.Equal(187, CInt(Row("MetadataProfile", 81)("LocationID")))
         Assert.True(IsDBNull(Row("MetadataProfile", 82)("LocationID")))
         Assert.Contains("no location has the barcode T-LNONE", Text(objPage, "lblErrorMessage"))
         Assert.Contains("T-F83 Folder 83 is recorded there", Text(objPage, "lblErrorMessage"))

@@ -110,6 +110,29 @@ Public Class MaskLinkTests
             Dim colFilters As clsMaskObjDictionary = frmMask.ReadSavedSearchXML(CStr(dtSaved.Rows(0)("SearchXML")), CType(objPage.Application("Tables"), clsTableDictionary).Item("Person"))
             Assert.Equal({"Name"}, colFilters.Keys.Cast(Of String).ToArray)
             Assert.Equal("Anne", colFilters("Name").ControlValue1.Text)
+
+            ' A Range on a number and a date, then Save search: the "to" values are saved and read back.
+            m_objDatabase.ExecuteSQL("INSERT INTO Person (ID, Name, Extension, BirthDate) VALUES (174, 'Ranged in', 6, '1995-05-05'), (175, 'Ranged out', 8, '2001-01-01')")
+            objPage = OpenMask(m_objAdmin, "Person", clsMaskPageInfo.enumMaskType.Range, 0, "Extension", "5", "BirthDate", "01/01/1990")
+            Dim colRange As clsMaskObjDictionary = CType(GetField(objPage, "m_colMaskObjs"), clsMaskObjDictionary)
+            colRange("Extension").ControlValue2 = New clsMaskControlValue("9")
+            colRange("BirthDate").ControlValue2 = New clsMaskControlValue("31/12/1999")
+            Dim objSearchInfo As clsSearchPageInfo = CType(objPage.PageInfo, clsMaskPageInfo).SearchPageInfo
+            objPage.Validate()
+            PageRequest.Run(objPage, "btnOK_Click1", Nothing, EventArgs.Empty)
+            Dim colSearch As clsMaskObjDictionary = objSearchInfo.FilterData
+            objPage = OpenMask(m_objAdmin, "Person", clsMaskPageInfo.enumMaskType.SaveSearch, 0, "Extension", "5", "BirthDate", "1990-01-01")
+            CType(objPage.PageInfo, clsMaskPageInfo).SearchPageInfo.FilterData = colSearch
+            SetField(objPage, "m_txtSearchName", New WebControls.TextBox With {.Text = "Ranged"})
+            objPage.Validate()
+            PageRequest.Run(objPage, "btnOK_Click1", Nothing, EventArgs.Empty)
+            colFilters = frmMask.ReadSavedSearchXML(CStr(m_objDatabase.GetDataTableBySQL("SELECT SearchXML FROM SavedSearch WHERE Name = 'Ranged'").Rows(0)(0)), _
+             CType(objPage.Application("Tables"), clsTableDictionary).Item("Person"))
+            Assert.Equal("9", colFilters("Extension").ControlValue2.Text)
+            Assert.Equal("1999-12-31", colFilters("BirthDate").ControlValue2.Text)
+            Dim objSelect As New clsSelectInfo(CType(objPage.Application("Tables"), clsTableDictionary).Item("Person"), m_objAdmin, colFilters, Nothing, 0, Nothing, Nothing, Nothing, True, _
+             clsSelectInfo.enumSelectType.SELECTION, Nothing)
+            Assert.Equal({"Ranged in"}, clsDatabaseBase.GetSecureDataTable(objSelect).Rows.Cast(Of DataRow).Select(Function(objDR) CStr(objDR("Name"))).Where(Function(strName) strName.StartsWith("Ranged")).ToArray())
         Finally
             HttpContext.Current = Nothing
         End Try

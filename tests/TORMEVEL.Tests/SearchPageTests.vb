@@ -50,6 +50,24 @@ Public Class SearchPageTests
     End Function
 
     <Fact>
+    Public Sub DatesShowAsTheMaskShowsThemAndAYesNoFilterMatchesTheRecordsHoldingItsValue()
+        m_objDatabase.ExecuteSQL("INSERT INTO Person (ID, Name, BirthDate, IsActive) VALUES (176, 'Grid active', '1980-02-03', 1), (177, 'Grid inactive', '1981-04-05', 0)")
+        Dim objSession As SessionState.IHttpSessionState = Nothing
+        Try
+            Dim objPage As frmSearch = OpenSearch(objSession, "Person", clsProfile.Login("admin", "tormevel", m_objDatabase))
+            Dim tblFilter As WebControls.Table = CType(GetControl(objPage, "tblFilter"), WebControls.Table)
+            CType(tblFilter.FindControl("txtFilter_Name"), WebControls.TextBox).Text = "Grid"
+            CType(tblFilter.FindControl("txtFilter_IsActive"), WebControls.TextBox).Text = "True"
+            PageRequest.Run(objPage, "btnFind_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({"176"}, ListedIDs(objPage))
+            Dim objItem As WebControls.DataGridItem = CType(GetControl(objPage, "dgResults"), WebControls.DataGrid).Items(0)
+            Assert.Contains("03/02/1980", objItem.Cells.Cast(Of WebControls.TableCell).Select(Function(objCell) objCell.Text))
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SavedBooleanSearchListsTheRowsItsXMLSelects()
         ' Groups named exactly AND and OR: the code (field 133) is not BQ9, and it is BQ1 or the name (132) is Bool Q2.
         m_objDatabase.ExecuteSQL("INSERT INTO Location (ID, Name, Code) VALUES (73, 'Bool Q1', 'BQ1'), (74, 'Bool Q2', 'BQ2'), (75, 'Other Q2', 'BQ2')")
