@@ -370,7 +370,8 @@ CREATE TABLE SavedSearch (
 
 -- The link metadata as clsFieldLink and clsTableLink read it: a field that refers to another
 -- table is a field link (flink_fields); two such fields of a link table are a table link, each
--- way (tsubTableLink, named by its link table in fmtableLinkExtID).
+-- way (tsubTableLink, named by its link table in fmtableLinkExtID, captioned by the caption of the
+-- link's field of the other table, else of the link table).
 CREATE VIEW flink_fields AS
   SELECT f.ID flink_pkey, CONCAT('FL', f.ID) flink_unique, f.ForeignTableID flink_tblprime, f.TableID flink_tblforeign,
     f.ID flink_fldforeign_pkey, p.Name tbl_name, p.SecurityID tbl_security, t.Name table_name, 1 flink_visible,
@@ -384,7 +385,7 @@ CREATE VIEW tsubFieldCaption AS SELECT ID fiCaptionID, Name fmCaption FROM Capti
 
 CREATE VIEW tsubTableLink AS
   SELECT a.ID fitableLinkID, t.Name fmtableLinkExtID, a.ForeignTableID fiPrimeTableID, b.ForeignTableID fiForeignTableID,
-    b.ID fitableLinkFieldID, 1 fiVisibleInd, b.SortOrder fiSortOrder, t.CaptionID fiCaptionID
+    b.ID fitableLinkFieldID, 1 fiVisibleInd, b.SortOrder fiSortOrder, COALESCE(b.CaptionID, t.CaptionID) fiCaptionID
   FROM Field a JOIN Field b ON b.TableID = a.TableID AND b.ID <> a.ID JOIN `Table` t ON t.ID = a.TableID
   WHERE t.Name LIKE 'Link%' AND a.ForeignTableID IS NOT NULL AND b.ForeignTableID IS NOT NULL;
 

@@ -94,7 +94,7 @@ UPDATE Field SET IsMandatory = 1 WHERE ID IN (184, 196);
 UPDATE Field SET CaptionID = 2 WHERE ID = 172;
 
 -- The other methods of the mask (IDs of clsDBConstants.Methods): Clone, Move, Request, Metadata,
--- Range, Save search; the admin holds them on the file folders (Clone also on people).
+-- Range, Save search; the admin holds them on the file folders (Clone also on people and documents).
 INSERT INTO Button (ID, Name, IconID) VALUES (6, 'Move', 6), (8, 'Request', 8), (11, 'Clone', 11), (18, 'Metadata', 18), (19, 'Range', 19), (13, 'Save search', 13);
 INSERT INTO Icon (ID, Name, UpEDOCID) SELECT ID, Name, ID FROM Button WHERE ID IN (6, 8, 11, 18, 19, 13);
 INSERT INTO tblEDOC (ID, Name, FileName, ContentType, FileExtension, Width, Height, Image)
@@ -103,7 +103,7 @@ UPDATE tblEDOC SET Size = LENGTH(Image);
 INSERT INTO Method (ID, Name, ButtonID, UniqueIdentifier) VALUES
   (8, 'Move', 6, 'MTH8'), (10, 'Request', 8, 'MTH10'), (13, 'Clone', 11, 'MTH13'), (21, 'Metadata', 18, 'MTH21'), (22, 'Range', 19, 'MTH22'), (23, 'Save search', 13, 'MTH23');
 INSERT INTO TableMethod (TableID, MethodID) VALUES
-  (5, 8), (5, 10), (5, 13), (5, 21), (5, 22), (5, 23), (3, 13), (3, 23), (6, 3), (6, 4), (6, 5), (6, 12), (8, 12), (9, 12), (9, 4);
+  (5, 8), (5, 10), (5, 13), (5, 21), (5, 22), (5, 23), (3, 13), (3, 23), (6, 3), (6, 4), (6, 5), (6, 12), (6, 13), (8, 12), (9, 12), (9, 4);
 INSERT INTO LinkSecurityGroupTableMethod (SecurityGroupID, TableMethodID)
   SELECT 1, m.ID FROM TableMethod m WHERE m.ID NOT IN (SELECT TableMethodID FROM LinkSecurityGroupTableMethod);
 

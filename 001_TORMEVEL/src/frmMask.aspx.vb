@@ -466,6 +466,10 @@ Public Class frmMask
             ' The records picked through the search become new links.
             If objInfo.TempInsertedLinkIDs IsNot Nothing Then
                 For Each strID As String In objInfo.TempInsertedLinkIDs.Keys
+                    ' A link removed and picked again before the save is kept.
+                    For Each objRow As DataRow In objInfo.LinkValues.Select("ID = " & CInt(strID) & " AND " & clsTableLinkInfo.enumTLStatus.TLStatus.ToString & " = '" & clsTableLinkInfo.enumLinkStatus.Deleted.ToString & "'")
+                        objRow(clsTableLinkInfo.enumTLStatus.TLStatus.ToString) = clsTableLinkInfo.enumLinkStatus.Unchanged.ToString
+                    Next
                     If objInfo.LinkValues.Select("ID = " & CInt(strID)).Length = 0 Then
                         objInfo.LinkValues.Merge(LinkedRecords(objInfo, -CInt(strID), clsTableLinkInfo.enumLinkStatus.NewLink))
                     End If
@@ -648,6 +652,9 @@ Public Class frmMask
     ''' </summary>
     ''' <param name="objMaskObj">The mask object's definition</param>
     Private Function InvalidBlob(ByVal objMaskObj As clsMaskObj) As Boolean
+        ' The file uploaded for the field must still be in the session's temporary folder.
+        Dim objFileInfo As clsFileInfo = clsFileInfo.GetFileInfo(Application, Session.SessionID, objMaskObj.Field.ID.ToString)
+        Return objFileInfo IsNot Nothing AndAlso Not IO.File.Exists(objFileInfo.FileAndPath)
     End Function
     ''' <summary>
     ''' if a mask object is a field (as opposed to a link) - create 
@@ -1135,13 +1142,26 @@ Public Class frmMask
                     Throw New IO.FileNotFoundException("The file uploaded for " & objMask.Field.CaptionText & " is gone; upload it again.")
                 ElseIf objFileInfo IsNot Nothing Then
                     gobjDatabase.WriteBLOB(m_objSaveTransaction, PageTable, objMask.Field, m_intSaveID, objFileInfo.FileAndPath)
+                    UpdateFileFields(objFileInfo.OriginalFileName, objFileInfo.ContentType, CInt(New IO.FileInfo(objFileInfo.FileAndPath).Length))
                 ElseIf MaskPageInfo.SelectedEDOCID > 0 Then
                     gobjDatabase.TransferBlob(m_objSaveTransaction, gobjDatabase.SystemTable.cEDOC, "Image", MaskPageInfo.SelectedEDOCID, PageTable.Name, objMask.Field.Name, m_intSaveID)
+                    Dim objDR As DataRow = ObjectDBCommands.FirstRow(gobjDatabase.GetItem(gobjDatabase.SystemTable.cEDOC, MaskPageInfo.SelectedEDOCID))
+                    UpdateFileFields(strConvToStr(objDR("FileName")), strConvToStr(objDR("ContentType")), intConvToInt(objDR("Size")))
                 ElseIf m_intSourceID > 0 Then
                     gobjDatabase.TransferBlob(m_objSaveTransaction, PageTable.Name, objMask.Field.Name, m_intSourceID, PageTable.Name, objMask.Field.Name, m_intSaveID)
                 End If
             End If
         Next
+    End Sub
+
+    ''' <summary>The record's file name, type, size and extension (those of its fields the table has), as the file stored.</summary>
+    Private Sub UpdateFileFields(ByVal strFileName As String, ByVal strContentType As String, ByVal intSize As Integer)
+        Dim colValues As New NameValueCollection
+        For Each arrValue As String() In {New String() {"FileName", strFileName}, New String() {"ContentType", strContentType}, New String() {"Size", intSize.ToString}, _
+         New String() {"FileExtension", IO.Path.GetExtension(strFileName).TrimStart("."c)}}
+            If GetField(PageTable, arrValue(0)) IsNot Nothing Then colValues(arrValue(0)) = arrValue(1)
+        Next
+        UpdateFields(PageTable, m_intSaveID, colValues, m_objSaveTransaction)
     End Sub
 
     'returns a namevaluecollection of rowdata indexed by objaddress

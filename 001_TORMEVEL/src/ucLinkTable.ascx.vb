@@ -281,6 +281,9 @@ Public Class ucLinkTable
         ' The list is shown as it was left.
         If Me.m_objTableLinkInfo.IsExpanded Then Me.SetToUnexpanded() Else Me.SetToExpanded()
 
+        ' A View mask shows its links read-only: no Remove.
+        Me.dgLT_List.Columns(2).Visible = CType(Me.PageBase.PageInfo, clsMaskPageInfo).MaskType <> clsMaskPageInfo.enumMaskType.View
+
         ' A read-only one-to-one link hides both selection buttons.
         If Me.m_objTableLinkInfo.ReadOnly1to1 = True Then
             Me.btnChangeSelection.Visible = False

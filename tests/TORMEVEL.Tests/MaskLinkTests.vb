@@ -37,6 +37,30 @@ Public Class MaskLinkTests
             Assert.True(Save(objPage))
             Assert.Equal(2, m_objDatabase.ExecuteScalar("SELECT LocationID FROM Person WHERE ID = 70"))
             Assert.Equal(1, LinkCount(70, 70))
+            Assert.Equal("File folders", CType(GetField(objPage, "m_colTableLinks"), Hashtable).Values.Cast(Of clsTableLink).Single.Caption.Name)
+
+            ' Removed and picked again before the save: the link stays.
+            objPage = OpenMask(m_objAdmin, "Person", clsMaskPageInfo.enumMaskType.Modify, 70, "Name", "Link Owner")
+            LinkInfo(objPage).LinkValues.Rows.Find(70)("TLStatus") = clsTableLinkInfo.enumLinkStatus.Deleted.ToString
+            LinkInfo(objPage).TempInsertedLinkIDs = New Hashtable From {{"70", "70"}}
+            Assert.NotEqual(clsTableLinkInfo.enumLinkStatus.Deleted.ToString, LinkInfo(objPage).LinkValues.Rows.Find(70)("TLStatus"))
+            Assert.True(Save(objPage))
+            Assert.Equal(1, LinkCount(70, 70))
+
+            ' The folder's mask captions its people as the link's field does, and a View offers no Remove.
+            objPage = OpenMask(m_objAdmin, "MetadataProfile", clsMaskPageInfo.enumMaskType.View, 70)
+            Dim objList As New ucLinkTable With {.PageBase = objPage, .TableLinkInfo = LinkInfo(objPage)}
+            Assert.Equal("People", CType(GetField(objPage, "m_colTableLinks"), Hashtable).Values.Cast(Of clsTableLink).Single.Caption.Name)
+            Dim dgList As New WebControls.DataGrid
+            For intColumn As Integer = 1 To 4
+                dgList.Columns.Add(New WebControls.BoundColumn)
+            Next
+            For Each objControl As Object() In {New Object() {"dgLT_List", dgList}, New Object() {"divTest", New WebControls.Panel}, New Object() {"txtExpanded", New WebControls.TextBox}, _
+             New Object() {"btnShowHide", New HtmlControls.HtmlInputImage}, New Object() {"btnChangeSelection", New HtmlControls.HtmlInputImage}}
+                GetType(ucLinkTable).GetProperty(CStr(objControl(0)), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(objList, objControl(1), Nothing)
+            Next
+            GetType(ucLinkTable).GetMethod("Page_Load", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objList, New Object() {Nothing, EventArgs.Empty})
+            Assert.False(dgList.Columns(2).Visible)
 
             ' Both removed.
             objPage = OpenMask(m_objAdmin, "Person", clsMaskPageInfo.enumMaskType.Modify, 70, "Name", "Link Owner", "LocationID", "")
@@ -66,6 +90,39 @@ Public Class MaskLinkTests
             m_objDatabase.ReadBLOB(Nothing, "tblEDOC", "Image", m_objDatabase.ExecuteScalar("SELECT ID FROM tblEDOC WHERE Name = 'Chunked'"), strFile)
             Assert.Equal(arrBytes, IO.File.ReadAllBytes(strFile))
             Assert.False(IO.File.Exists(objFileInfo.FileAndPath))
+
+            ' A new file in Modify: the record takes its name, type and size (the size of the file, not the one first announced).
+            Dim intID As Integer = m_objDatabase.ExecuteScalar("SELECT ID FROM tblEDOC WHERE Name = 'Chunked'")
+            Dim File As Func(Of frmMask, clsFileInfo) = Function(objMask)
+                                                            Dim objNew As New clsFileInfo("", "text/plain", 31, 0, "167", Now, "letter.txt", "letter.txt")
+                                                            objNew.FileAndPath = clsFileInfo.SaveTempFileForProfile(objNew, Text.Encoding.ASCII.GetBytes(New String("x"c, 46)), objMask.Session.SessionID, "0", "167")
+                                                            clsFileInfo.AddFileInfoCollectionToApplication(objMask.Application, objMask.Session.SessionID, "167", objNew)
+                                                            Return objNew
+                                                        End Function
+            objPage = OpenMask(m_objAdmin, "tblEDOC", clsMaskPageInfo.enumMaskType.Modify, intID, "Name", "Chunked", "Image", "46")
+            File(objPage)
+            Assert.True(Save(objPage), objPage.PageInfo.MessageInfo?.Message)
+            Dim objDR As DataRow = m_objDatabase.GetDataTableBySQL("SELECT FileName, ContentType, Size FROM tblEDOC WHERE ID = " & intID).Rows(0)
+            Assert.Equal({"letter.txt", "text/plain", "46"}, {CStr(objDR(0)), CStr(objDR(1)), CStr(objDR(2))})
+
+            ' A file gone before the save: the page's own message.
+            objPage = OpenMask(m_objAdmin, "tblEDOC", clsMaskPageInfo.enumMaskType.Modify, intID, "Name", "Chunked", "Image", "46")
+            IO.File.Delete(File(objPage).FileAndPath)
+            Assert.False(Save(objPage))
+            Assert.Contains("is gone; upload it again", objPage.PageInfo.MessageInfo.Message)
+            objPage.Application.Remove(objPage.Session.SessionID)
+
+            ' A stored document picked for the field: its file's name, type and size too.
+            objPage = OpenMask(m_objAdmin, "tblEDOC", clsMaskPageInfo.enumMaskType.Add, 0, "Name", "Picked", "Image", "")
+            CType(objPage.PageInfo, clsMaskPageInfo).SelectedEDOCID = intID
+            Assert.True(Save(objPage), objPage.PageInfo.MessageInfo?.Message)
+            objDR = m_objDatabase.GetDataTableBySQL("SELECT FileName, ContentType, Size FROM tblEDOC WHERE Name = 'Picked'").Rows(0)
+            Assert.Equal({"letter.txt", "text/plain", "46"}, {CStr(objDR(0)), CStr(objDR(1)), CStr(objDR(2))})
+
+            ' The administrator may clone a document, and the clone has its file.
+            Assert.True(m_objAdmin.HasMethodAccess(CType(objPage.Application("Tables"), clsTableDictionary).Item("tblEDOC"), clsDBConstants.Methods.cCLONE))
+            Assert.True(Save(OpenMask(m_objAdmin, "tblEDOC", clsMaskPageInfo.enumMaskType.Clone, intID, "Name", "Cloned letter", "Image", "46")))
+            Assert.Equal(46, CInt(m_objDatabase.ExecuteScalar("SELECT LENGTH(Image) FROM tblEDOC WHERE Name = 'Cloned letter'")))
         Finally
             HttpContext.Current = Nothing
         End Try
