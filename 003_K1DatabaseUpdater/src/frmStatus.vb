@@ -14,4 +14,16 @@ Friend Class frmStatus
             Application.DoEvents()
         End Set
     End Property
+
+    ''' <summary>Shows the window with the text while the thread's work runs, its bar moving meanwhile; closes it once the work is done.</summary>
+    Public Sub ShowWhile(ByVal strStatusText As String, ByVal objThread As Threading.Thread)
+        Me.Show()
+        Me.StatusText = strStatusText
+        objThread.Start()
+        Do While objThread.IsAlive
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        Me.Close()
+    End Sub
 End Class

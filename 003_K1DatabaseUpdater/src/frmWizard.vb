@@ -149,16 +149,7 @@ Public Class frmWizard
 
     ''' <summary>Updates the database as the signed-in profile on a thread while the progress window animates; False with a message when it fails.</summary>
     Public Function UpdateDatabase() As Boolean
-        Dim objStatus As New frmStatus
-        objStatus.Show()
-        objStatus.StatusText = "Updating the database..."
-        Dim objThread As New Threading.Thread(Sub() m_blnUpdated = clsUpdateInfo.UpdateDatabase(m_objDB, Profile, SilentMode, UpdateMessage))
-        objThread.Start()
-        Do While objThread.IsAlive
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Loop
-        objStatus.Close()
+        Call New frmStatus().ShowWhile("Updating the database...", New Threading.Thread(Sub() m_blnUpdated = clsUpdateInfo.UpdateDatabase(m_objDB, Profile, SilentMode, UpdateMessage)))
         If Not m_blnUpdated Then K1MsgBox(UpdateMessage, True)
         Return m_blnUpdated
     End Function

@@ -246,15 +246,8 @@ Public Class ucConnection
   ''' </summary>
   Public Overrides Function CompleteForm() As Boolean
     m_objStatus = New frmStatus
-    m_objStatus.Show()
-    m_objStatus.StatusText = "Preparing the database..."
     m_objThread = New Threading.Thread(AddressOf ThreadSub)
-    m_objThread.Start()
-    Do While m_objThread.IsAlive
-      Application.DoEvents()
-      Threading.Thread.Sleep(50)
-    Loop
-    m_objStatus.Close()
+    m_objStatus.ShowWhile("Preparing the database...", m_objThread)
     If Not m_blnThreadDone OrElse Not m_blnContinue Then Return False
     Dim strConnection As String = ConnectionString(New clsDB())
     MainForm.ConnectionString = strConnection

@@ -100,15 +100,8 @@ Partial Public Class ucLogin
         mobjCustomerInfo.UserName = txtUserName.Text
         mobjCustomerInfo.Password = txtPassword.Text
         m_objStatus = New frmStatus
-        m_objStatus.Show()
-        m_objStatus.StatusText = "Logging in to TORMEVEL..."
         m_objThread = New Thread(AddressOf ThreadSub)
-        m_objThread.Start()
-        Do While m_objThread.IsAlive
-            Application.DoEvents()
-            Thread.Sleep(50)
-        Loop
-        m_objStatus.Close()
+        m_objStatus.ShowWhile("Logging in to TORMEVEL...", m_objThread)
         If Not m_blnThreadDone OrElse m_objProfile Is Nothing Then
             MsgBox("The TORMEVEL profile could not be logged in.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Cyranix Seldelix")
             Return False
