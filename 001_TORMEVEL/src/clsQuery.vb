@@ -114,14 +114,6 @@ Public Class clsQuery
         ' Parsing starts by reading a field name, with an empty token.
         m_intProcessStep = enumQueryStep.STEP1
         m_strToken = ""
-        Dim objXMLDoc As XmlDocument = New XmlDocument
-        Dim objRoot As XmlNode = objXMLDoc.CreateElement("ROOT")
-        Dim objGroupRoot As XmlNode = objXMLDoc.CreateElement("GROUP")
-        objRoot.AppendChild(objGroupRoot)
-        Dim objNode As XmlNode
-        'append variable tables
-        objNode = objXMLDoc.CreateElement("VARIABLES")
-        objRoot.AppendChild(objNode)
 
         'Initialize Group Level
         m_intGroupLevel = 0
@@ -148,9 +140,6 @@ Public Class clsQuery
 
         'Process each token
         'this code breaks the query into Search, Variable and Values
-        Dim strTable As String
-        ' With no database, strTable stays Nothing.
-        If Not m_objDB Is Nothing Then strTable = m_objDB.GetTableName(m_strBaseTable)
         intLen = m_strQuery.Length
         ' Four-state reader: STEP1 reads a field name, STEP2 a value, STEP3 the character
         ' after it, and STEP4 a Boolean operator. Each step moves intIndex itself; this loop
@@ -171,10 +160,7 @@ Public Class clsQuery
             End Select
         Loop
 
-        'add base table to xml
-        objNode = CreateTableNode(objXMLDoc, objRoot, "TABLE", strTable, Nothing, "")
-        objGroupRoot.AppendChild(objNode)
-
+        ' The XML of the base table, its joins and its variables.
         AddTablesVariablesToXML()
     End Sub
 
