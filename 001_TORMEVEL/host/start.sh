@@ -24,4 +24,10 @@ echo $! > "$dir/fastcgi.pid"
 sed -e "s|@DIR@|$dir|g" -e "s|@PORT@|$port|" -e "s|@FASTCGI@|$fastcgi|" -e "s|@ROOT@|$root/001_TORMEVEL/src|" \
   "$here/nginx.conf" > "$dir/nginx.conf"
 nginx -c "$dir/nginx.conf" -p "$dir" -e "$dir/nginx-error.log"
-echo "TORMEVEL is on http://127.0.0.1:$port/"
+# Started once the application answers its login page.
+for _ in $(seq 1 240); do
+  [ "$(curl -s -o /dev/null -w '%{http_code}' "http://127.0.0.1:$port/frmLogin.aspx")" = 200 ] && { echo "TORMEVEL is on http://127.0.0.1:$port/"; exit 0; }
+  sleep 0.5
+done
+echo "TORMEVEL did not answer; see $dir/fastcgi.log" >&2
+exit 1

@@ -226,6 +226,8 @@ Public Class clsField
 		Dim objValue As Object = objRecord(m_strName)
 		' A document's text is its size in bytes.
 		If TypeOf objValue Is Byte() Then Return New clsMaskControlValue(CType(objValue, Byte()).Length.ToString)
+		' A date is shown day/month/year, as the mask takes it.
+		If TypeOf objValue Is Date Then Return New clsMaskControlValue(CDate(objValue).ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture))
 		Return New clsMaskControlValue(If(objValue Is Nothing, "", CStr(objValue)))
 	End Function
 #End Region

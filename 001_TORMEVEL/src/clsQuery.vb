@@ -328,7 +328,7 @@ Public Class clsQuery
     ''' <summary>
     ''' Branches on one character. COMMA stores the token as a variable and returns to STEP1;
     ''' RIGHT_PAREN closes a group and stores the token as a value; LEFT_PAREN opens a group.
-    ''' Only the paren cases advance intIndex.
+    ''' The comma and paren cases advance intIndex past their character.
     ''' </summary>
     Private Sub ProcessStep3(ByRef intIndex As Integer)
         'handles the Boolean operators And, Or, And Not, Or Not
@@ -340,6 +340,7 @@ Public Class clsQuery
                 m_intProcessStep = enumQueryStep.STEP4
             Case enumQueryChars.COMMA
                 GetValueTokens(clsQuery.enumTokenType.VARIABLE)
+                intIndex = intIndex + 1
                 m_intProcessStep = enumQueryStep.STEP1
             Case enumQueryChars.RIGHT_PAREN
                 ' The level has no lower bound, so an unmatched RIGHT_PAREN leaves it below

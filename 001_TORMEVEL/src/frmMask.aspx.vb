@@ -383,15 +383,15 @@ Public Class frmMask
         objMask.HasAutoFill = True
         Select Case objAutoFill.FillType
             Case clsDBConstants.clsAutoFillTypes.TODAY_DATE
-                strValue = CStr(Today)
+                strValue = Today.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
             Case clsDBConstants.clsAutoFillTypes.DAYS_FROM_DATE
-                strValue = CStr(Today.AddDays(CInt(objAutoFill.Value)))
+                strValue = Today.AddDays(CInt(objAutoFill.Value)).ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
             Case clsDBConstants.clsAutoFillTypes.WEEKS_FROM_DATE
-                strValue = CStr(Today.AddDays(7 * CInt(objAutoFill.Value)))
+                strValue = Today.AddDays(7 * CInt(objAutoFill.Value)).ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
             Case clsDBConstants.clsAutoFillTypes.MONTHS_FROM_DATE
-                strValue = CStr(Today.AddMonths(CInt(objAutoFill.Value)))
+                strValue = Today.AddMonths(CInt(objAutoFill.Value)).ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
             Case clsDBConstants.clsAutoFillTypes.YEARS_FROM_DATE
-                strValue = CStr(Today.AddYears(CInt(objAutoFill.Value)))
+                strValue = Today.AddYears(CInt(objAutoFill.Value)).ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
             Case clsDBConstants.clsAutoFillTypes.LOGGED_IN_PERSON
                 strValue = CStr(Me.Profile.Person.ID)
             Case clsDBConstants.clsAutoFillTypes.LOGGED_PERSON_SECURITYID
@@ -852,6 +852,9 @@ Public Class frmMask
     Private Sub btnBack_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         UnlockRecord()
+        ' A file uploaded for the mask is not left to the next record saved.
+        clsFileInfo.CleanTempFolder(Application, Session.SessionID)
+        Application.Remove(Session.SessionID)
         Me.NavigateBack()
 
     End Sub

@@ -129,6 +129,25 @@ Public Class MaskLinkTests
     End Sub
 
     <Fact>
+    Public Sub UploadLeftWithBackIsNotSavedIntoTheNextRecord()
+        m_objDatabase.ExecuteSQL("INSERT INTO tblEDOC (Name, FileName, Size, Image) VALUES ('Left', 'a.txt', 5, 'AAAAA'), ('Kept', 'b.txt', 5, 'BBBBB')")
+        Dim intLeft As Integer = m_objDatabase.ExecuteScalar("SELECT ID FROM tblEDOC WHERE Name = 'Left'")
+        Dim intKept As Integer = m_objDatabase.ExecuteScalar("SELECT ID FROM tblEDOC WHERE Name = 'Kept'")
+        Try
+            Dim objPage As frmMask = OpenMask(m_objAdmin, "tblEDOC", clsMaskPageInfo.enumMaskType.Modify, intLeft, "Name", "Left", "Image", "5")
+            Dim objFileInfo As New clsFileInfo("", "text/plain", 3, 0, "167", Now, "new.txt", "new.txt")
+            objFileInfo.FileAndPath = clsFileInfo.SaveTempFileForProfile(objFileInfo, Text.Encoding.ASCII.GetBytes("new"), objPage.Session.SessionID, "0", "167")
+            clsFileInfo.AddFileInfoCollectionToApplication(objPage.Application, objPage.Session.SessionID, "167", objFileInfo)
+            PageRequest.Run(objPage, "btnBack_Click1", Nothing, EventArgs.Empty)
+
+            Assert.True(Save(OpenMask(m_objAdmin, "tblEDOC", clsMaskPageInfo.enumMaskType.Modify, intKept, "Name", "Kept renamed", "Image", "5")))
+            Assert.Equal("b.txt 5", CStr(m_objDatabase.GetDataTableBySQL("SELECT CONCAT(FileName, ' ', LENGTH(Image)) FROM tblEDOC WHERE ID = " & intKept).Rows(0)(0)))
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CloneIsANewRecordOfTheTypeWithItsLinksAndANewNumber()
         m_objDatabase.ExecuteSQL("INSERT INTO Person (ID, Name) VALUES (71, 'Folder Keeper')")
         m_objDatabase.ExecuteSQL("INSERT INTO MetadataProfile (ID, Name, TypeID, ExternalID) VALUES (71, 'Clone Source', 1, 'F-09999')")

@@ -51,6 +51,32 @@ Public Class MaskTests
     End Sub
 
     <Fact>
+    Public Sub DatesAreShownDayFirstWhateverTheLocaleSoAModifyKeepsThem()
+        m_objDatabase.ExecuteSQL("INSERT INTO Person (Name, BirthDate) VALUES ('Dated', '1999-12-05')")
+        Dim intID As Integer = CInt(Person("Dated")("ID"))
+        Dim objAdmin As clsProfile = clsProfile.Login("admin", "tormevel", m_objDatabase)
+        Dim objCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Dim objPage As frmMask = OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Modify, intID)
+            Dim objTable As clsTable = CType(objPage.Application("Tables"), clsTableDictionary).Item("Person")
+            Dim strShown As String = objTable.Fields("BirthDate").GetMaskValue(Nothing, clsRecord.LoadRecord(objTable, intID), objAdmin, Nothing, Nothing, Nothing, True).Text
+            Assert.Equal("05/12/1999", strShown)
+            Assert.True(Save(OpenMask(objAdmin, "Person", clsMaskPageInfo.enumMaskType.Modify, intID, "Name", "Dated Renamed", "BirthDate", strShown)))
+            Assert.Equal(New Date(1999, 12, 5), CDate(Person("Dated Renamed")("BirthDate")))
+
+            ' A folder's OpenedDate is given today on Add, in the same form.
+            objPage = OpenMask(objAdmin, "MetadataProfile", clsMaskPageInfo.enumMaskType.Add, 0, "OpenedDate", "")
+            Dim objMask As clsMaskObj = CType(GetField(objPage, "m_colMaskObjs"), clsMaskObjDictionary)("OpenedDate")
+            objPage.GetType().GetMethod("ApplyAutoFill", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objPage, New Object() {objMask})
+            Assert.Equal(Today.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture), objMask.ControlValue1.Text)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = objCulture
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AutoNumberIsGivenOnAddAndAWrongOneOrAnEmptyMandatoryFieldIsRefused()
         Dim objAdmin As clsProfile = clsProfile.Login("admin", "tormevel", m_objDatabase)
         Try

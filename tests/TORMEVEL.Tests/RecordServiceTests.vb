@@ -114,6 +114,11 @@ Public Class RecordServiceTests
         Assert.True(blnHasVariables)
         Assert.Contains("<VARIABLES><TABLE TABLE=""Location"" TABLEREF=""""><Name FIELD=""Name"" TYPE=""NVarChar"" /></TABLE></VARIABLES>", strXML)
         Assert.Equal({"PLACE=Location.Name"}, objSearch.LoadVariables("place = Location.Name, Code = AR", strException, "Location", intAdmin))
+        ' Each variable read whole, the next after its comma.
+        Assert.True(objSearch.CheckSyntax("place = Location.Name, tag = Location.Code, Code = AR", strException, strXML, blnHasVariables, "Location", intAdmin), strException)
+        Assert.Contains("<Name FIELD=""Name"" TYPE=""NVarChar"" />", strXML)
+        Assert.Contains("<Code FIELD=""Code"" TYPE=""NVarChar"" />", strXML)
+        Assert.Equal({"PLACE=Location.Name", "TAG=Location.Code"}, objSearch.LoadVariables("place = Location.Name,tag = Location.Code, Code = AR", strException, "Location", intAdmin).Cast(Of String).OrderBy(Function(strVariable) strVariable))
         Assert.False(objSearch.CheckSyntax("place = Nope, Code = AR", strException, strXML, blnHasVariables, "Location", intAdmin))
         Assert.Equal("Field Nope is not a valid Field", strException)
 
