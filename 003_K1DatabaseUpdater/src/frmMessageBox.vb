@@ -28,6 +28,9 @@ Namespace Global.TORMEVEL
         End Function
 
         Public Function MsgBox(ByVal strMessage As String, ByVal eType As frmMessageBox.enumMessageBoxType, ByVal strTitle As String, ByVal strLogFile As String) As frmMessageBox.enumMessageBoxResult
+            ' Asked on a worker thread (the update's), the box is shown on the windows' thread, so the windows it disables meanwhile (their timers too) come back there.
+            Dim objOwner As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault()
+            If objOwner IsNot Nothing AndAlso objOwner.InvokeRequired Then Return CType(objOwner.Invoke(New Func(Of frmMessageBox.enumMessageBoxResult)(Function() MsgBox(strMessage, eType, strTitle, strLogFile))), frmMessageBox.enumMessageBoxResult)
             If strLogFile <> "" Then IO.File.AppendAllText(strLogFile, Date.Now.ToString("s") & " " & strMessage & Environment.NewLine)
             Select Case MessageBox.Show(strMessage, strTitle, If(eType = frmMessageBox.enumMessageBoxType.YesNo, MessageBoxButtons.YesNo, MessageBoxButtons.OK))
                 Case DialogResult.Yes : Return frmMessageBox.enumMessageBoxResult.Yes

@@ -69,6 +69,40 @@ Public Class UpgradeTests
     End Sub
 
     <Fact>
+    Public Sub ProgressBarKeepsMovingAfterTheUserInterfaceNoticeIsAnswered()
+        MakeVersion1Database("lease2019.pdf")
+        Dim objDB As New clsDB_SQLServer With {.Server = "127.0.0.1," & m_objStandIn.Port, .Name = "TORMEVEL", .Username = "sa", .Password = "TormevelSa1", .DBType = DBTypeEnum.MSSQLServer}
+        objDB.Connect()
+        ' Another session holds a table version 3 changes, so the update waits there a while after the notice.
+        Dim objLock As New SqlClient.SqlConnection(m_objStandIn.ConnectionString & ";Pooling=false")
+        objLock.Open()
+        Call New SqlClient.SqlCommand("LOCK TABLES MetadataProfile READ", objLock).ExecuteNonQuery()
+        ' The notice answered (or after 30 s), the bar's places seen on the window's thread for 1.5 s, then the table freed.
+        Dim colPlaces As New List(Of Integer)
+        Dim dtAnswered As Date = Date.Now.AddSeconds(30)
+        Dim objTimer As New Timer With {.Interval = 50}
+        AddHandler objTimer.Tick, Sub()
+                                      For Each objForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                          If objForm.GetType().Name = "MessageBoxForm" Then
+                                              objForm.Close()
+                                              dtAnswered = Date.Now
+                                          ElseIf objForm.GetType().Name = "frmStatus" AndAlso Date.Now > dtAnswered Then
+                                              Dim objBar As Object = objForm.Controls("apbProgress")
+                                              colPlaces.Add(CInt(objBar.GetType().GetField("currentActiveItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(objBar)))
+                                          End If
+                                      Next
+                                      If Date.Now > dtAnswered.AddSeconds(1.5) AndAlso objLock.State = ConnectionState.Open Then objLock.Close()
+                                  End Sub
+        objTimer.Start()
+        Using objWizard As New frmWizard(False) With {.DB = objDB, .Profile = clsProfile.GetDefault(objDB.K1DB)}
+            Assert.True(objWizard.UpdateDatabase(), objWizard.UpdateMessage)
+        End Using
+        objTimer.Stop()
+        Assert.True(colPlaces.Distinct().Count() >= 3, String.Join(",", colPlaces))
+        Assert.Equal(clsUpdateInfo.cCURRENT_DB_VERSION, CInt(Scalar("SELECT MAX(Version) FROM DatabaseVersion")))
+    End Sub
+
+    <Fact>
     Public Sub TableInTheWayOfAVersionIsKeptUnderItsOldName()
         MakeVersion1Database("lease2019.pdf")
         m_objDatabase.ExecuteSQL("CREATE TABLE ELearningCourseVersion (ID INT PRIMARY KEY, Note NVARCHAR(20))")
