@@ -35,9 +35,15 @@ Public Class UpgradeTests
         m_objDatabase.ExecuteByValues("INSERT INTO KARCHIVE (NAME, FILENAME) VALUES ('Lease 2019', " & m_objDatabase.ParameterName("p0") & ")", New Object() {strArchivedFile}, Nothing)
     End Sub
 
-    Private Function Upgrade(ByRef strMessage As String) As Boolean
+    ''' <summary>The updater's connection to the stand-in's database, as the login step hands it on.</summary>
+    Private Function ConnectedDB() As clsDB_SQLServer
         Dim objDB As New clsDB_SQLServer With {.Server = "127.0.0.1," & m_objStandIn.Port, .Name = "TORMEVEL", .Username = "sa", .Password = "TormevelSa1", .DBType = DBTypeEnum.MSSQLServer}
         objDB.Connect()
+        Return objDB
+    End Function
+
+    Private Function Upgrade(ByRef strMessage As String) As Boolean
+        Dim objDB As clsDB_SQLServer = ConnectedDB()
         Return clsUpdateInfo.UpdateDatabase(objDB, clsProfile.GetDefault(objDB.K1DB), True, strMessage)
     End Function
 
@@ -49,8 +55,7 @@ Public Class UpgradeTests
     Public Sub Version1DatabaseReachesTheCurrentVersionWithEachVersionsChange()
         MakeVersion1Database("lease2019.pdf")
         ' Through the wizard (silent: no questions), its progress window animating meanwhile.
-        Dim objDB As New clsDB_SQLServer With {.Server = "127.0.0.1," & m_objStandIn.Port, .Name = "TORMEVEL", .Username = "sa", .Password = "TormevelSa1", .DBType = DBTypeEnum.MSSQLServer}
-        objDB.Connect()
+        Dim objDB As clsDB_SQLServer = ConnectedDB()
         Dim objTicks As Func(Of Integer) = WizardTests.CountStatusTicks()
         Using objWizard As New frmWizard(True) With {.DB = objDB, .Profile = clsProfile.GetDefault(objDB.K1DB)}
             Assert.True(objWizard.UpdateDatabase(), objWizard.UpdateMessage)
@@ -71,8 +76,7 @@ Public Class UpgradeTests
     <Fact>
     Public Sub ProgressBarKeepsMovingAfterTheUserInterfaceNoticeIsAnswered()
         MakeVersion1Database("lease2019.pdf")
-        Dim objDB As New clsDB_SQLServer With {.Server = "127.0.0.1," & m_objStandIn.Port, .Name = "TORMEVEL", .Username = "sa", .Password = "TormevelSa1", .DBType = DBTypeEnum.MSSQLServer}
-        objDB.Connect()
+        Dim objDB As clsDB_SQLServer = ConnectedDB()
         ' Another session holds a table version 3 changes, so the update waits there a while after the notice.
         Dim objLock As New SqlClient.SqlConnection(m_objStandIn.ConnectionString & ";Pooling=false")
         objLock.Open()
@@ -117,8 +121,7 @@ Public Class UpgradeTests
     Public Sub ConflictAnsweredNoThenTriedAgainUpdatesInATransactionOfItsOwn()
         MakeVersion1Database("lease2019.pdf")
         m_objDatabase.ExecuteSQL("CREATE TABLE ELearningCourseVersion (ID INT PRIMARY KEY, Note NVARCHAR(20))")
-        Dim objDB As New clsDB_SQLServer With {.Server = "127.0.0.1," & m_objStandIn.Port, .Name = "TORMEVEL", .Username = "sa", .Password = "TormevelSa1", .DBType = DBTypeEnum.MSSQLServer}
-        objDB.Connect()
+        Dim objDB As clsDB_SQLServer = ConnectedDB()
         ' The question closed without a Yes is a No: the update stops and is rolled back.
         Dim objMessages As Func(Of Integer) = WizardTests.DismissMessages()
         Dim strMessage As String = ""

@@ -10,12 +10,8 @@ Public Class HostTests
     Private ReadOnly m_objInfo As New ProcessStartInfo("bash")
     Private ReadOnly m_strHost As String
 
-    Public Sub New()
-        Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(strRoot, "001_TORMEVEL", "host", "start.sh"))
-            strRoot = IO.Path.GetDirectoryName(strRoot.TrimEnd("/"c))
-        Loop
-        m_strHost = IO.Path.Combine(strRoot, "001_TORMEVEL", "host")
+    Public Sub New(ByVal objStandIn As StandInFixture)
+        m_strHost = IO.Path.Combine(objStandIn.Root, "001_TORMEVEL", "host")
         m_objInfo.UseShellExecute = False
         For Each strSetting As String In {"TORMEVEL_PORT", "TORMEVEL_FASTCGI_PORT", "SQLSTANDIN_PORT"}
             Dim objListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
