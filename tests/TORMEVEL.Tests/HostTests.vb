@@ -1,8 +1,9 @@
 
 ' **************************************************************************
 '	HostTests : 001_TORMEVEL/host's start.sh and stop.sh as a user runs them,
-'	on free ports and private folders (in the database tests' collection, so
-'	that its stand-in's MariaDB is not installed while theirs is).
+'	on free web ports and private folders; the stand-in keeps the port that
+'	web.config names (in the database tests' collection, so that its MariaDB
+'	is not installed while theirs is).
 ' **************************************************************************
 <Collection("Database")>
 Public Class HostTests
@@ -13,7 +14,7 @@ Public Class HostTests
     Public Sub New(ByVal objStandIn As StandInFixture)
         m_strHost = IO.Path.Combine(objStandIn.Root, "001_TORMEVEL", "host")
         m_objInfo.UseShellExecute = False
-        For Each strSetting As String In {"TORMEVEL_PORT", "TORMEVEL_FASTCGI_PORT", "SQLSTANDIN_PORT"}
+        For Each strSetting As String In {"TORMEVEL_PORT", "TORMEVEL_FASTCGI_PORT"}
             Dim objListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
             objListener.Start()
             m_objInfo.EnvironmentVariables(strSetting) = CType(objListener.LocalEndpoint, Net.IPEndPoint).Port.ToString
