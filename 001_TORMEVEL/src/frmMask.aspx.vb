@@ -1209,6 +1209,9 @@ Public Class frmMask
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
 
         UnlockRecord()
+        ' As with Back, a file uploaded for the mask left is not saved into the record moved to.
+        clsFileInfo.CleanTempFolder(Application, Session.SessionID)
+        Application.Remove(Session.SessionID)
         MaskPageInfo.MaskObjCollection = Nothing
         MaskPageInfo.LinkTableInfoCollection = Nothing
         MaskPageInfo.PageIndex += 1
@@ -1219,6 +1222,9 @@ Public Class frmMask
     Private Sub btnPrev_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
 
         UnlockRecord()
+        ' As with Back, a file uploaded for the mask left is not saved into the record moved to.
+        clsFileInfo.CleanTempFolder(Application, Session.SessionID)
+        Application.Remove(Session.SessionID)
         MaskPageInfo.MaskObjCollection = Nothing
         MaskPageInfo.LinkTableInfoCollection = Nothing
         MaskPageInfo.PageIndex -= 1

@@ -128,8 +128,11 @@ Public Class MaskLinkTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub UploadLeftWithBackIsNotSavedIntoTheNextRecord()
+    <Theory>
+    <InlineData("btnBack_Click1")>
+    <InlineData("btnNext_Click")>
+    <InlineData("btnPrev_Click")>
+    Public Sub UploadLeftWithBackNextOrPrevIsNotSavedIntoTheNextRecord(ByVal strHandler As String)
         m_objDatabase.ExecuteSQL("INSERT INTO tblEDOC (Name, FileName, Size, Image) VALUES ('Left', 'a.txt', 5, 'AAAAA'), ('Kept', 'b.txt', 5, 'BBBBB')")
         Dim intLeft As Integer = m_objDatabase.ExecuteScalar("SELECT ID FROM tblEDOC WHERE Name = 'Left'")
         Dim intKept As Integer = m_objDatabase.ExecuteScalar("SELECT ID FROM tblEDOC WHERE Name = 'Kept'")
@@ -138,7 +141,7 @@ Public Class MaskLinkTests
             Dim objFileInfo As New clsFileInfo("", "text/plain", 3, 0, "167", Now, "new.txt", "new.txt")
             objFileInfo.FileAndPath = clsFileInfo.SaveTempFileForProfile(objFileInfo, Text.Encoding.ASCII.GetBytes("new"), objPage.Session.SessionID, "0", "167")
             clsFileInfo.AddFileInfoCollectionToApplication(objPage.Application, objPage.Session.SessionID, "167", objFileInfo)
-            PageRequest.Run(objPage, "btnBack_Click1", Nothing, EventArgs.Empty)
+            PageRequest.Run(objPage, strHandler, Nothing, Nothing)
 
             Assert.True(Save(OpenMask(m_objAdmin, "tblEDOC", clsMaskPageInfo.enumMaskType.Modify, intKept, "Name", "Kept renamed", "Image", "5")))
             Assert.Equal("b.txt 5", CStr(m_objDatabase.GetDataTableBySQL("SELECT CONCAT(FileName, ' ', LENGTH(Image)) FROM tblEDOC WHERE ID = " & intKept).Rows(0)(0)))
