@@ -160,6 +160,12 @@ Public Class frmMask
         If MaskPageInfo.MaskType = clsMaskPageInfo.enumMaskType.Modify Then Me.Profile.UnLock_Record(Application, RecordLockKey(PageTable, CurrentID()), Session)
     End Sub
 
+    ''' <summary>Drops the files uploaded in the session and their entry: once saved, or when the mask is left (Back, Next, Prev) so that the next record saved does not take them.</summary>
+    Private Sub DropUploadedFiles()
+        clsFileInfo.CleanTempFolder(Application, Session.SessionID)
+        Application.Remove(Session.SessionID)
+    End Sub
+
     ''' <summary>Releases every record the profile's person holds, as at log off.</summary>
     Public Shared Sub UnlockRecords(ByVal Application As System.Web.HttpApplicationState, ByVal Session As System.Web.SessionState.HttpSessionState, ByVal objProfile As clsProfile)
         If objProfile Is Nothing OrElse objProfile.Person Is Nothing Then Exit Sub
@@ -852,9 +858,7 @@ Public Class frmMask
     Private Sub btnBack_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         UnlockRecord()
-        ' A file uploaded for the mask is not left to the next record saved.
-        clsFileInfo.CleanTempFolder(Application, Session.SessionID)
-        Application.Remove(Session.SessionID)
+        DropUploadedFiles()
         Me.NavigateBack()
 
     End Sub
@@ -964,8 +968,7 @@ Public Class frmMask
                     CreateAuditTrailRecord(eType, intID, If(m_colMaskObjs.Contains("ExternalID"), m_colMaskObjs("ExternalID").ControlValue1.Text, ""), objTransaction)
             End Select
             gobjDatabase.EndTransaction(objTransaction, True)
-            clsFileInfo.CleanTempFolder(Application, Session.SessionID)
-            Application.Remove(Session.SessionID)
+            DropUploadedFiles()
         Catch ex As Exception
             gobjDatabase.EndTransaction(objTransaction, False)
             ShowMessage("The record was not saved: " & ex.Message)
@@ -1209,9 +1212,7 @@ Public Class frmMask
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
 
         UnlockRecord()
-        ' As with Back, a file uploaded for the mask left is not saved into the record moved to.
-        clsFileInfo.CleanTempFolder(Application, Session.SessionID)
-        Application.Remove(Session.SessionID)
+        DropUploadedFiles()
         MaskPageInfo.MaskObjCollection = Nothing
         MaskPageInfo.LinkTableInfoCollection = Nothing
         MaskPageInfo.PageIndex += 1
@@ -1222,9 +1223,7 @@ Public Class frmMask
     Private Sub btnPrev_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
 
         UnlockRecord()
-        ' As with Back, a file uploaded for the mask left is not saved into the record moved to.
-        clsFileInfo.CleanTempFolder(Application, Session.SessionID)
-        Application.Remove(Session.SessionID)
+        DropUploadedFiles()
         MaskPageInfo.MaskObjCollection = Nothing
         MaskPageInfo.LinkTableInfoCollection = Nothing
         MaskPageInfo.PageIndex -= 1
