@@ -253,6 +253,7 @@ Public Class AnimatedProgressBar
             Case enumElementStyle.SLIDER
                 objGraphics.FillRectangle(brush, intPointX, intPointY, intWidth, intHeight)
         End Select
+        brush.Dispose()
     End Sub
 #End Region
 #Region "Controlling Movement"
@@ -354,6 +355,13 @@ Public Class AnimatedProgressBar
 
     Protected Overrides Sub OnEnabledChanged(ByVal e As System.EventArgs)
         cycle.Enabled = Enabled
+        MyBase.OnEnabledChanged(e)
+    End Sub
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' The timer is stopped and released with the control.
+        If disposing Then cycle.Dispose()
+        MyBase.Dispose(disposing)
     End Sub
 #End Region
 End Class
