@@ -471,7 +471,8 @@ Public Class clsAutoNumberFormat
     Next intLoop
 
     ' Date-free formats store the counter, the same as in Validate. Formats with dates call
-    ' Generate again, which again overwrites RollbackValue and draws no counter.
+    ' Generate again, which again overwrites RollbackValue and draws no counter, until a pass
+    ' gives the value the pass before it gave.
     If HasSequenceBeenEntered(strValue) Then
       If IsSequenceAutoNumber() = True Then
         'Call Save for sequences of an auto number.
@@ -488,8 +489,9 @@ Public Class clsAutoNumberFormat
         Else
           objTransaction.SaveObject(Me)
         End If
-      Else
+      ElseIf objMask.Value <> strValue Then
         'Loop around an re-generate
+        objMask.Value = strValue
         Generate(Application, objMask, objTable, objMultipleSequence, objTransaction)
         Exit Sub
       End If

@@ -165,7 +165,8 @@ Implements IDisposable
     objXMLDoc.LoadXml(m_strXML)
 
 
-	' The root starts with no table, and each level passes its own table down unchanged.
+	' The root starts with no table, and each level passes its own table down unchanged; a join
+	' with no table takes the one its foreign key refers to.
 	m_objAdvancedSearch = CreateAdvancedSearch(objXMLDoc.SelectSingleNode("SEARCH"), Nothing)
 
 	' The same root is walked again, this time for "?" variables.
@@ -198,11 +199,13 @@ End Sub
       objTable = objPrevTable
 
 		If objChildComponentNode.Name <> "component" Then
-			' Get the primary and foreign keys for this table join
-			objPrimaryField = objTable.UniqueIdentifierField
         ' uniqueComponentID must be present and numeric. A missing attribute throws
         ' NullReferenceException, and non-numeric text makes CInt throw InvalidCastException.
         objForeignKeyField = New clsField(CInt(objChildComponentNode.Attributes.GetNamedItem("uniqueComponentID").Value))
+        ' With no table passed down, the join is on the table its foreign key refers to.
+        If objTable Is Nothing Then objTable = New clsTable(objForeignKeyField.ForeignTableID, m_objDB, enumTableAccessType.Normal)
+			' Get the primary and foreign keys for this table join
+			objPrimaryField = objTable.UniqueIdentifierField
       End If
     End If
 

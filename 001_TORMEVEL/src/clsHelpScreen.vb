@@ -73,15 +73,15 @@ Public Class clsHelpScreen
 	End Function
 
 	''' <summary>
-	''' This overload looks up the upper-cased request path in a Hashtable. A missing key gives
-	''' Nothing, so the default page is returned.
+	''' This overload looks up the request path, as the one above looks up its address. A missing
+	''' screen gives Nothing, so the default page is returned.
 	''' </summary>
 	Public Shared Function GetHelpFile(ByVal Request As HttpRequest, ByVal Application As HttpApplicationState, ByVal objProfile As clsProfile) As String
-		Dim objHelpScreens As Hashtable
+		Dim objHelpScreens As clsHelpScreenDictionary
 		Dim objHelpScreen As clsHelpScreen
 
-		objHelpScreens = CType(Application("HelpScreens"), Hashtable)
-		objHelpScreen = CType(objHelpScreens(Request.Path.ToUpper), clsHelpScreen)
+		objHelpScreens = CType(Application("HelpScreens"), clsHelpScreenDictionary)
+		objHelpScreen = CType(objHelpScreens.ItemByURL(Request.Path), clsHelpScreen)
 		If objHelpScreen Is Nothing Then
 			Return objProfile.Language.ShortName & "/HelpDefault.htm"
 		Else

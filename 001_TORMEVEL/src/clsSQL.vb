@@ -295,6 +295,8 @@ End Class
       Dim blnMatchFound As Boolean
 
       strTempStackTrace = objException.StackTrace
+      Me.ClassName = If(objException.TargetSite Is Nothing, "", objException.TargetSite.DeclaringType.Name)
+      Me.m_strStackTrace = ""
 
       arrTempStackTrace = strTempStackTrace.Split(vbNewLine)
 
@@ -307,7 +309,7 @@ End Class
 
       For Each strTempStackTraceItem In arrTempStackTrace
 
-        If (strTempStackTraceItem.IndexOf("Collections.Specialized")) Then
+        If strTempStackTraceItem.IndexOf("Collections.Specialized") >= 0 Then
 
           strTempStackTraceItem = strTempStackTraceItem.Replace(vbVerticalTab, "")
 
@@ -426,6 +428,7 @@ End Class
     Public ReadOnly Property [ErrorNumber]() As Integer
       '-------------------------------------------------------------------------------------------------------
       Get
+        If Me.HelpLink Is Nothing OrElse Me.HelpLink.IndexOf(":") < 0 Then Return 0
         Return Me.HelpLink.Split(":")(1)
       End Get
     End Property
@@ -494,7 +497,7 @@ End Class
       arrStackItems = strStack.Split(",")
 
       For Each strStackMember In arrStackItems
-        If strStackMember.IndexOf("ISYS.Yosemite") > -1 AndAlso strStackMember.IndexOf(".js") > -1 Then
+        If strStackMember.IndexOf("ISYS.Yosemite") > -1 AndAlso strStackMember.IndexOf(".js") > -1 AndAlso strStackMember.IndexOf(".aspx") > -1 Then
           Return strStackMember.Substring(0, strStackMember.LastIndexOf(".aspx") + 5).Replace("Stack:", "")
         End If
       Next
@@ -507,7 +510,7 @@ End Class
       arrStackItems = strStack.Split(",")
 
       For Each strStackMember In arrStackItems
-        If strStackMember.IndexOf("ISYS.Yosemite") > -1 AndAlso strStackMember.IndexOf(".js") > -1 Then
+        If strStackMember.IndexOf("ISYS.Yosemite") > -1 AndAlso strStackMember.IndexOf(".js") > -1 AndAlso strStackMember.IndexOf(".aspx") > -1 Then
           Return (strStackMember.Substring(strStackMember.LastIndexOf(".aspx") + 6)).Trim
         End If
       Next

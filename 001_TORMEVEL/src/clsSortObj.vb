@@ -137,7 +137,7 @@ Public Class clsSortObj
 				"	(SELECT ROWNUM as rn FROM tsubSort 	WHERE ROWNUM<=" & TORMEVEL.kintSortLimit & ") sn" & vbCrLf & _
 				"	WHERE NOT EXISTS " & vbCrLf & _
 				"	(SELECT s.fmsort	FROM tsubSort s WHERE fiSort = 1" & vbCrLf & _
-				"	AND s.fmsort = tfmField.fmField )" & vbCrLf & _
+				"	AND s.fmsort = tfmField.fmField AND s.fiProfileID = ss.fiProfileID )" & vbCrLf & _
 				"	AND ss.fmsort = tfmField.fmField " & vbCrLf & _
 				"	AND tfmField.fitableID = ?  " & vbCrLf & _
 				"	AND ss.fiProfileID = ?  " & vbCrLf & _
@@ -169,7 +169,7 @@ Public Class clsSortObj
 				"  (SELECT ROWNUM as rn FROM tsubSearchSort WHERE ROWNUM<=" & TORMEVEL.kintSortLimit & ") sn" & vbCrLf & _
 				"	WHERE NOT EXISTS " & vbCrLf & _
 				"	(SELECT s.fmsort	FROM tsubSearchSort s WHERE fiSort = 1" & vbCrLf & _
-				"	AND s.fmsort = tfmField.fmField )" & vbCrLf & _
+				"	AND s.fmsort = tfmField.fmField AND s.fiProfileID = ss.fiProfileID )" & vbCrLf & _
 				"	AND ss.fmsort = tfmField.fmField " & vbCrLf & _
 				"	AND ss.fmsearchfield = ?" & vbCrLf & _
 				"	AND ss.fiProfileID = ?" & vbCrLf & _

@@ -446,7 +446,7 @@ Public Class clsTableLinkInfo
 	End Function
 
 	''' <summary>
-	''' Loads LinkValues for this link, replacing any earlier table. When
+	''' Loads LinkValues for this link, adding to the rows already there. When
 	''' ForeignLinkField.SourceTable has a name, the rows come from the link table joined to
 	''' that source table, each copied into a new row marked NewLink. Otherwise the fetched rows
 	''' are used as they are. Rows are disabled when their link or display field is fixed. When
@@ -533,7 +533,7 @@ Public Class clsTableLinkInfo
 			.Parameters.Clear()
 
 			If Me.ForeignLinkField.SourceTable.Name <> "" Then
-				.Parameters.Add(.MakeParameter(New OleDbParameter, "intTypeID", intID))
+				.Parameters.Add(.MakeParameter(New OleDbParameter, "intTypeID", Me.ForeignLinkField.TypeID))
 				.Parameters.Add(.MakeParameter(New OleDbParameter, "primeID", Me.ID))
 			Else
 				.Parameters.Add(.MakeParameter(New OleDbParameter, "intTypeID", Me.ForeignLinkField.TypeID))
@@ -688,9 +688,9 @@ Public Class clsTableLinkInfo
 
 			End If
 
-			' Replaces LinkValues but leaves the ID tables untouched, so call
-			' CreateIDCollection afterwards to refile the rows.
-			Me.m_dtLinkValues = dt
+			' Adds the rows to LinkValues (becomes it when there is none yet) but leaves the ID
+			' tables untouched, so call CreateIDCollection afterwards to refile the rows.
+			If Me.m_dtLinkValues Is Nothing Then Me.m_dtLinkValues = dt Else Me.m_dtLinkValues.Merge(dt)
 
 		End With
 	End Sub
@@ -729,10 +729,9 @@ Public Class clsTableLinkInfo
 	End Sub
 
 	''' <summary>
-	''' Rebuilds LinkValues from the four ID tables in turn. Inserted IDs load as NewLink with
-	''' stored links looked up. Deleted load as Deleted, existing as Unchanged, and temp
-	''' inserted as NewLink, these last three with blnExists True. Each table is emptied as it
-	''' is replayed.
+	''' Rebuilds LinkValues from the four ID tables in turn. Inserted IDs load as NewLink,
+	''' deleted as Deleted and existing as Unchanged, with stored links looked up; temp inserted
+	''' load as NewLink with blnExists True. Each table is emptied as it is replayed.
 	''' </summary>
 	Public Sub UpdateDataTable()
 		'--- assume that this routine will be called in menu action when we want to 
@@ -772,7 +771,7 @@ Public Class clsTableLinkInfo
 			For Each deTemp In arr
 				strKey = CStr(deTemp)
 				Me.m_colDeletedLinkIDs.Remove(strKey)
-				CreateDataTable(CInt(strKey), True, clsTableLinkInfo.enumLinkStatus.Deleted)
+				CreateDataTable(CInt(strKey), False, clsTableLinkInfo.enumLinkStatus.Deleted)
 			Next
 		End If
 
@@ -784,7 +783,7 @@ Public Class clsTableLinkInfo
 			For Each deTemp In arr
 				strKey = CStr(deTemp)
 				Me.m_colExistingLinkIDs.Remove(strKey)
-				CreateDataTable(CInt(strKey), True, clsTableLinkInfo.enumLinkStatus.Unchanged)
+				CreateDataTable(CInt(strKey), False, clsTableLinkInfo.enumLinkStatus.Unchanged)
 			Next
 		End If
 

@@ -38,22 +38,24 @@ Public Class clsTransaction
 #Region "Class Interface Implementation"
 	''' <summary>
 	''' Disposal always commits and never rolls back. It then disposes the transaction and
-	''' closes the connection, in that order.
+	''' closes the connection, in that order, also when the commit throws.
 	''' </summary>
 	Public Sub Dispose() Implements IDisposable.Dispose
-		' Commit the Transaction
-		If (TypeOf Me.m_objTransaction Is SqlClient.SqlTransaction) Then
-			CType(Me.m_objTransaction, SqlClient.SqlTransaction).Commit()
-		Else
-			' Any transaction that is not a SqlTransaction is cast to OracleTransaction.
-			' Another provider's type throws InvalidCastException, and a Nothing transaction
-			' throws on Commit.
-			CType(Me.m_objTransaction, Oracle.DataAccess.Client.OracleTransaction).Commit()
-		End If
-
-		' Dispose of the Transaction and Close the Connection
-		Me.m_objTransaction.Dispose()
-		Me.m_objConnection.Close()
+		Try
+			' Commit the Transaction
+			If (TypeOf Me.m_objTransaction Is SqlClient.SqlTransaction) Then
+				CType(Me.m_objTransaction, SqlClient.SqlTransaction).Commit()
+			Else
+				' Any transaction that is not a SqlTransaction is cast to OracleTransaction.
+				' Another provider's type throws InvalidCastException, and a Nothing transaction
+				' throws on Commit.
+				CType(Me.m_objTransaction, Oracle.DataAccess.Client.OracleTransaction).Commit()
+			End If
+		Finally
+			' Dispose of the Transaction and Close the Connection
+			Me.m_objTransaction.Dispose()
+			Me.m_objConnection.Close()
+		End Try
 	End Sub
 #End Region
 

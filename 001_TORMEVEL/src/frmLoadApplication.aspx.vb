@@ -133,7 +133,7 @@ Public Class frmLoadApplication
 
         ElseIf pintUploadLimit > 0 Then
             '// write the uploadLimit to the AppVariables collection in the app object
-            colVariables.Item(CStr(gdatNow)) = CStr(pintUploadLimit)
+            colVariables.Item("uploadLimit") = CStr(pintUploadLimit)
         End If
 
         ' Runs last, after the variables, tables, views, user functions and help have all been

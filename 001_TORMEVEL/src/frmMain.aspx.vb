@@ -246,7 +246,7 @@ Public Class clsFormMain
 						' replace first occurrence only of a 2-level or greater up path
 						intHrefPeriodSlashInc = clsString.ReplacePatternFirstOccurrence(strHREF, intHrefPeriodSlashCount, _
 						  "../", intHrefPeriodSlashInc - 1, "./", 1)
-						strHREF = .Cells(0).Text
+						.Cells(0).Text = strHREF
 						' Adding 3, the length of "../", moves the next search past the
 						' pattern just handled.
 						intHrefPeriodSlashInc += 3

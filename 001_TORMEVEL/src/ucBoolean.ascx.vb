@@ -34,6 +34,8 @@ Public Class ucBoolean
         End Get
         Set(ByVal Value As Boolean)
             m_blnValue = Value
+            radYes.Checked = Value
+            radNo.Checked = Not Value
         End Set
     End Property
 

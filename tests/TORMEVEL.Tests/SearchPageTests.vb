@@ -71,19 +71,22 @@ Public Class SearchPageTests
     Public Sub SavedBooleanSearchListsTheRowsItsXMLSelects()
         ' Groups named exactly AND and OR: the code (field 133) is not BQ9, and it is BQ1 or the name (132) is Bool Q2.
         m_objDatabase.ExecuteSQL("INSERT INTO Location (ID, Name, Code) VALUES (73, 'Bool Q1', 'BQ1'), (74, 'Bool Q2', 'BQ2'), (75, 'Other Q2', 'BQ2')")
-        m_objDatabase.ExecuteByValues("INSERT INTO SavedSearch (Name, TableID, ProfileID, SearchType, SearchXML) VALUES ('Q search', @p0, 1, @p1, @p2)", New Object() { _
-         CInt(m_objDatabase.ExecuteScalar("SELECT ID FROM `Table` WHERE Name = 'Location'")), CInt(frmMask.enumSavedSearchType.BOOLEAN), "<SEARCH><AND><SEARCH id=""133"" operator=""4"">'BQ9'</SEARCH>" & _
-         "<OR><SEARCH id=""133"" operator=""0"">'BQ1'</SEARCH><SEARCH id=""132"" operator=""0"">'Bool Q2'</SEARCH></OR></AND></SEARCH>"}, Nothing)
+        Const cCONDITIONS As String = "<SEARCH id=""133"" operator=""4"">'BQ9'</SEARCH><OR><SEARCH id=""133"" operator=""0"">'BQ1'</SEARCH><SEARCH id=""132"" operator=""0"">'Bool Q2'</SEARCH></OR>"
         Dim objSession As SessionState.IHttpSessionState = Nothing
         Try
-            Dim objPage As frmSearch = OpenSearch(objSession, "Location", clsProfile.Login("admin", "tormevel", m_objDatabase))
-            Dim cboSavedSearch As WebControls.DropDownList = CType(GetControl(objPage, "cboSavedSearch"), WebControls.DropDownList)
-            cboSavedSearch.Items.Add(CStr(m_objDatabase.ExecuteScalar("SELECT MAX(ID) FROM SavedSearch WHERE Name = 'Q search'")))
-            Assert.Equal("/frmSearch.aspx", PageRequest.Run(objPage, "btnLoadSearch_Click", Nothing, EventArgs.Empty))
+            ' The same conditions, once in a group that also joins the people of a location (Person.LocationID, field 128).
+            For Each strXML As String In {"<SEARCH><AND>" & cCONDITIONS & "</AND></SEARCH>", "<SEARCH><AND><relatedComponent uniqueComponentID=""128"" />" & cCONDITIONS & "</AND></SEARCH>"}
+                m_objDatabase.ExecuteByValues("INSERT INTO SavedSearch (Name, TableID, ProfileID, SearchType, SearchXML) VALUES ('Q search', @p0, 1, @p1, @p2)", New Object() { _
+                 CInt(m_objDatabase.ExecuteScalar("SELECT ID FROM `Table` WHERE Name = 'Location'")), CInt(frmMask.enumSavedSearchType.BOOLEAN), strXML}, Nothing)
+                Dim objPage As frmSearch = OpenSearch(objSession, "Location", clsProfile.Login("admin", "tormevel", m_objDatabase))
+                Dim cboSavedSearch As WebControls.DropDownList = CType(GetControl(objPage, "cboSavedSearch"), WebControls.DropDownList)
+                cboSavedSearch.Items.Add(CStr(m_objDatabase.ExecuteScalar("SELECT MAX(ID) FROM SavedSearch WHERE Name = 'Q search'")))
+                Assert.Equal("/frmSearch.aspx", PageRequest.Run(objPage, "btnLoadSearch_Click", Nothing, EventArgs.Empty))
 
-            objPage = OpenSearch(objSession, "Location", clsProfile.Login("admin", "tormevel", m_objDatabase))
-            PageRequest.Run(objPage, "btnFind_Click", Nothing, EventArgs.Empty)
-            Assert.Equal({"73", "74"}, ListedIDs(objPage))
+                objPage = OpenSearch(objSession, "Location", clsProfile.Login("admin", "tormevel", m_objDatabase))
+                PageRequest.Run(objPage, "btnFind_Click", Nothing, EventArgs.Empty)
+                Assert.Equal({"73", "74"}, ListedIDs(objPage))
+            Next
         Finally
             HttpContext.Current = Nothing
         End Try
