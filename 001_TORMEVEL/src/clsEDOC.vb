@@ -108,7 +108,7 @@ Public Class clsEDOC
 
 			Dim lngSize, lngBufferSize, lngStartByte As Long
 			Dim lbytOutByte(99) As Byte
-			Dim lstrmData As New System.IO.FileStream(strFile, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write)
+			Dim lstrmData As New System.IO.FileStream(strFile, System.IO.FileMode.Create, System.IO.FileAccess.Write)
 
 			loRdr.Read()
 			lngSize = 0

@@ -107,7 +107,7 @@ Friend Class clsEncryption
 
 
     Dim byt As Byte
-    Dim bytNew As Byte
+    Dim bytNew As Integer
 
     Dim w As Integer
     Dim intAdj As Integer = 189
@@ -146,7 +146,7 @@ Friend Class clsEncryption
         bytNew = 0
       End If
 
-      arrStrBytes.SetValue(bytNew, w)
+      arrStrBytes.SetValue(CByte(bytNew), w)
     Next
 
     Return ASCIIEncoding.ASCII.GetString(arrStrBytes)
@@ -168,7 +168,7 @@ Friend Class clsEncryption
 
 
     Dim byt As Byte
-    Dim bytNew As Byte
+    Dim bytNew As Integer
 
     Dim w As Integer
     Dim intAdj As Integer = 187
@@ -207,7 +207,7 @@ Friend Class clsEncryption
         bytNew = 0
       End If
 
-      arrStrBytes.SetValue(bytNew, w)
+      arrStrBytes.SetValue(CByte(bytNew), w)
     Next
 
     Return ASCIIEncoding.ASCII.GetString(arrStrBytes)

@@ -208,15 +208,21 @@ Public Class clsFileInfo
 
     Dim colFileInfos As clsFileInfoCollection
 
-    colFileInfos = CType(Application.Item(strSessionID), clsFileInfoCollection)
+    ' The read, change and write are one step for the whole application.
+    Application.Lock()
+    Try
+      colFileInfos = CType(Application.Item(strSessionID), clsFileInfoCollection)
 
-    If colFileInfos Is Nothing Then
-      colFileInfos = New clsFileInfoCollection
-    End If
+      If colFileInfos Is Nothing Then
+        colFileInfos = New clsFileInfoCollection
+      End If
 
-    colFileInfos.Add(objFileInfo, strFieldID)
+      colFileInfos.Add(objFileInfo, strFieldID)
 
-    Application.Item(strSessionID) = colFileInfos
+      Application.Item(strSessionID) = colFileInfos
+    Finally
+      Application.UnLock()
+    End Try
 
 
   End Sub

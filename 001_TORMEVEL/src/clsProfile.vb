@@ -335,23 +335,29 @@ Public Class clsProfile
 		Dim strKey As String
 		Dim lngPersonId As Integer
 
-		'check that is has not already been locked
-		lngPersonId = intConvToInt(Application.Contents(strRecordLockKey))
-		' Any positive stored ID means the record is held, even by this same person; a value that
-		' converts to zero or less counts as free.
-		If lngPersonId > 0 Then
-			Return False
-		Else
-			'Stores the person as the lock holder
-			Application.Contents(strRecordLockKey) = m_objPerson.ID
+		' The check and the taking of the lock are one step for the whole application.
+		Application.Lock()
+		Try
+			'check that is has not already been locked
+			lngPersonId = intConvToInt(Application.Contents(strRecordLockKey))
+			' Any positive stored ID means the record is held, even by this same person; a value that
+			' converts to zero or less counts as free.
+			If lngPersonId > 0 Then
+				Return False
+			Else
+				'Stores the person as the lock holder
+				Application.Contents(strRecordLockKey) = m_objPerson.ID
 
-			'stores the lock record
-			strKey = strNewGuid()
-			Application.Contents(strKey) = objLock
+				'stores the lock record
+				strKey = strNewGuid()
+				Application.Contents(strKey) = objLock
 
-			'Link the key between session and Application
-			Session("RecordLockKey") = strKey
-		End If
+				'Link the key between session and Application
+				Session("RecordLockKey") = strKey
+			End If
+		Finally
+			Application.UnLock()
+		End Try
 
 		Return True
 

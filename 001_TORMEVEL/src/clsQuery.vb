@@ -456,15 +456,17 @@ Public Class clsQuery
             ' field check.
             If Not blnColonUsed Then
                 ' m_colHashTable lists tables already joined, so each table gets at most one
-                ' join node per query. The indexer returns Nothing for a missing key.
-                If Not m_colHashTable Is Nothing AndAlso m_colHashTable(strTable) Is Nothing Then
+                ' join node per query. The indexer returns Nothing for a missing key; with no
+                ' database there is no table name, and nothing to join.
+                If Not m_colHashTable Is Nothing AndAlso strTable IsNot Nothing AndAlso m_colHashTable(strTable) Is Nothing Then
                     'the table isn't in the collection, attempt to join it
                     'add a new Field Object
                     m_colHashTable.Add(strTable, strTable)
                     If Not m_objDB Is Nothing Then
                         Dim objTable As clsTable = m_objDB.TableInfo.Tables(strTable)
                         Dim aobjTableRelationship As clsFieldLink() = m_objDB.FindRelationship(objTable.Name, strTableRef, True)
-                        Dim objFieldLink As clsFieldLink = aobjTableRelationship(0)
+                        ' A table with no relationship to the base table gets its node without one.
+                        Dim objFieldLink As clsFieldLink = If(aobjTableRelationship.Length = 0, Nothing, aobjTableRelationship(0))
                         Dim objNode As XmlNode = CreateTableNode(objXMLDoc, objValueRoot, strField, strTable, objFieldLink, strTableRef)
                         objGroupRoot.AppendChild(objNode)
                     End If
@@ -475,12 +477,12 @@ Public Class clsQuery
             If m_objDB IsNot Nothing Then
                 Dim objField As clsField = m_objDB.TableInfo.Tables(strTable).Fields(strField)
 
-                ' PAGEOFFSET passes even when the table has no such field. Any other unknown
-                ' field throws and ends BreakDownQuery.
+                ' PAGEOFFSET passes even when the table has no such field, with no variable node.
+                ' Any other unknown field throws and ends BreakDownQuery.
                 Dim blnPageOffset As Boolean = (strField = "PAGEOFFSET")
                 If objField IsNot Nothing OrElse _
                     blnPageOffset = True Then
-                    CreateVariableNode(objDoc, objDoc, strField, m_objDB.TableInfo.Tables(strTable), objField)
+                    If objField IsNot Nothing Then CreateVariableNode(objDoc, objDoc, strField, m_objDB.TableInfo.Tables(strTable), objField)
                     m_blnHasVariables = True
                 Else
                     Throw (New Exception("Field " & strField & " is not a valid Field"))

@@ -109,7 +109,7 @@ Public Class clsTableLink
 	''' release.
 	''' </summary>
 	Public Overridable Overloads Sub Dispose() Implements IDisposable.Dispose
-		Me.m_objCaption.Dispose()
+		If Me.m_objCaption IsNot Nothing Then Me.m_objCaption.Dispose()
 	End Sub
 #End Region
 
@@ -153,6 +153,8 @@ Public Class clsTableLink
 						' both give "3". How a repeated key is handled depends on
 						' clsTableLinkDictionary.
 						colTableLinks.Add(Math.Abs(objTableLink.SortOrder).ToString, objTableLink)
+					Else
+						objTableLink.Dispose()
 					End If
 
 				Next

@@ -298,6 +298,7 @@ Public Class ucLinkTable
         ' An unset or empty view skips DataBind, leaving the grid as it was.
         If Not Me.m_objDataView Is Nothing AndAlso Me.m_objDataView.Count > 0 Then
             intNumPages = ((Me.m_objDataView.Count - 1) \ Me.dgLT_List.PageSize)
+            Me.EnableDisableTableNavigation()
             Me.dgLT_List.DataBind()
         End If
     End Sub

@@ -128,6 +128,35 @@ Public Class MaskLinkTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub LinkListPagesShowTheirNumberAndButtons()
+        m_objDatabase.ExecuteSQL("INSERT INTO Person (Name) VALUES ('Many Links')")
+        Dim intPerson As Integer = m_objDatabase.ExecuteScalar("SELECT ID FROM Person WHERE Name = 'Many Links'")
+        m_objDatabase.ExecuteSQL("INSERT INTO MetadataProfile (ID, Name) VALUES (181, 'Paged 1'), (182, 'Paged 2'), (183, 'Paged 3'), (184, 'Paged 4'), (185, 'Paged 5'), (186, 'Paged 6')")
+        m_objDatabase.ExecuteSQL("INSERT INTO LinkPersonMetadataProfile (ID, PersonID, MetadataProfileID) SELECT ID, " & intPerson & ", ID FROM MetadataProfile WHERE Name LIKE 'Paged _'")
+        Try
+            Dim objPage As frmMask = OpenMask(m_objAdmin, "Person", clsMaskPageInfo.enumMaskType.View, intPerson)
+            Dim objList As New ucLinkTable With {.ID = "lt172", .PageBase = objPage, .TableLinkInfo = LinkInfo(objPage)}
+            ' The list's controls as its markup makes them (the grid without its templates' handlers).
+            GetType(ucLinkTable).GetField("_dgLT_List", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(objList, New WebControls.DataGrid With {.AllowPaging = True, .PageSize = 5})
+            For Each strButton As String In {"btnFirst", "btnPrev", "btnNext", "btnLast"}
+                GetType(ucLinkTable).GetProperty(strButton, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(objList, New WebControls.ImageButton, Nothing)
+            Next
+            Dim lblPage As New HtmlControls.HtmlGenericControl
+            GetType(ucLinkTable).GetProperty("lblPageDisplay", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(objList, lblPage, Nothing)
+            Dim IsEnabled As Func(Of String, Boolean) = Function(strButton) CType(GetType(ucLinkTable).GetProperty(strButton, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(objList, Nothing), WebControls.ImageButton).Enabled
+            objList.BindDataGrid()
+            Assert.Equal("1 of 2", lblPage.InnerText)
+
+            ' Next shows the second page's number, and only the buttons that lead back.
+            GetType(ucLinkTable).GetMethod("btnNext_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objList, New Object() {Nothing, Nothing})
+            Assert.Equal("2 of 2", lblPage.InnerText)
+            Assert.Equal({True, True, False, False}, {"btnFirst", "btnPrev", "btnNext", "btnLast"}.Select(IsEnabled).ToArray())
+        Finally
+            HttpContext.Current = Nothing
+        End Try
+    End Sub
+
     <Theory>
     <InlineData("btnBack_Click1")>
     <InlineData("btnNext_Click")>

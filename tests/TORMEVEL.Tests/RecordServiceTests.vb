@@ -121,6 +121,10 @@ Public Class RecordServiceTests
         Assert.Equal({"PLACE=Location.Name", "TAG=Location.Code"}, objSearch.LoadVariables("place = Location.Name,tag = Location.Code, Code = AR", strException, "Location", intAdmin).Cast(Of String).OrderBy(Function(strVariable) strVariable))
         Assert.False(objSearch.CheckSyntax("place = Nope, Code = AR", strException, strXML, blnHasVariables, "Location", intAdmin))
         Assert.Equal("Field Nope is not a valid Field", strException)
+        ' The page offset passes with no such field, and a table with no link to the base table is listed without one.
+        Assert.True(objSearch.CheckSyntax("page = PAGEOFFSET, Code = AR", strException, strXML, blnHasVariables, "Location", intAdmin), strException)
+        Assert.True(objSearch.CheckSyntax("setting = SystemVariable.Name, Code = AR", strException, strXML, blnHasVariables, "Location", intAdmin), strException)
+        Assert.Contains("<Name TABLE=""SystemVariable"" TABLEREF=""Location"" />", strXML)
 
         Dim intID As Integer = 0
         Const cSEARCH As String = "<SEARCH><SEARCH id=""133"" operator=""0"">'AR'</SEARCH></SEARCH>"
