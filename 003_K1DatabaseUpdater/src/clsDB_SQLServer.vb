@@ -93,11 +93,11 @@ Public Class clsDB_SQLServer
 
 			strSQL = "sp_RENAME '" & strTable.Replace("'", "''") & "', 'OLD_" & strTable.Replace("'", "''") & "'"
 			m_objK1DB.ExecuteSQL(strSQL)
-
-			' Enable all constraints
-			m_objK1DB.ExecuteSQL("exec sp_MSforeachtable ""ALTER TABLE ? CHECK CONSTRAINT all""")
 		Catch objException As Exception
 			strMessage = objException.Message
+		Finally
+			' Enable all constraints, also when the renaming failed
+			m_objK1DB.ExecuteSQL("exec sp_MSforeachtable ""ALTER TABLE ? CHECK CONSTRAINT all""")
 		End Try
 	End Sub
 

@@ -138,9 +138,9 @@ Class clsEncryption
             ' Pads and writes the last block. Without it outStream lacks the final block. It may
             ' be called only once per CryptoStream.
             objCryptoStream.FlushFinalBlock()
-            Return objMemoryStream
+            Return outStream
         Catch
-
+            Throw
         Finally
 
             'dispose of the object
@@ -177,10 +177,10 @@ Class clsEncryption
             End While
 
             objCryptoStream.FlushFinalBlock()
-            Return objMemoryStream
+            Return outStream
 
         Catch
-
+            Throw
         Finally
 
             'Dispose of the object

@@ -18,7 +18,7 @@ Class clsScriptFromFile
         Dim strFilePath As String = AppPath()
 
         'Find the first instance of the scripts directory in the path/ if it is somewhere in the installed dir then reduce the path to this point.
-        strFilePath = Left(strFilePath, Math.Max(InStr(strFilePath, m_strScriptPath) - 1, 0))
+        If InStr(strFilePath, m_strScriptPath) > 0 Then strFilePath = Left(strFilePath, InStr(strFilePath, m_strScriptPath) - 1) Else strFilePath = ProperPath(strFilePath)
 
         ' Example: "C:\App\" becomes "C:\App\Scripts\Version3\".
         strFilePath &= m_strVersionFolder & intVersion.ToString & "\"         'Build path using App.Path & folder name & version

@@ -108,11 +108,11 @@ Public Class clsUpdateInfo
 
 	Public Shared Function ResolveConflicts(ByVal objDB As clsDB, ByVal colVersions As clsVersionCollection, ByVal arrProblemVersions As Hashtable) As String
 		Dim colStrings As Hashtable
-		Dim intKey As Integer
+		Dim strKey As String
 		Dim objVersion As clsVersionUpdate
 
-		For Each intKey In arrProblemVersions.Keys
-			objVersion = CType(arrProblemVersions(intKey), clsVersionUpdate)
+		For Each strKey In arrProblemVersions.Keys
+			objVersion = CType(arrProblemVersions(strKey), clsVersionUpdate)
 			colStrings = colVersions.GetStrings(objVersion.Version)
 			If colStrings Is Nothing Then
 				Continue For

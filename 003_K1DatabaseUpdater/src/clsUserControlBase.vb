@@ -87,6 +87,7 @@ Public Class clsUserControlBase
 
 		Me.m_objMainForm = Nothing
 		Me.m_objStep = Nothing
+		MyBase.Dispose(Disposing)
 
 	End Sub
 

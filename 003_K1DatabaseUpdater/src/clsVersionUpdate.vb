@@ -87,9 +87,9 @@ Public Class clsVersionUpdate
     ''' </summary>
     Public Function BuildAllStoredProcedures(ByVal objDB As clsDB, ByVal blnDropOnly As Boolean) As ArrayList
         Dim colScripts As New ArrayList
-        ' Where clsScriptFromFile looks: the program's folder up to its Scripts folder, else the current one.
+        ' Where clsScriptFromFile looks: the program's folder, up to its Scripts folder when it lies in one.
         Dim strBase As String = AppPath()
-        strBase = If(strBase.IndexOf("Scripts") >= 0, strBase.Substring(0, strBase.IndexOf("Scripts")), "")
+        strBase = If(strBase.IndexOf("Scripts") >= 0, strBase.Substring(0, strBase.IndexOf("Scripts")), strBase)
         Dim strFolder As String = IO.Path.Combine(strBase, "Scripts", "Version" & m_intVersion, If(objDB.DBType = DBTypeEnum.MSSQLServer, "SQLServer", "Oracle"))
         If Not IO.Directory.Exists(strFolder) Then Return colScripts
         For Each strFile As String In IO.Directory.GetFiles(strFolder, "SP_*.sql").OrderBy(Function(s) s)

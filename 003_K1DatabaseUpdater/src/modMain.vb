@@ -194,7 +194,7 @@ Module modMain
         If objDB.DBType = DBTypeEnum.MSSQLServer Then
             ' In the SQL Server catalog, type 'TR' marks a trigger and uid 1 is dbo. ExecuteScalar
             ' returns only the first column of the first row.
-            strSQL = "SELECT info FROM sysobjects JOIN syscomments ON sysobjects.id = syscomments.id WHERE type='TR' and uid='1' and name LIKE 'v%Audit%'"
+            strSQL = "SELECT text FROM sysobjects JOIN syscomments ON sysobjects.id = syscomments.id WHERE type='TR' and uid='1' and name LIKE 'v%Audit%'"
 
 
 
@@ -235,7 +235,7 @@ Module modMain
                     .Structure = CType(objDictMaskBase(.TypeAbbr), clsMask).Structure
                 Else
                     .Structure = strMask.Substring(3, .MaskID - 3)
-
+                    objDictMaskBase.Add(.TypeAbbr, objNewMask)
                 End If
             End With
 

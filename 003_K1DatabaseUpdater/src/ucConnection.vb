@@ -363,14 +363,13 @@ Public Class ucConnection
 
         If Me.RunSQLFile(strPath, blnSilentMode) = False Then Return False
 
-        If Me.RunSQLFile(strPath, blnSilentMode) = False Then Return False
-
       End If
 
       Return True
 
     Else
 
+      objDB.Dispose()
       Return False
 
     End If

@@ -72,8 +72,9 @@ Partial Public Class ucLogin
                 End If
             End If
         Catch objException As OleDb.OleDbException
-            ' Nothing converts to False for a Boolean, so a database error fails validation
-            ' without a message.
+            ' Nothing converts to False for a Boolean, so a database error fails validation,
+            ' with its message.
+            MsgBox(objException.Message, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Cyranix Seldelix")
             Return Nothing
         End Try
         Return True

@@ -57,7 +57,7 @@ Friend Class ucTitleBar
 		Set(ByVal Value As Boolean)
 			m_blnUseMinimize = Value
 			picMinimize.Visible = Value
-			If Not Value And Not m_blnUseMaximize And Not m_blnUseExit Then panControl.Visible = False
+			panControl.Visible = Value Or m_blnUseMaximize Or m_blnUseExit
 		End Set
 	End Property
 
@@ -68,7 +68,7 @@ Friend Class ucTitleBar
 		End Get
 		Set(ByVal Value As Boolean)
 			m_blnUseMaximize = Value
-			If Not Value And Not m_blnUseMinimize And Not m_blnUseExit Then panControl.Visible = False
+			panControl.Visible = Value Or m_blnUseMinimize Or m_blnUseExit
 		End Set
 	End Property
 
@@ -90,7 +90,8 @@ Friend Class ucTitleBar
 		End Get
 		Set(ByVal Value As Boolean)
 			m_blnUseExit = Value
-			If Not Value And Not m_blnUseMinimize And Not m_blnUseMaximize Then panControl.Visible = False
+			picClose.Visible = Value
+			panControl.Visible = Value Or m_blnUseMinimize Or m_blnUseMaximize
 		End Set
 	End Property
 
@@ -229,7 +230,9 @@ Friend Class ucTitleBar
 		Dim graph As Graphics = e.Graphics
 
 		' Create bottom border
-		graph.DrawLine(New Pen(FromArgb(8, 97, 0), 3), 0, Me.Height - 2, Me.Width, Me.Height - 2)
+		Using objPen As New Pen(FromArgb(8, 97, 0), 3)
+			graph.DrawLine(objPen, 0, Me.Height - 2, Me.Width, Me.Height - 2)
+		End Using
 
 	End Sub
 

@@ -59,8 +59,8 @@ Partial Public Class ucURL
     End Function
 
     ''' <summary>
-    ''' objDRMWS is ByRef so the caller gets the new proxy. If construction throws, it keeps its
-    ''' previous value.
+    ''' objDRMWS is ByRef so the caller gets the new proxy. If construction throws, the caller
+    ''' gets the exception.
     ''' </summary>
     Public Shared Sub CreateWebServiceObject(ByRef objDRMWS As K1DRM.DRMWse, ByVal strURL As String)
         Try
@@ -80,6 +80,7 @@ Partial Public Class ucURL
             objDRMWS.RequestSoapContext.Attachments.Add(New Microsoft.Web.Services2.Attachments.Attachment("text/plain", New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(TORMEVEL.WebService.clsWebServiceBase.WebServiceClients.cDRM))))
 
         Catch objException As Exception
+            Throw
         End Try
 
     End Sub

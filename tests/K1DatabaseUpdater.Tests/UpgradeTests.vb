@@ -115,6 +115,14 @@ Public Class UpgradeTests
         Assert.True(Upgrade(strMessage), strMessage)
         Assert.Equal("kept", Scalar("SELECT Note FROM OLD_ELearningCourseVersion"))
         Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM ELearningCourseVersion WHERE CourseID IS NOT NULL")))
+
+        ' A renaming that fails says why, and leaves the tables' constraints checked again.
+        Dim objDB As clsDB_SQLServer = ConnectedDB()
+        SqlClient.SqlConnection.ClearAllPools()
+        Dim strFailed As String = Nothing
+        objDB.RenameTable("NoSuchTable", strFailed)
+        Assert.NotNull(strFailed)
+        Assert.Equal(1, CInt(objDB.K1DB.GetDataTableBySQL("SELECT @@FOREIGN_KEY_CHECKS").Rows(0)(0)))
     End Sub
 
     <Fact>
