@@ -112,8 +112,6 @@ Class clsEncryption
 
         Try
 
-            Dim objMemoryStream As System.IO.MemoryStream = New MemoryStream()
-
             objCryptoStream = New CryptoStream(outStream, objRijndaelEncrypt, CryptoStreamMode.Write)
 
             ' New Byte(n) {} gives n + 1 elements, e.g. 8193 for the default size. Read never
@@ -157,8 +155,6 @@ Class clsEncryption
         Dim objCryptoStream As CryptoStream
 
         Try
-
-            Dim objMemoryStream As System.IO.MemoryStream = New MemoryStream()
 
             objCryptoStream = New CryptoStream(outStream, objRijndaelDecrypt, CryptoStreamMode.Write)
 
