@@ -195,7 +195,7 @@ Public Class AnimatedProgressBar
             ' The active circle or square is drawn 2 px out on each side and 4 px larger, so it
             ' stays centred on its cell.
             If i = currentActiveItem AndAlso ShapeToDraw <> enumElementStyle.SLIDER Then
-                DrawShape(graphics, m_eShapeToDraw, intXPosition - 2, intYPosition - 2, m_intShapeWidth + 4, Me.ForeColor)
+                DrawShape(graphics, m_eShapeToDraw, intXPosition - SIZE_INCR, intYPosition - SIZE_INCR, m_intShapeWidth + 2 * SIZE_INCR, Me.ForeColor)
             Else
                 If i = currentActiveItem Then
                     DrawShape(graphics, m_eShapeToDraw, intXPosition, intYPosition, m_intShapeWidth, m_intShapeHeight, Me.ForeColor)
@@ -305,11 +305,11 @@ Public Class AnimatedProgressBar
 
         ' The rectangle grows by 2 px on each side so that it covers the enlarged active shape
         ' drawn in OnPaint.
-        objTempRect.X = objTempPoint.X - 2
-        objTempRect.Y = objTempPoint.Y - 2
+        objTempRect.X = objTempPoint.X - SIZE_INCR
+        objTempRect.Y = objTempPoint.Y - SIZE_INCR
 
-        objTempRect.Width = Me.m_intShapeWidth + 4
-        objTempRect.Height = Me.m_intShapeHeight + 4
+        objTempRect.Width = Me.m_intShapeWidth + 2 * SIZE_INCR
+        objTempRect.Height = Me.m_intShapeHeight + 2 * SIZE_INCR
 
         Return objTempRect
     End Function
