@@ -23,13 +23,13 @@ Partial Class ucConnection
     Friend WithEvents Panel7 As System.Windows.Forms.Panel
     Friend WithEvents Panel8 As System.Windows.Forms.Panel
     Friend WithEvents Panel9 As System.Windows.Forms.Panel
-    Friend WithEvents lblUserID As System.Windows.Forms.Label
+    Friend WithEvents lblServer As System.Windows.Forms.Label
     Friend WithEvents txtPassword As System.Windows.Forms.TextBox
     Friend WithEvents txtDatabase As System.Windows.Forms.TextBox
     Friend WithEvents txtUserID As System.Windows.Forms.TextBox
-    Friend WithEvents lblServer As System.Windows.Forms.Label
-    Friend WithEvents lblDatabase As System.Windows.Forms.Label
     Friend WithEvents lblPassword As System.Windows.Forms.Label
+    Friend WithEvents lblDatabase As System.Windows.Forms.Label
+    Friend WithEvents lblUserID As System.Windows.Forms.Label
     Friend WithEvents txtServer As System.Windows.Forms.TextBox
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
@@ -51,17 +51,17 @@ Partial Class ucConnection
         Me.Panel7 = New System.Windows.Forms.Panel()
         Me.Panel8 = New System.Windows.Forms.Panel()
         Me.Panel9 = New System.Windows.Forms.Panel()
-        Me.lblUserID = New System.Windows.Forms.Label()
+        Me.lblServer = New System.Windows.Forms.Label()
         Me.txtPassword = New System.Windows.Forms.TextBox()
         Me.txtDatabase = New System.Windows.Forms.TextBox()
         Me.txtUserID = New System.Windows.Forms.TextBox()
         Me.radOracle = New K1DatabaseUpdater.clsRadio()
         Me.panSideLeft = New System.Windows.Forms.Panel()
         Me.panSideTop = New System.Windows.Forms.Panel()
-        Me.lblServer = New System.Windows.Forms.Label()
+        Me.lblPassword = New System.Windows.Forms.Label()
         Me.panSideBottom = New System.Windows.Forms.Panel()
         Me.lblDatabase = New System.Windows.Forms.Label()
-        Me.lblPassword = New System.Windows.Forms.Label()
+        Me.lblUserID = New System.Windows.Forms.Label()
         Me.txtServer = New System.Windows.Forms.TextBox()
         Me.Panel2 = New System.Windows.Forms.Panel()
         Me.Label1 = New System.Windows.Forms.Label()
@@ -84,13 +84,13 @@ Partial Class ucConnection
         Me.panDB.Controls.Add(Me.Panel8)
         Me.panDB.Controls.Add(Me.Panel7)
         Me.panDB.Controls.Add(Me.Panel9)
-        Me.panDB.Controls.Add(Me.lblUserID)
+        Me.panDB.Controls.Add(Me.lblServer)
         Me.panDB.Controls.Add(Me.txtPassword)
         Me.panDB.Controls.Add(Me.txtDatabase)
         Me.panDB.Controls.Add(Me.txtUserID)
-        Me.panDB.Controls.Add(Me.lblServer)
-        Me.panDB.Controls.Add(Me.lblDatabase)
         Me.panDB.Controls.Add(Me.lblPassword)
+        Me.panDB.Controls.Add(Me.lblDatabase)
+        Me.panDB.Controls.Add(Me.lblUserID)
         Me.panDB.Controls.Add(Me.txtServer)
         Me.panDB.Location = New System.Drawing.Point(24, 80)
         Me.panDB.Name = "panDB"
@@ -130,13 +130,13 @@ Partial Class ucConnection
         Me.Panel9.Size = New System.Drawing.Size(16, 1)
         Me.Panel9.TabIndex = 12
         '
-        'lblUserID
+        'lblServer
         '
-        Me.lblUserID.Location = New System.Drawing.Point(16, 16)
-        Me.lblUserID.Name = "lblUserID"
-        Me.lblUserID.Size = New System.Drawing.Size(88, 16)
-        Me.lblUserID.TabIndex = 2
-        Me.lblUserID.Text = "Server:"
+        Me.lblServer.Location = New System.Drawing.Point(16, 16)
+        Me.lblServer.Name = "lblServer"
+        Me.lblServer.Size = New System.Drawing.Size(88, 16)
+        Me.lblServer.TabIndex = 2
+        Me.lblServer.Text = "Server:"
         '
         'txtPassword
         '
@@ -187,13 +187,13 @@ Partial Class ucConnection
         Me.panSideTop.Size = New System.Drawing.Size(424, 16)
         Me.panSideTop.TabIndex = 22
         '
-        'lblServer
+        'lblPassword
         '
-        Me.lblServer.Location = New System.Drawing.Point(16, 96)
-        Me.lblServer.Name = "lblServer"
-        Me.lblServer.Size = New System.Drawing.Size(88, 16)
-        Me.lblServer.TabIndex = 7
-        Me.lblServer.Text = "Password:"
+        Me.lblPassword.Location = New System.Drawing.Point(16, 96)
+        Me.lblPassword.Name = "lblPassword"
+        Me.lblPassword.Size = New System.Drawing.Size(88, 16)
+        Me.lblPassword.TabIndex = 7
+        Me.lblPassword.Text = "Password:"
         '
         'panSideBottom
         '
@@ -211,13 +211,13 @@ Partial Class ucConnection
         Me.lblDatabase.TabIndex = 6
         Me.lblDatabase.Text = "Database"
         '
-        'lblPassword
+        'lblUserID
         '
-        Me.lblPassword.Location = New System.Drawing.Point(16, 32)
-        Me.lblPassword.Name = "lblPassword"
-        Me.lblPassword.Size = New System.Drawing.Size(88, 16)
-        Me.lblPassword.TabIndex = 5
-        Me.lblPassword.Text = "User ID:"
+        Me.lblUserID.Location = New System.Drawing.Point(16, 32)
+        Me.lblUserID.Name = "lblUserID"
+        Me.lblUserID.Size = New System.Drawing.Size(88, 16)
+        Me.lblUserID.TabIndex = 5
+        Me.lblUserID.Text = "User ID:"
         '
         'txtServer
         '
