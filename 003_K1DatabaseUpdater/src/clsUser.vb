@@ -28,7 +28,7 @@ Namespace Global.TORMEVEL
         ''' A support user is an administrator's profile that logs on with the name and password;
         ''' uidUserID gets the profile's unique identifier when it is one.
         ''' </summary>
-        Public Shared Function IsValidSupportUser(ByRef uidUserID As UniqueIdentifier, ByVal strUserName As String, ByVal strPassword As String) As Boolean
+        Public Shared Function IsValidSupportUser(ByRef uidUserID As Guid, ByVal strUserName As String, ByVal strPassword As String) As Boolean
             Dim objProfile As clsProfile = clsProfile.Login(strUserName, strPassword, gobjDatabase)
             If objProfile Is Nothing OrElse Not objProfile.IsAdministrator Then Return False
             Guid.TryParse(objProfile.UniqueIdentifier, uidUserID)

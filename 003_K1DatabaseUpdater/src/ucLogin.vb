@@ -55,7 +55,7 @@ Partial Public Class ucLogin
     ''' when both fields are filled.
     ''' </summary>
     Public Overrides Function ValidateForm() As Boolean
-        Dim uidUserID As UniqueIdentifier
+        Dim uidUserID As Guid
         Try
             If txtUserName.Text.Length = 0 Then
                 MsgBox("Missing support user user name.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Cyranix Seldelix")
