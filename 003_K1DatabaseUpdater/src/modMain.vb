@@ -290,24 +290,21 @@ Module modMain
 
         Dim intPos As Int32
         Dim intLenStart As Int32
-        Dim strTemp1 As String
 
-        strTemp1 = strMain
-
-        intPos = InStr(1, strTemp1, strBegin)
+        intPos = InStr(1, strMain, strBegin)
         If intPos = 0 Then
             Return ""
         Else
             intLenStart = Len(strBegin)
-            strTemp1 = Mid(strTemp1, intPos + intLenStart)
+            strMain = Mid(strMain, intPos + intLenStart)
             If strEnd = "" Then
-                Return strTemp1
+                Return strMain
             End If
-            intPos = InStr(1, strTemp1, strEnd)
+            intPos = InStr(1, strMain, strEnd)
             If intPos = 0 Then
-                Return strTemp1
+                Return strMain
             Else
-                Return Left(strTemp1, intPos - 1)
+                Return Left(strMain, intPos - 1)
             End If
         End If
     End Function
