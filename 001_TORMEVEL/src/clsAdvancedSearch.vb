@@ -200,7 +200,7 @@ Public Class clsAdvancedSearch
       For Each strSearchName In m_colSearchJoins.Keys
 
         'get the child search
-        objSearch = CType(m_colSearchJoins.Item(strSearchName), clsAdvancedSearch)
+        objSearch = m_colSearchJoins.Item(strSearchName)
 
         'Recursive call to this object
         objSearch.Dispose()

@@ -161,10 +161,10 @@ Private Shared Sub CreateAuditTrailRecord(ByVal objDatabase As clsDatabaseBase, 
 
       ' objTable and objMethod must be set for TABLEMETHOD, since both are dereferenced here.
       strSQL = "SELECT * FROM [Table] WHERE UniqueIdentifier = '" & SqlString(objTable.UniqueIdentifier) & "'"
-      intTableID = CType(objDatabase.ExecuteScalar(strSQL, objTransaction), Integer)
+      intTableID = objDatabase.ExecuteScalar(strSQL, objTransaction)
 
       strSQL = "SELECT * FROM [Method] WHERE UniqueIdentifier = '" & SqlString(objMethod.UniqueIdentifier) & "'"
-      intMethodID = CType(objDatabase.ExecuteScalar(strSQL, objTransaction), Integer)
+      intMethodID = objDatabase.ExecuteScalar(strSQL, objTransaction)
 
 
       ' MethodID is appended before TableID to match the column order below.

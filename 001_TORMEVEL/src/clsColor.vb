@@ -19,7 +19,7 @@ Public Class clsColor
 	''' clsDatabaseBase.SQLString, and builds the object from it with the row constructor.
 	''' </summary>
 	Public Sub New(ByVal strColor As String)
-		Me.New(CType(ObjectDBCommands.LoadTextCommand("SELECT * FROM tblPROSKColor WHERE Color = " & clsDatabaseBase.SQLString(strColor)), DataRow), CType(ObjectDBCommands.DB(), clsDatabaseBase))
+		Me.New(ObjectDBCommands.LoadTextCommand("SELECT * FROM tblPROSKColor WHERE Color = " & clsDatabaseBase.SQLString(strColor)), ObjectDBCommands.DB())
 	End Sub
 
 	Private Sub New(ByVal objDR As DataRow, ByVal objDatabase As clsDatabaseBase)

@@ -96,7 +96,7 @@ Public Class clsEDOC
 	''' time.
 	''' </summary>
 	Public Sub SaveImageToFile(ByVal strFile As String)
-		Dim loCMD As SqlCommand = New SqlCommand("", CType(CType(ObjectDBCommands.DB(), clsDatabaseBase).CreateConnection(), SqlConnection))
+		Dim loCMD As SqlCommand = New SqlCommand("", CType(ObjectDBCommands.DB().CreateConnection(), SqlConnection))
 		'Make sure the command is CLOSED and the file is open.
 		If loCMD.Connection.State = ConnectionState.Open Then loCMD.Connection.Close()
 		With loCMD

@@ -62,7 +62,7 @@ Public Class clsErrorMessage
 
 		' The returned row goes through the row constructor, so the linked string is loaded
 		' here too.
-		Dim objErrorMessage As clsErrorMessage = New clsErrorMessage(CType(ObjectDBCommands.LoadSProcCommand(objCommand), DataRow), objDatabase)
+		Dim objErrorMessage As clsErrorMessage = New clsErrorMessage(ObjectDBCommands.LoadSProcCommand(objCommand), objDatabase)
 
 		Return objErrorMessage
 	End Function

@@ -186,7 +186,7 @@ Public Class clsField
 	Public ReadOnly Property AutoFill() As clsAutoFill
 		Get
 			If m_intAutoFillID <= 0 Then Return Nothing
-			Return CType(clsAutoFill.GetList(m_objDatabase).Item(m_intAutoFillID.ToString), clsAutoFill)
+			Return clsAutoFill.GetList(m_objDatabase).Item(m_intAutoFillID.ToString)
 		End Get
 	End Property
 

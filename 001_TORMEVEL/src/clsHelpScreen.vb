@@ -64,7 +64,7 @@ Public Class clsHelpScreen
 		Dim objHelpScreen As clsHelpScreen
 
 		objHelpScreens = CType(Application("HelpScreens"), clsHelpScreenDictionary)
-		objHelpScreen = CType(objHelpScreens.ItemByURL(strURL), clsHelpScreen)
+		objHelpScreen = objHelpScreens.ItemByURL(strURL)
 		If objHelpScreen Is Nothing Then
 			Return objProfile.Language.ShortName & "/HelpDefault.htm"
 		Else
@@ -81,7 +81,7 @@ Public Class clsHelpScreen
 		Dim objHelpScreen As clsHelpScreen
 
 		objHelpScreens = CType(Application("HelpScreens"), clsHelpScreenDictionary)
-		objHelpScreen = CType(objHelpScreens.ItemByURL(Request.Path), clsHelpScreen)
+		objHelpScreen = objHelpScreens.ItemByURL(Request.Path)
 		If objHelpScreen Is Nothing Then
 			Return objProfile.Language.ShortName & "/HelpDefault.htm"
 		Else

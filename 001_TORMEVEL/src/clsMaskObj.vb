@@ -376,7 +376,7 @@ Public Class clsMaskObj
         For Each strFieldKey In colFields.Keys()
 
             '* Get the user control for this field
-            objMaskUC = CType(objUC, TORMEVEL.clsPageBase).LoadControl(objTable.Fields(strFieldKey), eMaskType)
+            objMaskUC = objUC.LoadControl(objTable.Fields(strFieldKey), eMaskType)
 
             '* Create the mask object
             objMask = New clsMaskObj(objTable.Fields(strFieldKey), objTable.Fields(strFieldKey).Name, eMaskType)
@@ -444,7 +444,7 @@ Public Class clsMaskObj
         For Each strFieldKey In colFields.Keys()
 
             '* Get the user control for this field
-            objMaskUC = CType(objUC, TORMEVEL.clsPageBase).LoadControl(objTable.Fields(strFieldKey), eMaskType)
+            objMaskUC = objUC.LoadControl(objTable.Fields(strFieldKey), eMaskType)
 
             '* Create the mask object
             objMask = New clsMaskObj(objTable.Fields(strFieldKey), objTable.Fields(strFieldKey).Name, eMaskType)

@@ -287,7 +287,7 @@ Public Class clsSortObj
 		Dim objTextBox As New System.Web.UI.WebControls.TextBox
 		objTextBox.Width = New System.Web.UI.WebControls.Unit(30)
 		' Shows the zero-based order as one-based: 0 displays "1" and -4 displays "-3".
-		objTextBox.Text = CStr(CInt(Me.m_intSortOrder) + 1)
+		objTextBox.Text = CStr(Me.m_intSortOrder + 1)
 		objTextBox.EnableViewState = False
 		' The ID comes from the field name, so field names must be unique on a page. The
 		' control must also be recreated with the same ID on each postback for its posted

@@ -382,7 +382,7 @@ Public Class clsTableLinkInfo
 
 			Dim objFieldLink As clsFieldLink
 			Dim objForeignTableInfo As clsTableLinkInfo
-			Dim objTable2 As clsTable = CType(colTables.Item(objField.ForeignTableID), clsTable)
+			Dim objTable2 As clsTable = colTables.Item(objField.ForeignTableID)
 
 			If Not objTable2 Is Nothing Then
 
@@ -421,7 +421,7 @@ Public Class clsTableLinkInfo
 												  ByVal objFieldLink As clsFieldLink) As clsTableLinkInfo
 
 		Dim objForeignTableInfo As clsTableLinkInfo
-		Dim objTable2 As clsTable = CType(colTables.Item(objFieldLink.RightField.TableID), clsTable)
+		Dim objTable2 As clsTable = colTables.Item(objFieldLink.RightField.TableID)
 		objForeignTableInfo = New clsTableLinkInfo( _
 								objFieldLink.LeftField, _
 								objFieldLink.RightField, _

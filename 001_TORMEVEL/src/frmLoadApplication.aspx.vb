@@ -84,7 +84,7 @@ Public Class frmLoadApplication
         '// load app variables to session (userinfo)
         objXMLDoc = CType(Application("AppVariablesXML"), XmlDocument)
         If Not objXMLDoc.DocumentElement Is Nothing Then
-            objElement = CType(objXMLDoc.DocumentElement, XmlElement)
+            objElement = objXMLDoc.DocumentElement
         End If
 
         '	'// AppVariables

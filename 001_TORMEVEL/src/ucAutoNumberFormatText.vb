@@ -47,7 +47,7 @@ Public Class ucAutoNumberFormatText
     ''' </summary>
     Public Property TextBox() As System.Web.UI.WebControls.TextBox
         Get
-            Return CType(txtField, System.Web.UI.WebControls.TextBox)
+            Return txtField
         End Get
         Set(ByVal Value As System.Web.UI.WebControls.TextBox)
 
