@@ -61,18 +61,18 @@ Public Class frmExport
 
         '// populate a clsSortColumn object from the custom html pop-up
         If Request.QueryString("order_by_column_id1") <> vbNullString Then
-            Dim lngCount As Integer
+            Dim intCount As Integer
             Dim pblnDescending As Boolean
 
             '// Add the Sort Order Columns to the collection 
-            For lngCount = 1 To kintSortLimit
+            For intCount = 1 To kintSortLimit
 
-                If Request.QueryString("order_by_column_id" & lngCount) <> vbNullString Then
-                    If Request.QueryString("order_by_column_options" & lngCount) <> vbNullString Then
-                        pblnDescending = CBool(Request.QueryString("order_by_column_options" & lngCount))
+                If Request.QueryString("order_by_column_id" & intCount) <> vbNullString Then
+                    If Request.QueryString("order_by_column_options" & intCount) <> vbNullString Then
+                        pblnDescending = CBool(Request.QueryString("order_by_column_options" & intCount))
 
                         '// Add the sort order column
-                        colSortColumns.Add(New TORMEVEL.clsSortObj(colColumns.Item(CInt(Request.QueryString("order_by_column_id" & lngCount))).Name, "", Nothing, CInt(lngCount)) With _
+                        colSortColumns.Add(New TORMEVEL.clsSortObj(colColumns.Item(CInt(Request.QueryString("order_by_column_id" & intCount))).Name, "", Nothing, intCount) With _
                          {.SortDirection = If(pblnDescending, ComponentModel.ListSortDirection.Descending, ComponentModel.ListSortDirection.Ascending)})
                     End If
                 End If
