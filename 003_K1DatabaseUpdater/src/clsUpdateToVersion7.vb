@@ -52,7 +52,6 @@ Public Class clsUpdateToVersion7
         'for each, create a label
         Dim objMask As fennedex.clsMask
         Dim objTaskName As fennedex.clsLabel
-        Dim objTaskDesc As fennedex.clsLabel
         Dim objDayOfWeek As fennedex.clsLabel
         Dim objLabels As TORMEVEL.clsLabels
 

@@ -12,7 +12,6 @@ Module modMain
     <STAThread()> _
     Public Sub Main()
         Dim strValue As String
-        Dim strArgs() As String
         Dim strCommandLine As String = VB.Command()
 
         ' A command line starting with "TITLE", in any case, carries a window title. Arguments

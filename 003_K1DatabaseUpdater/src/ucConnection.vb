@@ -293,12 +293,8 @@ Public Class ucConnection
     Dim objDB As clsDB
     Dim objFile As System.IO.StreamWriter
     Dim strPath As String
-    Dim strDatabase As String
     Dim strName As String
     Dim strOutputName As String
-    Dim strServer As String
-    Dim strUserID As String
-    Dim strPassword As String
     Dim strLine As String
     Dim strConnection As String
     Dim objConnection As clsConnectionInfo
