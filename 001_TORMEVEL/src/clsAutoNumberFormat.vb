@@ -133,7 +133,6 @@ Public Class clsAutoNumberFormat
     Dim intStartPosition As Integer
     Dim intFoundPosition As Integer
     Dim intLength As Integer
-    Dim strFormat As String
     Dim strToken As String
 
     m_Tokens = New Collection
@@ -396,7 +395,6 @@ Public Class clsAutoNumberFormat
     Dim strToken As String
     Dim strValue As String
     Dim strNumericCharacters As String
-    Dim intNumber As Integer
     Dim strNumber As String
     Dim dtToday As Date
     Dim strSequenceMask As String

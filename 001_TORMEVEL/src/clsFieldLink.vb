@@ -235,7 +235,6 @@ Public Class clsFieldLink
 
   Public Shared Function GetForeignLinks(ByVal objTable As clsTable, ByVal objDatabase As clsDatabaseBase) As clsFieldLinkDictionary
     '-------------------------------------------------------------------------------------------------------
-    Const cstrTRUE As String = "1"
     Dim colLinks As clsFieldLinkDictionary, objSQL As clsSQL, rowsData As DataRowCollection
     Dim objLink As clsFieldLink, objFields As clsFieldDictionary, objField As clsField
 

@@ -404,7 +404,6 @@ Public Class clsProfile
 	Public Function GetSecurityWhereClause() As String
 
 		Dim objLink As clsLinkSecurityGroupTable
-		Dim strTableType As String
 
 		' As HasAccess: an administrator sees every record, other profiles those no security restricts.
 		If m_blnIsAdministrator Then Return ""

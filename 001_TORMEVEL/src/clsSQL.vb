@@ -291,7 +291,7 @@ End Class
 
       Dim strTempStackTrace As String, arrTempStackTrace As Array
       Dim strTempStackTraceItem As String, arrTempStackTraceItem As Array
-      Dim strTempStackTraceItemMethod As String, arrTempStackTraceItemMethod As Array, arrWord As Array
+      Dim strTempStackTraceItemMethod As String, arrWord As Array
       Dim blnMatchFound As Boolean
 
       strTempStackTrace = objException.StackTrace

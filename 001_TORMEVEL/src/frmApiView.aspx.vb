@@ -181,8 +181,6 @@ Public Class frmApiView
 
         Dim intCount As Integer
         Dim objSQL As New StringBuilder
-        Dim objCommand As Object
-        Dim objDataReader As Object
         Dim objDBBase As clsDatabaseBase = GetDatabaseObject()
 
         With objSQL
