@@ -748,16 +748,14 @@ Public Class clsTableLinkInfo
 		'clear dtatable as it is going to start to re-enter it through record selects.
 		Me.m_dtLinkValues.Rows.Clear()
 
-		Dim str As String
 		If Not Me.m_colInsertedLinkIDs Is Nothing Then
 			Dim strKey As String
 			' The keys are copied first because removing from a Hashtable while enumerating
 			' its Keys invalidates the enumerator.
 			Dim arr As Object = New ArrayList(Me.m_colInsertedLinkIDs.Keys)
-			Dim objSelectInfo As clsSelectInfo
-			Dim deTemp As Object
-			For Each deTemp In arr
-				strKey = CStr(deTemp)
+			Dim objKey As Object
+			For Each objKey In arr
+				strKey = CStr(objKey)
 				Me.m_colInsertedLinkIDs.Remove(strKey)
 				CreateDataTable(CType(strKey, Integer), False, clsTableLinkInfo.enumLinkStatus.NewLink)
 			Next
@@ -766,10 +764,9 @@ Public Class clsTableLinkInfo
 		If Not Me.m_colDeletedLinkIDs Is Nothing Then
 			Dim strKey As String
 			Dim arr As Object = New ArrayList(Me.m_colDeletedLinkIDs.Keys)
-			Dim objSelectInfo As clsSelectInfo
-			Dim deTemp As Object
-			For Each deTemp In arr
-				strKey = CStr(deTemp)
+			Dim objKey As Object
+			For Each objKey In arr
+				strKey = CStr(objKey)
 				Me.m_colDeletedLinkIDs.Remove(strKey)
 				CreateDataTable(CInt(strKey), False, clsTableLinkInfo.enumLinkStatus.Deleted)
 			Next
@@ -778,10 +775,9 @@ Public Class clsTableLinkInfo
 		If Not Me.m_colExistingLinkIDs Is Nothing Then
 			Dim strKey As String
 			Dim arr As Object = New ArrayList(Me.m_colExistingLinkIDs.Keys)
-			Dim objSelectInfo As clsSelectInfo
-			Dim deTemp As Object
-			For Each deTemp In arr
-				strKey = CStr(deTemp)
+			Dim objKey As Object
+			For Each objKey In arr
+				strKey = CStr(objKey)
 				Me.m_colExistingLinkIDs.Remove(strKey)
 				CreateDataTable(CInt(strKey), False, clsTableLinkInfo.enumLinkStatus.Unchanged)
 			Next
@@ -790,10 +786,9 @@ Public Class clsTableLinkInfo
 		If Not Me.m_colTempInsertedLinkIDs Is Nothing Then
 			Dim strKey As String
 			Dim arr As Object = New ArrayList(Me.m_colTempInsertedLinkIDs.Keys)
-			Dim objSelectInfo As clsSelectInfo
-			Dim deTemp As Object
-			For Each deTemp In arr
-				strKey = CStr(deTemp)
+			Dim objKey As Object
+			For Each objKey In arr
+				strKey = CStr(objKey)
 				Me.m_colTempInsertedLinkIDs.Remove(strKey)
 				CreateDataTable(CInt(strKey), True, clsTableLinkInfo.enumLinkStatus.NewLink)
 			Next
