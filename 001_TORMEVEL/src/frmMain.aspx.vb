@@ -274,7 +274,7 @@ Public Class clsFormMain
 
 	Private Sub dgTables_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles dgTables.ItemDataBound
 
-		Dim lclTableCaption As clsTable
+		Dim objTable As clsTable
 
 		With e.Item
 
@@ -284,11 +284,11 @@ Public Class clsFormMain
 			OrElse .ItemType = ListItemType.EditItem _
 			OrElse .ItemType = ListItemType.SelectedItem Then
 
-				lclTableCaption = CType(Application("Tables"), clsTableDictionary).Item(CType(e.Item.DataItem, System.Data.DataRowView).Row()("ID"))
+				objTable = CType(Application("Tables"), clsTableDictionary).Item(CType(e.Item.DataItem, System.Data.DataRowView).Row()("ID"))
 
 				'Force the icons to be in a table and
 				'add caption to the grid
-				.Cells(0).Text = Me.FormatHrefLink(lclTableCaption, lclTableCaption.Name, _
+				.Cells(0).Text = Me.FormatHrefLink(objTable, objTable.Name, _
 				 CType(CType(e.Item.DataItem, System.Data.DataRowView).Row()(m_cCOL_LINKURL), String))
 			End If
 
