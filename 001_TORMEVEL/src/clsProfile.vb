@@ -333,16 +333,16 @@ Public Class clsProfile
 		'-----------------------------------------------------------
 
 		Dim strKey As String
-		Dim lngPersonId As Integer
+		Dim intHolderID As Integer
 
 		' The check and the taking of the lock are one step for the whole application.
 		Application.Lock()
 		Try
 			'check that is has not already been locked
-			lngPersonId = intConvToInt(Application.Contents(strRecordLockKey))
+			intHolderID = intConvToInt(Application.Contents(strRecordLockKey))
 			' Any positive stored ID means the record is held, even by this same person; a value that
 			' converts to zero or less counts as free.
-			If lngPersonId > 0 Then
+			If intHolderID > 0 Then
 				Return False
 			Else
 				'Stores the person as the lock holder
@@ -369,14 +369,14 @@ Public Class clsProfile
 		'UnLocks a record
 		'-----------------------------------------------------------
 		Dim strKey As String
-		Dim lkeyID As Integer
+		Dim intHolderID As Integer
 		Dim objLock As clsRecordLock
 
 		'check that is has not already been locked
-		lkeyID = intConvToInt(Application.Contents(strRecordLockKey))
+		intHolderID = intConvToInt(Application.Contents(strRecordLockKey))
 		' A lock may be released when it is free or held by this person; a lock held by someone
 		' else is left alone and False is returned.
-		If lkeyID = 0 OrElse lkeyID = m_objPerson.ID Then
+		If intHolderID = 0 OrElse intHolderID = m_objPerson.ID Then
 
 			'Remove person as lock holder
 			Application.Contents(strRecordLockKey) = Nothing
