@@ -625,30 +625,30 @@ Public Class clsQuery
     End Sub
 
     ''' <summary>
-    ''' Both limits are inclusive: a value equal to intMin or intMax passes. CDbl reads the text
+    ''' Both limits are inclusive: a value equal to dblMin or dblMax passes. CDbl reads the text
     ''' in the current culture and throws InvalidCastException on text that is not a number.
     ''' </summary>
-    Private Sub CheckRange(ByVal objField As clsField, strValue As String, ByVal intMin As Double, ByVal intMax As Double)
+    Private Sub CheckRange(ByVal objField As clsField, strValue As String, ByVal dblMin As Double, ByVal dblMax As Double)
         Dim dblValue As Double
         dblValue = CDbl(strValue)
-        If dblValue < intMin Then
+        If dblValue < dblMin Then
             Throw New System.Exception(gstrERR_DATAMINLIMIT & _
                                             "Value locate in Field " & objField.Name & ": " & _
                                             strValue & _
                                             ".  " & "Minimum Value for field Type '" & _
                                             enumDataTypes.AsString(objField.DataType) & "'" & _
                                             " is " & _
-                                            CType(intMin, String) & ".")
+                                            CType(dblMin, String) & ".")
 
         End If
-        If dblValue > intMax Then
+        If dblValue > dblMax Then
             Throw New System.Exception(gstrERR_DATAMAXLIMIT & _
                                             "Value locate in Field " & objField.Name & ": " & _
                                             strValue & _
                                             ".  " & "Maximum Value for data type '" & _
                                             enumDataTypes.AsString(objField.DataType) & "'" & _
                                             " is " & _
-                                            CType(intMax, String) & ".")
+                                            CType(dblMax, String) & ".")
 
         End If
     End Sub
