@@ -187,7 +187,7 @@ Public Class clsSortObj
 				End With
 			End If
 
-			Dim o As clsSortObj
+			Dim objSortObj As clsSortObj
 			' Unchosen rows are renumbered -1, -2, -3 in the order read, replacing the ROWNUM
 			' value. Each one stays distinct and below every chosen order.
 			Dim intBlankOrder As Integer = -1
@@ -195,20 +195,20 @@ Public Class clsSortObj
 			While Not objDR Is Nothing
 				Dim blnEmpty As Boolean = CBool(objDR.Item("sortOrder") < 0)
 				Dim intSortOrder As Integer = CType(IIf(blnEmpty, intBlankOrder, objDR.Item("sortOrder")), Integer)
-				o = New clsSortObj(CStr(objDR.Item("field")), CStr(objDR.Item("display")), objUC, intSortOrder)
+				objSortObj = New clsSortObj(CStr(objDR.Item("field")), CStr(objDR.Item("display")), objUC, intSortOrder)
 
 				' Unchosen fields get no text box, only a check box.
 				If blnEmpty Then
 					intBlankOrder -= 1
-					o.TextBox = Nothing
+					objSortObj.TextBox = Nothing
 				Else
-					o.TextBox = o.CreateTextBox
+					objSortObj.TextBox = objSortObj.CreateTextBox
 				End If
-				o.CheckBox = o.CreateCheckBox
+				objSortObj.CheckBox = objSortObj.CreateCheckBox
 				' An fmdirection of "0" means descending; any other value gives ascending.
-				o.SortDirection = CType(IIf(CStr(objDR.Item("fmdirection")) = "0", System.ComponentModel.ListSortDirection.Descending, System.ComponentModel.ListSortDirection.Ascending), System.ComponentModel.ListSortDirection)
+				objSortObj.SortDirection = CType(IIf(CStr(objDR.Item("fmdirection")) = "0", System.ComponentModel.ListSortDirection.Descending, System.ComponentModel.ListSortDirection.Ascending), System.ComponentModel.ListSortDirection)
 
-				.Add(o, o.Field)
+				.Add(objSortObj, objSortObj.Field)
 				' The loop ends only when this returns Nothing, so the default-field block
 				' below always runs.
 				objDR = objDC.GetDataRow
@@ -241,9 +241,9 @@ Public Class clsSortObj
 							'--- for qreply remove field qreplylist, and # 2
 
 							If objField.IsInDB Then
-								Dim o2 As clsSortObj = colList.Item(objField.Name)
+								Dim objFieldSortObj As clsSortObj = colList.Item(objField.Name)
 
-								If o2 Is Nothing Then
+								If objFieldSortObj Is Nothing Then
 
 									'--- Add Sort Object to List. Name = strField, DisplayName = strDisplayName, UserControl
 									'--- = objUC, and SortOrder = intSortOrder
@@ -252,21 +252,21 @@ Public Class clsSortObj
 
 									' With kintSortDefaultLimit 3, the first pass gives 0 - 3
 									' - 1 = -4, and the text box shows -3.
-									o2 = New clsSortObj(objField.Name, strDisplayName, objUC, intSortOrder - TORMEVEL.kintSortDefaultLimit - 1)
-									o2.TextBox = o2.CreateTextBox()
+									objFieldSortObj = New clsSortObj(objField.Name, strDisplayName, objUC, intSortOrder - TORMEVEL.kintSortDefaultLimit - 1)
+									objFieldSortObj.TextBox = objFieldSortObj.CreateTextBox()
 
 									' Fixed backup fields take orders 0, 1, 2 in field order
 									' instead. The counter runs across all passes.
 									If objField.IsFixedBackupSort Then
 										'--- for screw-ball case of qreply sorting on field qreplylist.reply ID...
-										o2.SortOrder = intBackupSortOrder
+										objFieldSortObj.SortOrder = intBackupSortOrder
 										intBackupSortOrder = intBackupSortOrder + 1
 									End If
 
-									o2.CheckBox = o2.CreateCheckBox
+									objFieldSortObj.CheckBox = objFieldSortObj.CreateCheckBox
 									' As above, a DefaultSortOrder of "0" means descending.
-									o2.SortDirection = CType(IIf(objField.DefaultSortOrder = "0", System.ComponentModel.ListSortDirection.Descending, System.ComponentModel.ListSortDirection.Ascending), System.ComponentModel.ListSortDirection)
-									.Add(o2, o2.Field)
+									objFieldSortObj.SortDirection = CType(IIf(objField.DefaultSortOrder = "0", System.ComponentModel.ListSortDirection.Descending, System.ComponentModel.ListSortDirection.Ascending), System.ComponentModel.ListSortDirection)
+									.Add(objFieldSortObj, objFieldSortObj.Field)
 								End If
 							End If
 						End If
